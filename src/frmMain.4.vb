@@ -1,0 +1,11 @@
+Option Strict Off
+Option Explicit On
+Imports System.Drawing.Imaging
+
+Partial Public Class frmMain
+    Inherits System.Windows.Forms.Form
+
+#Region "Windows Form Designer generated code "
+
+#End Region
+End Class
