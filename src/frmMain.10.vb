@@ -246,7 +246,7 @@ Last:
                 ' kind.
                 Case clsFigure.EFKIND.FLINE
                     Cnt = .PNum
-                Case clsFigure.EFKIND.FTEXT
+                Case clsFigure.EFKIND.FWORD
                     Cnt = 1
                 Case clsFigure.EFKIND.FFUNC
                     Cnt = 9

@@ -26,7 +26,7 @@ Partial Public Class frmMain
                 ' loader undoes this with Asc - 65 from version 4 on.
                 sw.WriteLine(Chr(CInt(Fig(i).FKind) + 65).ToString & " " & Fig(i).Layer.ToString)
                 Select Case CType(Fig(i).FKind, clsFigure.EFKIND)
-                    Case clsFigure.EFKIND.FIG_POLYLINE
+                    Case clsFigure.EFKIND.FLINE
                         ' The point count comes first so the loader can size P before reading PNum
                         ' point lines; a count of 0 writes no point lines.
                         sw.WriteLine(Fig(i).PNum.ToString & " " & Fig(i).FStyle.ToString & " " & Fig(i).FStyleL.ToString & " " & Fig(i).LWidth.ToString("0.###"))
@@ -36,7 +36,7 @@ Partial Public Class frmMain
                             sw.WriteLine(Fig(i).P(j).X.ToString("0.###") & " " & Fig(i).P(j).Y.ToString("0.###"))
                         Next
                         sw.WriteLine(Fig(i).SColor.ToString & " " & Fig(i).FColor.ToString)
-                    Case clsFigure.EFKIND.FIG_ELLIPSE
+                    Case clsFigure.EFKIND.FELLIPSE
                         sw.WriteLine(Fig(i).O.X.ToString("0.###") & " " & Fig(i).O.Y.ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & Fig(i).U.Y.ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & Fig(i).V.Y.ToString("0.###"))
                         sw.WriteLine(Fig(i).FStyle.ToString & " " & Fig(i).LWidth.ToString("0.###"))
                         ' Only P(0) is stored for ellipses and rectangles.
@@ -44,14 +44,14 @@ Partial Public Class frmMain
                             sw.WriteLine(Fig(i).P(j).X.ToString("0.###") & " " & Fig(i).P(j).Y.ToString("0.###"))
                         Next
                         sw.WriteLine(Fig(i).SColor.ToString & " " & Fig(i).FColor.ToString)
-                    Case clsFigure.EFKIND.FIG_RECTANGLE
+                    Case clsFigure.EFKIND.FRECTANGLE
                         sw.WriteLine(Fig(i).O.X.ToString("0.###") & " " & Fig(i).O.Y.ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & Fig(i).U.Y.ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & Fig(i).V.Y.ToString("0.###"))
                         sw.WriteLine(Fig(i).FStyle.ToString & " " & Fig(i).LWidth.ToString("0.###"))
                         For j = 0 To 0
                             sw.WriteLine(Fig(i).P(j).X.ToString("0.###") & " " & Fig(i).P(j).Y.ToString("0.###"))
                         Next
                         sw.WriteLine(Fig(i).SColor.ToString & " " & Fig(i).FColor.ToString)
-                    Case clsFigure.EFKIND.FIG_GENERALSTRING
+                    Case clsFigure.EFKIND.FWORD
                         sw.WriteLine(Fig(i).O.X.ToString("0.###") & " " & Fig(i).O.Y.ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & Fig(i).U.Y.ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & Fig(i).V.Y.ToString("0.###"))
                         sw.WriteLine(Fig(i).FStyle.ToString & " " & Fig(i).FStyleW.ToString)
                         ' Text is read back with a single ReadLine, so a line break inside TStr
@@ -60,7 +60,7 @@ Partial Public Class frmMain
                         sw.WriteLine(Fig(i).FontSize.ToString("0.###") & " " & CInt(Fig(i).FontKind).ToString)
                         sw.WriteLine(Fig(i).Zoom.X.ToString("0.###") & " " & Fig(i).Zoom.Y.ToString("0.###"))
                         sw.WriteLine(Fig(i).FColor.ToString)
-                    Case clsFigure.EFKIND.FIG_DIMENSIONLINE
+                    Case clsFigure.EFKIND.FFUNC
                         sw.WriteLine(Fig(i).O.X.ToString("0.###") & " " & Fig(i).O.Y.ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & Fig(i).U.Y.ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & Fig(i).V.Y.ToString("0.###"))
                         ' As with text figures, TStr must stay on one line for the loader.
                         sw.WriteLine(Fig(i).TStr)
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                             Fig(i).Layer = CByte(sta(1))
                         End If
                         Select Case Fig(i).FKind
-                            Case clsFigure.EFKIND.FIG_POLYLINE
+                            Case clsFigure.EFKIND.FLINE
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).PNum = CInt(sta(0))
                                 Fig(i).FStyle = CByte(sta(1))
@@ -160,7 +160,7 @@ Partial Public Class frmMain
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).SColor = CInt(sta(0))
                                 Fig(i).FColor = CInt(sta(1))
-                            Case clsFigure.EFKIND.FIG_ELLIPSE
+                            Case clsFigure.EFKIND.FELLIPSE
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).O.X = CSng(sta(0)) : Fig(i).O.Y = CSng(sta(1))
                                 If iVER >= 2 Then
@@ -188,7 +188,7 @@ Partial Public Class frmMain
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).SColor = CInt(sta(0))
                                 Fig(i).FColor = CInt(sta(1))
-                            Case clsFigure.EFKIND.FIG_RECTANGLE
+                            Case clsFigure.EFKIND.FRECTANGLE
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).O.X = CSng(sta(0)) : Fig(i).O.Y = CSng(sta(1))
                                 If iVER >= 2 Then
@@ -209,7 +209,7 @@ Partial Public Class frmMain
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).SColor = CInt(sta(0))
                                 Fig(i).FColor = CInt(sta(1))
-                            Case clsFigure.EFKIND.FIG_GENERALSTRING
+                            Case clsFigure.EFKIND.FWORD
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).O.X = CSng(sta(0)) : Fig(i).O.Y = CSng(sta(1))
                                 If iVER >= 2 Then
@@ -263,7 +263,7 @@ Partial Public Class frmMain
                                     Fig(i).FontKind = clsOldVer.ChangeFontNumber(CInt(Fig(i).FontKind), iVER, 5)
                                 End If
                                 Fig(i).FColor = CInt(sr.ReadLine)
-                            Case clsFigure.EFKIND.FIG_DIMENSIONLINE
+                            Case clsFigure.EFKIND.FFUNC
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).O.X = CSng(sta(0)) : Fig(i).O.Y = CSng(sta(1))
                                 If iVER >= 2 Then

@@ -39,7 +39,7 @@ Partial Public Class frmMain
                 Fig(i) = clsFigure.AllocNewFigure(ElemKind)
                 With Fig(i)
                     Select Case .FKind
-                        Case clsFigure.EFKIND.LINE
+                        Case clsFigure.EFKIND.FLINE
                             '図形固有ﾃﾞｰﾀ
                             Input(f, .PNum)     ' point數(=2)
                             Input(f, .FStyle)
@@ -57,7 +57,7 @@ Partial Public Class frmMain
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
-                        Case clsFigure.EFKIND.TRIAN
+                        Case clsFigure.EFKIND.FELLIPSE
                             ' Must Set `U` and `V` vertor
                             Input(f, .O.X)
                             Input(f, .O.Y)
@@ -76,7 +76,7 @@ Partial Public Class frmMain
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
-                        Case clsFigure.EFKIND.DEVERSP
+                        Case clsFigure.EFKIND.FRECTANGLE
                             Input(f, .O.X)
                             Input(f, .O.Y)
                             Input(f, .U.X)   '中心座標
@@ -96,7 +96,7 @@ Partial Public Class frmMain
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
-                        Case clsFigure.EFKIND.TEXT
+                        Case clsFigure.EFKIND.FWORD
 
                             Input(f, .O.X)
                             Input(f, .O.Y)     ' 左上座標
@@ -145,7 +145,7 @@ Partial Public Class frmMain
 
                         ' These kinds read no further fields, so the next Input reads the
                         ' following kind code.
-                        Case ((clsFigure.EFKIND.MOJI)), ((clsFigure.EFKIND.TEGAKI)), ((clsFigure.EFKIND.COMMENT))
+                        Case ((clsFigure.EFKIND.FNOTHING)), ((clsFigure.EFKIND.FFUNC)), ((clsFigure.EFKIND.FNOTHING))
 
                     End Select
                     ' Runs after every field of the figure is read, so it sees the final values.
@@ -204,7 +204,7 @@ Partial Public Class frmMain
                 Fig(i) = clsFigure.AllocNewFigure(ElemKind)
                 With Fig(i)
                     Select Case .FKind
-                        Case clsFigure.EFKIND.LINE
+                        Case clsFigure.EFKIND.FLINE
                             '図形固有ﾃﾞｰﾀ
 
                             Input(f, .PNum)     ' point數(=2)
@@ -222,7 +222,7 @@ Partial Public Class frmMain
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
 
-                        Case clsFigure.EFKIND.TRIAN
+                        Case clsFigure.EFKIND.FELLIPSE
 
                             ' Must Set `U` and `V` vertor
                             Input(f, .O.X)
@@ -244,7 +244,7 @@ Partial Public Class frmMain
                             Input(f, .FColor)   '内部の色
 
 
-                        Case clsFigure.EFKIND.DEVERSP
+                        Case clsFigure.EFKIND.FRECTANGLE
 
                             Input(f, .O.X)
                             Input(f, .O.Y)
@@ -267,7 +267,7 @@ Partial Public Class frmMain
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
 
-                        Case clsFigure.EFKIND.TEXT
+                        Case clsFigure.EFKIND.FWORD
 
                             Input(f, .O.X)
                             Input(f, .O.Y)     ' 左上座標
@@ -308,7 +308,7 @@ Partial Public Class frmMain
                             '色設定
                             Input(f, .FColor)   '文字色
 
-                        Case ((clsFigure.EFKIND.MOJI)), ((clsFigure.EFKIND.TEGAKI)), ((clsFigure.EFKIND.COMMENT))
+                        Case ((clsFigure.EFKIND.FNOTHING)), ((clsFigure.EFKIND.FFUNC)), ((clsFigure.EFKIND.FNOTHING))
 
                     End Select
                     .CheckFigArea()

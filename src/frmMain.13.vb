@@ -33,9 +33,9 @@ Partial Public Class frmMain
 				Select Case Fig(i).FontKind
 					' This is a range in the declaration order of EFONT, so reordering the enum
 					' changes which fonts count here.
-					Case clsPSFont.EFONT.F_AVANTGARDE_L To clsPSFont.EFONT.F_PALATINO_B, clsPSFont.EFONT.F_PALATINO_BI
+					Case clsPSFont.EFONT.AvantGarde_B To clsPSFont.EFONT.ZapfChancery_MI, clsPSFont.EFONT.ZapfDingbats
 						ThCmd = True
-					Case clsPSFont.EFONT.F_GOTHIC_JD_H, clsPSFont.EFONT.F_GOTHIC_JD_V, clsPSFont.EFONT.F_GOTHIC_JD_HP, clsPSFont.EFONT.F_GOTHIC_JD_VP, clsPSFont.EFONT.F_GOTHIC_BBB_H
+					Case clsPSFont.EFONT.Ryumin_H, clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_H, clsPSFont.EFONT.Gothic_V, clsPSFont.EFONT.Gothic_H
 						ThMat = True
 				End Select
 				If Fig(i).UseCommand Then
@@ -142,17 +142,17 @@ Partial Public Class frmMain
 				Select Case Fig(i).FKind
 					Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
 						Select Case Fig(i).Dot
-							Case clsFigure.LINEKIND.NONE
+							Case clsFigure.LINEKIND.SOLID
 								WR.WriteLine("[] " & Fig(i).LWidth.ToString("0.###") & " 0")
-							Case clsFigure.LINEKIND.DOT
-								' Dash lengths scale with the line width, so a dotted line of
+							Case clsFigure.LINEKIND.DASH
+								' Dash lengths scale with the line width, so a dashed line of
 								' width 2 gives [8 2] 2 0.
 								WR.WriteLine("[" & (4 * Fig(i).LWidth).ToString("0.###") & " " & (1 * Fig(i).LWidth).ToString("0.###") & "] " & Fig(i).LWidth.ToString("0.###") & " 0")
-							Case clsFigure.LINEKIND.DASH1
+							Case clsFigure.LINEKIND.DOT
 								' Zero-length dashes with round caps (cap 1) draw as dots spaced 2
 								' widths apart.
 								WR.WriteLine("[0 " & (2 * Fig(i).LWidth).ToString("0.###") & "] " & Fig(i).LWidth.ToString("0.###") & " 1")
-							Case clsFigure.LINEKIND.DASH2
+							Case clsFigure.LINEKIND.DASHDOT
 								WR.WriteLine("[" & (10 * Fig(i).LWidth).ToString("0.###") & " " & (1 * Fig(i).LWidth).ToString("0.###") & " " & (1 * Fig(i).LWidth).ToString("0.###") & " " & (1 * Fig(i).LWidth).ToString("0.###") & "] " & Fig(i).LWidth.ToString("0.###") & " 0")
 						End Select
 						WR.WriteLine("SetLine")
@@ -287,7 +287,7 @@ Partial Public Class frmMain
 							GetWordData(g, DW, DR, BR, Fig(i).TStr, Fig(i).O, Fig(i).FontKind, Fig(i).FontSize, Fig(i).UseCommand)
 						End Using
 						Select Case Fig(i).FontKind
-							Case clsPSFont.EFONT.F_GOTHIC_JD_V, clsPSFont.EFONT.F_GOTHIC_JD_VP
+							Case clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_V
 								' Vertical Japanese text starts half the box width along U, other
 								' text one box height along V, both scaled by Zoom.
 								UFVF = New PointF(Fig(i).O.X + Fig(i).Zoom.X * BR.Width * Fig(i).U.X / r / 2.0!, Fig(i).O.Y + Fig(i).Zoom.X * BR.Width * Fig(i).U.Y / r / 2.0!)
@@ -331,7 +331,7 @@ Partial Public Class frmMain
 								End If
 							Else
 								Select Case Fig(i).FontKind
-									Case clsPSFont.EFONT.F_GOTHIC_JD_H, clsPSFont.EFONT.F_GOTHIC_JD_V, clsPSFont.EFONT.F_GOTHIC_JD_HP, clsPSFont.EFONT.F_GOTHIC_JD_VP
+									Case clsPSFont.EFONT.Ryumin_H, clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_H, clsPSFont.EFONT.Gothic_V
 										WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " <" & GetStrCode(DW(j).Str) & ">")
 									Case Else
 										WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " (" & DW(j).Str & ")")

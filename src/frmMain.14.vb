@@ -9,7 +9,6 @@ Imports Microsoft.Win32
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Const POINTTOMILINCH As Single = 13.837
 
 
     Private Sub SaveTex(ByVal FStr As String)
@@ -64,7 +63,7 @@ Partial Public Class frmMain
                                     Jfig(j) = Nothing
                                 Next j
                             End If
-                        Case clsFigure.EFKIND.FRECT
+                        Case clsFigure.EFKIND.FRECTANGLE
                             ' A rectangle with both rounding rates set is always replaced by its
                             ' line pieces. Otherwise it is written as the plain four-corner path
                             ' below.
@@ -83,17 +82,17 @@ Partial Public Class frmMain
                             End If
                     End Select
                     Select Case Efig(i).FKind
-                        Case clsFigure.EFKIND.FFREELINE : FS.WriteLine("% " & i.ToString("0000") & " : Line")
-                        Case clsFigure.EFKIND.FRECT : FS.WriteLine("% " & i.ToString("0000") & " : Rectangle")
+                        Case clsFigure.EFKIND.FLINE : FS.WriteLine("% " & i.ToString("0000") & " : Line")
+                        Case clsFigure.EFKIND.FRECTANGLE : FS.WriteLine("% " & i.ToString("0000") & " : Rectangle")
                         Case clsFigure.EFKIND.FELLIPSE : FS.WriteLine("% " & i.ToString("0000") & " : Ellipse")
-                        Case clsFigure.EFKIND.FSTRING : FS.WriteLine("% " & i.ToString("0000") & " : String")
+                        Case clsFigure.EFKIND.FWORD : FS.WriteLine("% " & i.ToString("0000") & " : String")
                     End Select
                     Select Case Efig(i).FKind
-                        Case clsFigure.EFKIND.FFREELINE, clsFigure.EFKIND.FRECT, clsFigure.EFKIND.FELLIPSE
+                        Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
                             FS.WriteLine("\special{pn " & (Efig(i).LWidth * POINTTOMILINCH).ToString("0.###") & "}%")
                     End Select
                     Select Case Efig(i).FKind
-                        Case clsFigure.EFKIND.FFREELINE
+                        Case clsFigure.EFKIND.FLINE
                             For j = 0 To Efig(i).PNum - 1
                                 FS.WriteLine("\special{pa " & (Efig(i).P(j).X * POINTTOMILINCH).ToString("0.###") & " " & (Efig(i).P(j).Y * POINTTOMILINCH).ToString("0.###") & "}%")
                             Next j
@@ -146,7 +145,7 @@ Partial Public Class frmMain
                                     End If
                                 End If
                             Next j
-                        Case clsFigure.EFKIND.FRECT
+                        Case clsFigure.EFKIND.FRECTANGLE
                             ' Corners O, O+U, O+U+V, O+V and back to O, so a sheared or rotated
                             ' rectangle keeps its shape.
                             FS.WriteLine("\special{pa " & (Efig(i).O.X * POINTTOMILINCH).ToString("0.###") & " " & (Efig(i).O.Y * POINTTOMILINCH).ToString("0.###") & "}%")
@@ -180,14 +179,14 @@ Partial Public Class frmMain
                             Else
                                 FS.WriteLine("\special{ar " & ((Efig(i).O.X + (Efig(i).U.X + Efig(i).V.X) / 2.0F) * POINTTOMILINCH).ToString("0.###") & " " & ((Efig(i).O.Y + (Efig(i).U.Y + Efig(i).V.Y) / 2.0F) * POINTTOMILINCH).ToString("0.###") & " " & (us * POINTTOMILINCH / 2.0F).ToString("0.###") & " " & (vs * POINTTOMILINCH / 2.0F).ToString("0.###") & " " & DegToRad(360.0F - Efig(i).AngleE).ToString("0.###") & " " & DegToRad(360.0F - Efig(i).AngleS).ToString("0.###") & "}%")
                             End If
-                        Case clsFigure.EFKIND.FSTRING
+                        Case clsFigure.EFKIND.FWORD
                             Dim tatestr As String = ""
                             ' Text is scaled from a 10 pt base: a 12 pt font gives scalebox 1.2.
                             Dim rsize As Single = (Efig(i).FontSize) / 10.0F
                             Dim us As Single = AbsVector(Efig(i).U)
                             Dim vs As Single = AbsVector(Efig(i).V)
                             Select Case (Efig(i).FontKind)
-                                Case clsPSFont.EFONT.FFONTTATE, clsPSFont.EFONT.FFONTTATEITALIC
+                                Case clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_V
                                     tatestr = "\tate "
                             End Select
                             ' Any transform, or a zoom differing from 1 by 0.001 or more, takes
@@ -261,9 +260,9 @@ Partial Public Class frmMain
         Select Case (ifig.Dot)
             Case clsFigure.LINEKIND.DOT, clsFigure.LINEKIND.SOLID
                 a = "fp"
-            Case clsFigure.LINEKIND.DOTLINE
+            Case clsFigure.LINEKIND.DASH
                 a = "da " & (4.0F * POINTTOMILINCH / 1000.0F).ToString("0.###")
-            Case clsFigure.LINEKIND.DOTBARLINE
+            Case clsFigure.LINEKIND.DASHDOT
                 a = "dt " & (2.0F * POINTTOMILINCH / 1000.0F).ToString("0.###")
         End Select
         Return (a)
@@ -278,9 +277,9 @@ Partial Public Class frmMain
         Select Case (ifig.Dot)
             Case clsFigure.LINEKIND.DOT, clsFigure.LINEKIND.SOLID
                 a = "sp 0"
-            Case clsFigure.LINEKIND.DOTLINE
+            Case clsFigure.LINEKIND.DASH
                 a = "sp " & (4.0F * POINTTOMILINCH / 1000.0F).ToString("0.###")
-            Case clsFigure.LINEKIND.DOTBARLINE
+            Case clsFigure.LINEKIND.DASHDOT
                 a = "sp -" & (2.0F * POINTTOMILINCH / 1000.0F).ToString("0.###")
         End Select
         Return (a)

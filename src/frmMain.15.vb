@@ -172,13 +172,13 @@ Partial Public Class frmMain
         For i = 0 To SelNum - 1
 
             Select Case Fig(Sel(i)).FKind   'for figures have Unlocked tag. FKind distingush FFig type.
-                Case clsFigure.EFKIND.FAXIS, clsFigure.EFKIND.FBOXmm, clsFigure.EFKIND.FBOXS, clsFigure.EFKIND.FTABLEmm
+                Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE, clsFigure.EFKIND.FFUNC
                     f.SetCheckBox(f.cheUnlock, Fig(Sel(i)).Unlocked)
             End Select
 
             ' FTABLEmm is left out here because it shows LWidth as its interval in cboTInterval.
             Select Case Fig(Sel(i)).FKind   'for figures have LWidth/LKind tag. FKind distingush FFig type.
-                Case clsFigure.EFKIND.FAXIS, clsFigure.EFKIND.FBOXmm, clsFigure.EFKIND.FBOXS
+                Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
                     f.SetComboBox(f.cboLWidth, Fig(Sel(i)).LWidth.ToString)
                     f.SetComboBox(f.cboLKind, Fig(Sel(i)).Dot)
             End Select
@@ -186,14 +186,14 @@ Partial Public Class frmMain
             ' Set parameters if it is avairable
             Select Case Fig(Sel(i)).FKind
                 ' FAXIS Contains Closed
-                Case clsFigure.EFKIND.FAXIS
+                Case clsFigure.EFKIND.FLINE
                     f.SetCheckBox(f.cheCurve, Fig(Sel(i)).Curved)
                     f.SetCheckBox(f.cheClose, Fig(Sel(i)).Closed)
                     f.SetComboBox(f.cboArrow, Fig(Sel(i)).Arrow)
-                Case clsFigure.EFKIND.FBOXmm
+                Case clsFigure.EFKIND.FRECTANGLE
                     f.SetComboBox(f.cboRoundX, Fig(Sel(i)).RoundRate.X.ToString)
                     f.SetComboBox(f.cboRoundY, Fig(Sel(i)).RoundRate.Y.ToString)
-                Case clsFigure.EFKIND.FBOXS
+                Case clsFigure.EFKIND.FELLIPSE
                     f.SetComboBox(f.cboAngleStart, Fig(Sel(i)).AngleS.ToString)
                     f.SetComboBox(f.cboAngleEnd, Fig(Sel(i)).AngleE.ToString)
                     f.SetCheckBox(f.cheClose, Fig(Sel(i)).Closed)
@@ -207,7 +207,7 @@ Partial Public Class frmMain
                     f.SetComboBox(f.cboWordZoomX, Fig(Sel(i)).Zoom.X.ToString)
                     f.SetComboBox(f.cboWordZoomY, Fig(Sel(i)).Zoom.Y.ToString)
 
-                Case clsFigure.EFKIND.FTABLEmm
+                Case clsFigure.EFKIND.FFUNC
                     f.SetComboBox(f.cboTDomStart, Fig(Sel(i)).DomainS.ToString)
                     f.SetComboBox(f.cboTDomEnd, Fig(Sel(i)).DomainE.ToString)
                     f.SetComboBox(f.cboTInterval, Fig(Sel(i)).LWidth.ToString)
@@ -220,12 +220,12 @@ Partial Public Class frmMain
                     f.SetComboBox(f.cboFuncZoomY, Fig(Sel(i)).Scale.Y.ToString)
             End Select
             Select Case Fig(Sel(i)).FKind  ' FFig type. for figures have Stroke tag.
-                Case clsFigure.EFKIND.FAXIS, clsFigure.EFKIND.FBOXmm, clsFigure.EFKIND.FBOXS
+                Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
                     f.SetColorComboBox(f.cboColor, f.lblColor, Fig(Sel(i)).Stroked, Fig(Sel(i)).SColor)
             End Select
 
             Select Case Fig(Sel(i)).FKind  ' FFig type. for figures have Fill tag.
-                Case clsFigure.EFKIND.FAXIS, clsFigure.EFKIND.FBOXmm, clsFigure.EFKIND.FBOXS, clsFigure.EFKIND.FWORD
+                Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE, clsFigure.EFKIND.FWORD
                     f.SetColorComboBox(f.cboFColor, f.lblFColor, Fig(Sel(i)).Filled, Fig(Sel(i)).FColor)
             End Select
         Next
@@ -414,7 +414,7 @@ Partial Public Class frmMain
 
                     ' Invalidate LWidth
                     Select Case Fig(Sel(i)).FKind  ' FFig type. for figures have LWidth tag.
-                        Case clsFigure.EFKIND.FAXIS, clsFigure.EFKIND.FBOXmm, clsFigure.EFKIND.FBOXS
+                        Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
                             If df.cboLWidth.Text <> INDEFINITE Then Fig(Sel(i)).LWidth = GetNumSng(df.cboLWidth.Text, 0.001, 256)
                             ' ToWin32 stores the colour as a Win32 COLORREF integer, not as a
                             ' Color.
@@ -423,15 +423,15 @@ Partial Public Class frmMain
 
                     ' Invalidate FColor
                     Select Case Fig(Sel(i)).FKind  ' for figures have Fill tag.
-                        Case clsFigure.EFKIND.FAXIS, clsFigure.EFKIND.FBOXmm, clsFigure.EFKIND.FBOXS, clsFigure.EFKIND.FWORD
+                        Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE, clsFigure.EFKIND.FWORD
                             If df.cboFColor.Text <> INDEFINITE Then Fig(Sel(i)).FColor = ColorTranslator.ToWin32(df.lblFColor.BackColor)
                     End Select
 
                     ' Set parameters if it is avairable
                     Select Case Fig(Sel(i)).FKind
-                        Case clsFigure.EFKIND.FAXIS
+                        Case clsFigure.EFKIND.FLINE
                             ' ARROW
-                        Case clsFigure.EFKIND.FBOXmm 'roundangle
+                        Case clsFigure.EFKIND.FRECTANGLE 'roundangle
                             ' Get current rate
                             tmpP = Fig(Sel(i)).RoundRate
                             ' Modefied rate if not invalid
@@ -440,7 +440,7 @@ Partial Public Class frmMain
                             ' Set round rate
                             Fig(Sel(i)).RoundRate = tmpP
 
-                        Case clsFigure.EFKIND.FBOXS
+                        Case clsFigure.EFKIND.FELLIPSE
 
                             If df.cboAngleStart.Text <> INDEFINITE Then Fig(Sel(i)).AngleS = GetModSpan(GetNumSng(df.cboAngleStart.Text, -360, 360), 360)
                             If df.cboAngleEnd.Text <> INDEFINITE Then Fig(Sel(i)).AngleE = GetModSpan(GetNumSng(df.cboAngleEnd.Text, -360, 360), 360)
@@ -497,7 +497,7 @@ Partial Public Class frmMain
 
                             b = True
 
-                        Case clsFigure.EFKIND.FTABLEmm 'function
+                        Case clsFigure.EFKIND.FFUNC 'function
                             ' Create string array from strings separeted by ";"
                             strSplit = GetStrSplit(Fig(Sel(i)).TStr, ";"c, 2)
                             ' Set either the first or the second parameter that is not invalid

@@ -300,11 +300,11 @@ Partial Public Class frmMain
     Private Sub mnuStatic_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuStaticN.Click, mnuStaticA.Click, mnuStaticU.Click, mnuStaticE.Click
         CancelArea()
         If sender Is mnuStaticN Then
-            SetLayer(CInt(ELAYER.LAYER_BACK))
+            SetLayer(LAYERSTATIC)
         ElseIf sender Is mnuStaticA Then
-            SetLayerAll(CInt(ELAYER.LAYER_BACK))
+            SetLayerAll(LAYERSTATIC)
         ElseIf sender Is mnuStaticU Then
-            SetLayerAll(CInt(ELAYER.LAYER_ULTRA_BACK))
+            SetLayerAll(LAYERNORMAL)
         ElseIf sender Is mnuStaticE Then
             ReverseLayerAll()
         End If

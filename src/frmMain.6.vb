@@ -224,7 +224,7 @@ Partial Public Class frmMain
                     AreaBool = False
                     SetMsg(3)
                 End If
-            Case EMODE.MRECTANGLE, EMODE.MELLIPSE, EMODE.MFUNCTION
+            Case EMODE.MRECTANGLE, EMODE.MELLIPSE, EMODE.MFUNC
                 If AreaBool Then
                     shp.Visible = False
                     selMin_pic.X = Math.Min(selEnd_pic.X, selStart_pic.X)
@@ -246,7 +246,7 @@ Partial Public Class frmMain
                                 Fig(FigNum - 1).FStyle = 0
                                 Fig(FigNum - 1).CheckFigArea()
                                 SetDirty()
-                            Case EMODE.MFUNCTION
+                            Case EMODE.MFUNC
                                 AddFig(clsFigure.EFKIND.FFUNC, selMin_pic.X, selMin_pic.Y, selMax_pic.X - selMin_pic.X, selMax_pic.Y - selMin_pic.Y)
                                 Fig(FigNum - 1).AddFigPoint((selMax_pic.X + selMin_pic.X) / 2, (selMax_pic.Y + selMin_pic.Y) / 2)
                                 Fig(FigNum - 1).AddFigPoint(-1, 1)
@@ -295,7 +295,7 @@ Partial Public Class frmMain
                             shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODERECTANGLE
                         Case EMODE.MELLIPSE
                             shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEELLIPSE
-                        Case EMODE.MFUNCTION
+                        Case EMODE.MFUNC
                             shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEDOTTEDRECTANGLE
                     End Select
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
@@ -304,7 +304,7 @@ Partial Public Class frmMain
                     AreaBool = True
                     SetMsg(4)
                 End If
-            Case EMODE.MSTRING
+            Case EMODE.MWORD
                 AddFig(clsFigure.EFKIND.FWORD, selEnd_pic.X, selEnd_pic.Y, 1, 1)
                 Fig(FigNum - 1).AddFigPoint(ini.GetIniInt(SEC_NAME, "StringSize", DEFWORDSIZE), ini.GetIniInt(SEC_NAME, "StringFont", 8))
                 Fig(FigNum - 1).AddFigPoint(ini.GetIniInt(SEC_NAME, "StringScaleX", 1), ini.GetIniInt(SEC_NAME, "StringScaleY", 1))
@@ -348,7 +348,7 @@ Partial Public Class frmMain
                 Case EMODE.MAREA
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
                     shp.P2 = New PointF(selPoint.X, selPoint.Y)
-                Case EMODE.MLINE, EMODE.MRECTANGLE, EMODE.MELLIPSE, EMODE.MFUNCTION
+                Case EMODE.MLINE, EMODE.MRECTANGLE, EMODE.MELLIPSE, EMODE.MFUNC
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
                     shp.P2 = New PointF(selPoint.X, selPoint.Y)
             End Select

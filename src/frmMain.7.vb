@@ -8,9 +8,6 @@ Imports VB = Microsoft.VisualBasic
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    '--- 共有定数 ---
-    Private Const GRID_COLOR As Integer = &H808080
-    Private Const SELECTED_COLOR As Integer = &HFF
 
     '--- 前回値 ---
 
@@ -63,19 +60,19 @@ Partial Public Class frmMain
                         Select Case Fig(i).FKind
                             ' Only lines, boxes and ellipses take the dash style and width. Text
                             ' is drawn with the brush alone.
-                            Case clsFigure.EFKIND.figBox, clsFigure.EFKIND.figEllipse, clsFigure.EFKIND.figLine
+                            Case clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE, clsFigure.EFKIND.FLINE
                                 Select Case Fig(i).Dot
-                                    Case clsFigure.LINEKIND.lineSolid
-                                    Case clsFigure.LINEKIND.lineDotted
+                                    Case clsFigure.LINEKIND.SOLID
+                                    Case clsFigure.LINEKIND.DASH
                                         ' Dash patterns are multiples of the pen width, so they
                                         ' scale with LWidth.
                                         pn.DashPattern = New Single() {4, 1}
                                         pn.DashStyle = Drawing2D.DashStyle.Custom
-                                    Case clsFigure.LINEKIND.lineTinydotted
+                                    Case clsFigure.LINEKIND.DOT
                                         pn.DashPattern = New Single() {1, 1}
                                         pn.DashStyle = Drawing2D.DashStyle.Custom
                                         pn.DashCap = Drawing2D.DashCap.Round
-                                    Case clsFigure.LINEKIND.lineAlternately
+                                    Case clsFigure.LINEKIND.DASHDOT
                                         pn.DashPattern = New Single() {10, 1, 1, 1}
                                         pn.DashStyle = Drawing2D.DashStyle.Custom
                                 End Select
@@ -85,14 +82,14 @@ Partial Public Class frmMain
 
                         '--- 描画 ---
                         Select Case Fig(i).FKind
-                            Case clsFigure.EFKIND.figLine   'ライン
+                            Case clsFigure.EFKIND.FLINE   'ライン
                                 If Fig(i).Curved Then
                                     DrawFigCurve(g, pn, br, zm, ofs, Fig(i).P, Fig(i).PNum, modeC, modeF, modeA)
                                 Else
                                     DrawFigLine(g, pn, br, zm, ofs, Fig(i).P, Fig(i).PNum, modeC, modeF, modeA)
                                 End If
                                 DrawFigArrow(g, pn, zm, ofs, Fig(i).P, Fig(i).PNum, modeT)
-                            Case clsFigure.EFKIND.figBox    '四角形
+                            Case clsFigure.EFKIND.FRECTANGLE    '四角形
                                 ' A plain rectangle is drawn when either rounding rate is below
                                 ' 0.001.
                                 If Fig(i).RoundRate.X < 0.001! Or Fig(i).RoundRate.Y < 0.001! Then
@@ -100,9 +97,9 @@ Partial Public Class frmMain
                                 Else
                                     DrawFigRoundedRectangle(g, pn, br, zm, ofs, Fig(i).O, Fig(i).U, Fig(i).V, Fig(i).RoundRate.X, Fig(i).RoundRate.Y, modeF, modeA)
                                 End If
-                            Case clsFigure.EFKIND.figEllipse    '楕円
+                            Case clsFigure.EFKIND.FELLIPSE    '楕円
                                 DrawFigEllipse(g, pn, br, zm, ofs, Fig(i).O, Fig(i).U, Fig(i).V, Fig(i).AngleS, Fig(i).AngleE, modeC, modeF, modeA)
-                            Case clsFigure.EFKIND.figWord   '文字
+                            Case clsFigure.EFKIND.FWORD   '文字
                                 DrawFigWord(g, br, zm, ofs, Fig(i).O, Fig(i).U, Fig(i).V, Fig(i).TStr, Fig(i).Zoom, Fig(i).FontSize, Fig(i).FontKind, Fig(i).UseCommand)
                                 Fig(i).CheckFigArea()
                         End Select

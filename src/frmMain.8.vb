@@ -127,7 +127,7 @@ Partial Public Class frmMain
 					Fig(index).P(i).X = Fig(index).P(i).X + x
 					Fig(index).P(i).Y = Fig(index).P(i).Y + y
 				Next 
-			Case clsFigure.EFKIND.FFUNCTION
+			Case clsFigure.EFKIND.FFUNC
 				Fig(index).FuncCenter = New PointF(Fig(index).FuncCenter.X + x, Fig(index).FuncCenter.Y + y)
 		End Select
 		Fig(index).CheckFigArea()

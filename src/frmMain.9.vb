@@ -116,7 +116,7 @@ Partial Public Class frmMain
                 ' calculation, eight box handles plus the centre at index 8 for a function graph,
                 ' and eight box handles otherwise.
                 selPointNum = Fig(Sel(0)).PNum
-            Case clsFigure.EFKIND.FCALC     '計算
+            Case clsFigure.EFKIND.FWORD     '計算
                 selPointNum = 1
             Case clsFigure.EFKIND.FFUNC     '関数グラフ
                 selPointNum = 9
@@ -175,7 +175,7 @@ Partial Public Class frmMain
                     ' the handle so it sits over the point.
                     lblPlace(i).Location = New Point(ifig.P(i).X * fzm + ofs.X - 2 + pctMain.Left, ifig.P(i).Y * fzm + ofs.Y - 2 + pctMain.Top)
                 Next
-            Case clsFigure.EFKIND.FCALC     '計算
+            Case clsFigure.EFKIND.FWORD     '計算
                 lblPlace(0).Location = New Point(ifig.O.X * fzm + ofs.X - 2 + pctMain.Left, ifig.O.Y * fzm + ofs.Y - 2 + pctMain.Top)
             Case clsFigure.EFKIND.FFUNC     '関数グラフ
                 SetSelPointAreaLocation(ifig.O, ifig.U, ifig.V, fzm, ofs)
@@ -224,7 +224,7 @@ Partial Public Class frmMain
                 For i As Integer = 0 To ifig.PNum - 1
                     lblPlace(i).Cursor = Cursors.SizeAll
                 Next
-            Case clsFigure.EFKIND.FCALC
+            Case clsFigure.EFKIND.FWORD
                 lblPlace(0).Cursor = Cursors.SizeAll
             Case clsFigure.EFKIND.FFUNC
                 SetSelPointAreaCursor(ifig)
@@ -308,7 +308,7 @@ Partial Public Class frmMain
                 Select Case Fig(Sel(0)).FKind
                     Case clsFigure.EFKIND.FLINE
                         selPointAreaO = Fig(Sel(0)).P(idx)
-                    Case clsFigure.EFKIND.FCALC
+                    Case clsFigure.EFKIND.FWORD
                         selPointAreaO = Fig(Sel(0)).O
                     Case Else
                         If idx < 8 Then
@@ -382,7 +382,7 @@ Partial Public Class frmMain
                         If idx < Fig(Sel(0)).PNum - 1 Then lblPlace(idx + 1).BackColor = ColorTranslator.FromWin32(NOT_SELECTED_COLOR_P)
                     End If
                     lblPlace(idx).Location = New Point(pi.X * zm + ofs.X - 2 + pctMain.Left, pi.Y * zm + ofs.Y - 2 + pctMain.Top)
-                Case clsFigure.EFKIND.FCALC     '計算
+                Case clsFigure.EFKIND.FWORD     '計算
                     pi = New PointF(selPointAreaO.X + pfi.X / zm, selPointAreaO.Y + pfi.Y / zm)
                     SetBound(pi)
                     lblPlace(0).Location = New Point(pi.X * zm + ofs.X - 2 + pctMain.Left, pi.Y * zm + ofs.Y - 2 + pctMain.Top)
@@ -445,7 +445,7 @@ Partial Public Class frmMain
                             Fig(Sel(0)).P(idx) = pi : changed = True
                         End If
                     End If
-                Case clsFigure.EFKIND.FCALC     '計算
+                Case clsFigure.EFKIND.FWORD     '計算
                     pi = New PointF(selPointAreaO.X + pfi.X / zm, selPointAreaO.Y + pfi.Y / zm)
                     SetBound(pi)
                     If Abs(pi.X - selPointAreaO.X) >= 0.001F Or Abs(pi.Y - selPointAreaO.Y) >= 0.001F Then
