@@ -153,6 +153,22 @@ Partial Public Class frmMain
         ShowDialogExtend = ret
     End Function
 
+    ''' <summary>
+    ''' Resizes the sheet for a transform of all figures about its centre: the extend levels
+    ''' scale it by the percentages in Ext, the rotations take the box of the turned sheet (Ext
+    ''' holds the cosine and sine). Move and mirror leave it.
+    ''' </summary>
+    Private Sub ChangeSize(ByVal Level As clsFigure.EEXT, ByVal Ext As PointF)
+        Dim w As Single = Siz.Width, h As Single = Siz.Height
+        Select Case Level
+            Case clsFigure.EEXT.EXTEND, clsFigure.EEXT.EXTENDH, clsFigure.EEXT.EXTENDV
+                Siz = New SizeF(w * Ext.X / 100.0F, h * Ext.Y / 100.0F)
+            Case clsFigure.EEXT.ROTATEL, clsFigure.EEXT.ROTATER
+                Siz = New SizeF(Math.Abs(w * Ext.X) + Math.Abs(h * Ext.Y), Math.Abs(w * Ext.Y) + Math.Abs(h * Ext.X))
+        End Select
+        SetPictureSize()
+    End Sub
+
     Private Sub InitDialogFig(ByRef f As frmFig)
         '--------------------------------------------------------------
         ' flow     : Initialize the figure parameter dialog.

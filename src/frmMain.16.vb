@@ -60,6 +60,49 @@ Partial Public Class frmMain
         End Select
     End Sub
 
+    ''' <summary>
+    ''' Shows frmPoint for the selected points and writes back the X and Y typed. A box left
+    ''' indeterminate or disabled changes nothing.
+    ''' </summary>
+    Private Function ShowDialogPnt() As DialogResult
+        Dim ret As DialogResult = DialogResult.Cancel
+        Dim i As Integer, pnt As PointF, po2, pu2, pv2 As PointF
+        If SelNum = 0 Or selPointNum = 0 Then Return ret
+        Using df As New frmPoint
+            InitDialogPnt(df)
+            ret = df.ShowDialog(Me)
+            If ret = DialogResult.OK Then
+                With Fig(Sel(0))
+                    For i = 0 To selPointNum - 1
+                        Select Case .FKind
+                            Case clsFigure.EFKIND.FLINE : pnt = .P(selPoint(i))
+                            Case clsFigure.EFKIND.FWORD : pnt = .O
+                            Case Else : pnt = GetSelPointAreaLocation(selPoint(i), .O, .U, .V)
+                        End Select
+                        Dim old As PointF = pnt
+                        If df.cboPosX.Enabled And df.cboPosX.Text <> INDETERMINATESTRING Then pnt.X = GetNumSng(df.cboPosX.Text, -MAXPARSIZEW, MAXPARSIZEW)
+                        If df.cboPosY.Enabled And df.cboPosY.Text <> INDETERMINATESTRING Then pnt.Y = GetNumSng(df.cboPosY.Text, -MAXPARSIZEH, MAXPARSIZEH)
+                        Select Case .FKind
+                            Case clsFigure.EFKIND.FLINE : .P(selPoint(i)) = pnt
+                            Case clsFigure.EFKIND.FWORD : .O = pnt
+                            Case Else
+                                If selPoint(i) < 8 Then
+                                    Dim d As PointF = MultiplyInverseVector(.U, .V, New PointF(pnt.X - old.X, pnt.Y - old.Y))
+                                    SetAreaExtend(selPoint(i), .O, .U, .V, d.X, d.Y, po2, pu2, pv2)
+                                    .O = po2 : .U = pu2 : .V = pv2
+                                End If
+                        End Select
+                    Next
+                    If .FKind = clsFigure.EFKIND.FFUNC Then SetFuncLine(Sel(0))
+                    .CheckFigArea()
+                End With
+                DrawFig() : SetSelPoint()
+                SetDirty()
+            End If
+        End Using
+        ShowDialogPnt = ret
+    End Function
+
 #Region "フォーム イベント"
     Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
         Dim ans As DialogResult
@@ -638,6 +681,42 @@ Partial Public Class frmMain
     Private Sub SetPictureSize()
         SetPictureSize(zmpower, True, False)
     End Sub
+    ''' <summary>
+    ''' Lays the sheet out in pnlMain at zoom zm: picOffset is where sheet point 0,0 lands, and
+    ''' pctMain covers the visible part of the sheet. b1 recomputes the scroll ranges, b2 also
+    ''' resets the scroll position.
+    ''' </summary>
+    Private Sub SetPictureSize(ByVal zm As Single, ByVal b1 As Boolean, ByVal b2 As Boolean)
+        Dim sz As New Size(CInt(Siz.Width * zm) + 1, CInt(Siz.Height * zm) + 1)
+        Dim r As Rectangle
+        picOffset.X = SetScrollBar(hscrMain, sz.Width, pnlMain.ClientSize.Width, b1, b2)
+        picOffset.Y = SetScrollBar(vscrMain, sz.Height, pnlMain.ClientSize.Height, b1, b2)
+        r = Rectangle.Intersect(New Rectangle(picOffset, sz), pnlMain.ClientRectangle)
+        r.Size = New Size(Math.Max(r.Width, 1), Math.Max(r.Height, 1))
+        pctMain.Bounds = r
+        If pctMain.Image Is Nothing OrElse pctMain.Image.Size <> r.Size Then
+            If Not pctMain.Image Is Nothing Then pctMain.Image.Dispose()
+            pctMain.Image = New Bitmap(r.Width, r.Height)
+        End If
+    End Sub
+    ''' <summary>
+    ''' Returns the panel position of the sheet's edge along one axis. A sheet that fits with its
+    ''' margins is centred and the bar disabled.
+    ''' </summary>
+    Private Function SetScrollBar(ByVal scr As ScrollBar, ByVal size_pic As Integer, ByVal view_pic As Integer, ByVal b1 As Boolean, ByVal b2 As Boolean) As Integer
+        If size_pic + SCROLLMARGIN * 2 <= view_pic Then
+            scr.Enabled = False
+            Return (view_pic - size_pic) \ 2
+        End If
+        If b1 Or Not scr.Enabled Then
+            scr.Minimum = 0
+            scr.LargeChange = SCROLLLARGECHANGE
+            scr.Maximum = size_pic + SCROLLMARGIN * 2 - view_pic + SCROLLLARGECHANGE - 1
+            If b2 Then scr.Value = 0 Else scr.Value = Math.Min(scr.Value, scr.Maximum - SCROLLLARGECHANGE + 1)
+            scr.Enabled = True
+        End If
+        Return SCROLLMARGIN - scr.Value
+    End Function
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         If autoResizeBool = True Then Exit Sub
         SetPictureSize()

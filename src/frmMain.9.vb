@@ -218,6 +218,38 @@ Partial Public Class frmMain
         p = New PointF(o.X + pa.X, o.Y + pa.Y)
         GetSelPointAreaLocation = p
     End Function
+    ''' <summary>
+    ''' Dragging box handle idx from dragStart_pic to p (pixels at zoom zm) gives the new space
+    ''' po2, pu2, pv2. A corner moves its two edges, an edge handle one; the opposite side stays.
+    ''' </summary>
+    Private Sub SetSelPointAreaExtend(ByVal idx As Integer, ByVal o As PointF, ByVal u As PointF, ByVal v As PointF, ByVal dragStart_pic As Point, ByVal p As Point, ByRef po2 As PointF, ByRef pu2 As PointF, ByRef pv2 As PointF, ByVal zm As Single)
+        Dim ubool As Boolean = (idx Mod 4 <> 1), vbool As Boolean = (idx Mod 4 <> 3)
+        Dim d As PointF
+        d = SnapToGridPO(New PointF(p.X - dragStart_pic.X, p.Y - dragStart_pic.Y), GetSelPointAreaLocation(idx, o, u, v), u, v, ubool, vbool, shift, True, zm)
+        If Not ubool Then d.X = 0
+        If Not vbool Then d.Y = 0
+        SetAreaExtend(idx, o, u, v, d.X / zm, d.Y / zm, po2, pu2, pv2)
+    End Sub
+    ''' <summary>
+    ''' Moves handle idx by du along U and dv along V (drawing units). U and V keep their
+    ''' directions, and neither gets shorter than FIGSIZE_MIN.
+    ''' </summary>
+    Private Sub SetAreaExtend(ByVal idx As Integer, ByVal o As PointF, ByVal u As PointF, ByVal v As PointF, ByVal du As Single, ByVal dv As Single, ByRef po2 As PointF, ByRef pu2 As PointF, ByRef pv2 As PointF)
+        Dim lu As Single = AbsVector(u), lv As Single = AbsVector(v)
+        Dim ou As Single = 0, ov As Single = 0
+        Select Case idx
+            Case 2, 3, 4 : lu = Max(lu + du, FIGSIZE_MIN)
+            Case 0, 6, 7 : ou = Min(du, lu - FIGSIZE_MIN) : lu -= ou
+        End Select
+        Select Case idx
+            Case 4, 5, 6 : lv = Max(lv + dv, FIGSIZE_MIN)
+            Case 0, 1, 2 : ov = Min(dv, lv - FIGSIZE_MIN) : lv -= ov
+        End Select
+        po2 = MultiplyVector(u, v, New PointF(ou, ov))
+        po2 = New PointF(o.X + po2.X, o.Y + po2.Y)
+        pu2 = New PointF(u.X * lu / AbsVector(u), u.Y * lu / AbsVector(u))
+        pv2 = New PointF(v.X * lv / AbsVector(v), v.Y * lv / AbsVector(v))
+    End Sub
     Private Sub SetSelPointCursor(ByRef ifig As clsFigure)
         Select Case ifig.FKind
             Case clsFigure.EFKIND.FLINE

@@ -380,6 +380,9 @@ Public Class clsShape
         SHAPEMODEDOTTEDRECTANGLE
         SHAPEMODEELLIPSE
     End Enum
+    Public Sub New(ByVal ctl As System.Windows.Forms.Control)
+        parent = ctl
+    End Sub
     Private Sub DrawShape()
         ' Refresh first clears the previous preview. The shape is drawn straight onto the control
         ' and is not kept, so the next repaint of the parent erases it.
@@ -459,12 +462,15 @@ Public Class clsShape
             End If
         End Set
     End Property
-    Public ReadOnly Property P2() As System.Drawing.PointF
+    Public Property P2() As System.Drawing.PointF
         Get
             ' This is P1+V without rotation, so when Angle is not 0 it differs from the end point
             ' actually drawn.
             Return New System.Drawing.PointF(mp1.X + mv.X, mp1.Y + mv.Y)
         End Get
+        Set(ByVal value As System.Drawing.PointF)
+            V = New System.Drawing.PointF(value.X - mp1.X, value.Y - mp1.Y)
+        End Set
     End Property
     Public Property V() As System.Drawing.PointF
         Get
