@@ -1,0 +1,111 @@
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Opens the main window as the program does and reaches what no control reaches by reflection.
+''' </summary>
+Friend Class Harness
+    Implements IDisposable
+
+    Public ReadOnly F As frmMain
+    Private Const BF As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
+
+    Public Sub New()
+        F = New frmMain()
+        F.Show()
+        Application.DoEvents()
+    End Sub
+
+    Public Function GetF(ByVal name As String) As Object
+        Return GetType(frmMain).GetField(name, BF).GetValue(F)
+    End Function
+
+    Public Sub SetF(ByVal name As String, ByVal value As Object)
+        GetType(frmMain).GetField(name, BF).SetValue(F, value)
+    End Sub
+
+    Public Function Run(ByVal name As String, ParamArray args() As Object) As Object
+        Dim types() As Type = Array.ConvertAll(args, Function(a) a.GetType())
+        Dim m As MethodInfo = GetType(frmMain).GetMethod(name, BF, Nothing, types, Nothing)
+        If m Is Nothing Then m = GetType(frmMain).GetMethod(name, BF)
+        Return m.Invoke(F, args)
+    End Function
+
+    Public ReadOnly Property Figs As clsFigure()
+        Get
+            Dim n As Integer = CInt(GetF("FigNum"))
+            Dim a() As clsFigure = CType(GetF("Fig"), clsFigure())
+            If n = 0 Then Return New clsFigure() {}
+            ReDim Preserve a(n - 1)
+            Return a
+        End Get
+    End Property
+
+    Public ReadOnly Property SelNum As Integer
+        Get
+            Return CInt(GetF("SelNum"))
+        End Get
+    End Property
+
+    ''' <summary>Sends a mouse event to pctMain at sheet point (x, y).</summary>
+    Public Sub Mouse(ByVal kind As String, ByVal x As Single, ByVal y As Single, Optional ByVal btn As MouseButtons = MouseButtons.Left, Optional ByVal clicks As Integer = 1)
+        Dim zm As Single = CSng(GetF("zmpower"))
+        Dim ofs As Point = CType(GetF("picOffset"), Point)
+        Dim p As New Point(CInt(x * zm) + ofs.X - F.pctMain.Left, CInt(y * zm) + ofs.Y - F.pctMain.Top)
+        Dim e As New MouseEventArgs(btn, clicks, p.X, p.Y, 0)
+        GetType(Control).GetMethod("OnMouse" & kind, BF).Invoke(F.pctMain, New Object() {e})
+        Application.DoEvents()
+    End Sub
+
+    Public Sub Click(ByVal x As Single, ByVal y As Single, Optional ByVal btn As MouseButtons = MouseButtons.Left)
+        Mouse("Down", x, y, btn)
+        Mouse("Up", x, y, btn)
+    End Sub
+
+    Public Sub Drag(ByVal x0 As Single, ByVal y0 As Single, ByVal x1 As Single, ByVal y1 As Single)
+        Mouse("Down", x0, y0)
+        Mouse("Move", (x0 + x1) / 2, (y0 + y1) / 2)
+        Mouse("Move", x1, y1)
+        Mouse("Up", x1, y1)
+    End Sub
+
+    ''' <summary>Presses or releases a key on the form (Shift, Ctrl, PageDown...).</summary>
+    Public Sub Key(ByVal k As Keys, ByVal down As Boolean)
+        Dim e As New KeyEventArgs(k)
+        GetType(Form).GetMethod(If(down, "OnKeyDown", "OnKeyUp"), BF).Invoke(F, New Object() {e})
+    End Sub
+
+    ''' <summary>Draws a rectangle by two clicks in mode 四角形, then returns to mode 範囲.</summary>
+    Public Sub DrawBox(ByVal mode As RadioButton, ByVal x0 As Single, ByVal y0 As Single, ByVal x1 As Single, ByVal y1 As Single)
+        mode.Checked = True
+        Click(x0, y0)
+        Click(x1, y1)
+        F.radModeArea.Checked = True
+    End Sub
+
+    ''' <summary>Runs act on the next modal dialog of type T once it shows.</summary>
+    Public Shared Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
+        Dim tmr As New Timer With {.Interval = 50}
+        AddHandler tmr.Tick, Sub()
+                                 For Each frm As Form In Application.OpenForms
+                                     If TypeOf frm Is T AndAlso frm.Visible Then
+                                         tmr.Stop() : tmr.Dispose()
+                                         act(CType(frm, T))
+                                         Exit For
+                                     End If
+                                 Next
+                             End Sub
+        tmr.Start()
+    End Sub
+
+    Public Shared Function TempFile(ByVal ext As String) As String
+        Return Path.Combine(Path.GetTempPath(), "drawork_" & Guid.NewGuid().ToString("N") & "." & ext)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        SetF("dirty", False)
+        F.Close()
+        F.Dispose()
+        Application.DoEvents()
+    End Sub
+End Class
