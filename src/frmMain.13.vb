@@ -289,10 +289,10 @@ Partial Public Class frmMain
 						Select Case Fig(i).FontKind
 							Case clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_V
 								' Vertical Japanese text starts half the box width along U, other
-								' text one box height along V, both scaled by Zoom.
+								' text at the first piece's baseline along V, both scaled by Zoom.
 								UFVF = New PointF(Fig(i).O.X + Fig(i).Zoom.X * BR.Width * Fig(i).U.X / r / 2.0!, Fig(i).O.Y + Fig(i).Zoom.X * BR.Width * Fig(i).U.Y / r / 2.0!)
 							Case Else
-								UFVF = New PointF(Fig(i).O.X + Fig(i).Zoom.Y * BR.Height * Fig(i).V.X / cs, Fig(i).O.Y + Fig(i).Zoom.Y * BR.Height * Fig(i).V.Y / cs)
+								UFVF = New PointF(Fig(i).O.X + Fig(i).Zoom.Y * (DW(0).Ofs.Y + DW(0).BL) * Fig(i).V.X / cs, Fig(i).O.Y + Fig(i).Zoom.Y * (DW(0).Ofs.Y + DW(0).BL) * Fig(i).V.Y / cs)
 						End Select
 						For j = 0 To DR - 1
 							If j = 0 Then
