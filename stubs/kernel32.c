@@ -120,5 +120,15 @@ int WritePrivateProfileString(const char *app, const char *key, const char *val,
         ok &= fclose(f) == 0;
     }
     free(add); free(buf); free(path);
+    /* Mono copies a VB ByVal String back from this buffer, one byte per character, and throws on
+     * a cut UTF-8 sequence: leave one ASCII byte per character (only clsIni's local copy sees it). */
+    if (val) for (n = 0; val[n]; n++) if (val[n] & 0x80) {
+        char *w = (char *)val; const char *r = val;
+        for (; *r; r++) {
+            if ((*r & 0xF8) == 0xF0) *w++ = '?';          /* a surrogate pair is two characters */
+            if ((*r & 0xC0) != 0x80) *w++ = (*r & 0x80) ? '?' : *r;
+        }
+        *w = 0; break;
+    }
     return ok;
 }
