@@ -232,7 +232,7 @@ Module mdlMain
         Dim w As Integer
         ' Val reads only the leading number and yields 0 when there is none, so empty or
         ' non-numeric text becomes 0 before clamping.
-        w = Integer.Parse(CStr(Val(istr)))
+        w = CInt(Val(istr))
         ' Min is applied before max, so when min exceeds max the result is max.
         If w < min Then w = min
         If w > max Then w = max
