@@ -251,7 +251,7 @@ Partial Public Class frmMain
                                 Fig(FigNum - 1).AddFigPoint((selMax_pic.X + selMin_pic.X) / 2, (selMax_pic.Y + selMin_pic.Y) / 2)
                                 Fig(FigNum - 1).AddFigPoint(-1, 1)
                                 Fig(FigNum - 1).TStr = "t;0"
-                                Fig(FigNum - 1).AddFigPoint(ini.GetIniInt(SEC_NAME, "FunctionScaleX", 10), ini.GetIniInt(SEC_NAME, "FunctionScaleY", 10))
+                                Fig(FigNum - 1).AddFigPoint(ini.GetIniStr(SEC_NAME, "FunctionScaleX", DEFFUNCZOOMX), ini.GetIniStr(SEC_NAME, "FunctionScaleY", DEFFUNCZOOMY))
                                 Fig(FigNum - 1).LWidth = ini.GetIniStr(SEC_NAME, "FunctionTInterval", DEFTINTERVAL)
                                 ' The domain covers half the box width on each side of zero, in
                                 ' function units. For example, a width of 200 with Scale.X 10
@@ -306,7 +306,7 @@ Partial Public Class frmMain
                 End If
             Case EMODE.MWORD
                 AddFig(clsFigure.EFKIND.FWORD, selEnd_pic.X, selEnd_pic.Y, 1, 1)
-                Fig(FigNum - 1).AddFigPoint(ini.GetIniInt(SEC_NAME, "StringSize", DEFWORDSIZE), ini.GetIniInt(SEC_NAME, "StringFont", 8))
+                Fig(FigNum - 1).AddFigPoint(ini.GetIniStr(SEC_NAME, "StringSize", DEFWORDSIZE), ini.GetIniInt(SEC_NAME, "StringFont", 8))
                 Fig(FigNum - 1).AddFigPoint(ini.GetIniInt(SEC_NAME, "StringScaleX", 1), ini.GetIniInt(SEC_NAME, "StringScaleY", 1))
                 Fig(FigNum - 1).TStr = ini.GetIniStr(SEC_NAME, DEFWORDSTR, DEFWORDSTR)
                 Fig(FigNum - 1).PNum = 0
