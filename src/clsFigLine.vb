@@ -31,7 +31,7 @@ Public Class clsFigLine
     End Function
     ''' <summary>
     ''' Hit test in picture pixels: figure coordinates are scaled by zm and shifted by ofs. A closed
-    ''' line tests only the S-to-E box, which matches nothing unless S is its top-left corner.
+    ''' line tests only the S-to-E box of its points.
     ''' </summary>
     Public Overrides Function InFigRectangle(ByVal x_pic As Integer, ByVal y_pic As Integer, ByRef zm As Single, ByRef ofs As System.Drawing.Point) As Boolean
         Dim result As Boolean = False
@@ -72,6 +72,19 @@ Public Class clsFigLine
 
         InFigRectangle = result
     End Function
+
+    ''' <summary>
+    ''' A line's box is that of its points, so S and E follow the points a polyline gains or
+    ''' moves.
+    ''' </summary>
+    Public Overrides Sub CheckFigArea()
+        If Me.PNum = 0 Then Exit Sub
+        Me.S = Me.P(0) : Me.E = Me.P(0)
+        For i As Integer = 1 To Me.PNum - 1
+            Me.S = New PointF(Math.Min(Me.S.X, Me.P(i).X), Math.Min(Me.S.Y, Me.P(i).Y))
+            Me.E = New PointF(Math.Max(Me.E.X, Me.P(i).X), Math.Max(Me.E.Y, Me.P(i).Y))
+        Next i
+    End Sub
 
     Public Overrides Property Closed() As Boolean
         Get
