@@ -88,7 +88,8 @@ Partial Public Class frmMain
         Dim i As Integer, j As Integer
         Dim fg() As clsFigure = Nothing
         ' The loop range is fixed at the start, so extra figures appended and selected here are
-        ' not converted again.
+        ' not converted again. AddSel puts each at Sel(0), so it is swapped back to the end to keep
+        ' the entries still to be converted in place.
         For i = SelNum - 1 To 0 Step -1
             fg = Fig(Sel(i)).MakeLineFigure
             If fg Is Nothing Then
@@ -97,7 +98,7 @@ Partial Public Class frmMain
                 Fig(Sel(i)) = Nothing : Fig(Sel(i)) = fg(0)
                 For j = 1 To fg.Length - 1
                     AddFig(FigNum) : Fig(FigNum - 1) = fg(j)
-                    AddSel(FigNum - 1)
+                    AddSel(FigNum - 1) : ExchangeSel(SelNum - 1)
                 Next
                 fg = Nothing
             End If
