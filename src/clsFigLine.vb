@@ -30,8 +30,18 @@ Public Class clsFigLine
         Return figPath
     End Function
     ''' <summary>
+    ''' S and E bound the points, since a line's O, U and V do not follow its points.
+    ''' </summary>
+    Public Overrides Sub CheckFigArea()
+        For i As Integer = 0 To Me.PNum - 1
+            If i = 0 Then Me.S = Me.P(0) : Me.E = Me.P(0)
+            Me.S = New PointF(Math.Min(Me.S.X, Me.P(i).X), Math.Min(Me.S.Y, Me.P(i).Y))
+            Me.E = New PointF(Math.Max(Me.E.X, Me.P(i).X), Math.Max(Me.E.Y, Me.P(i).Y))
+        Next
+    End Sub
+    ''' <summary>
     ''' Hit test in picture pixels: figure coordinates are scaled by zm and shifted by ofs. A closed
-    ''' line tests only the S-to-E box, which matches nothing unless S is its top-left corner.
+    ''' line tests only the S-to-E box.
     ''' </summary>
     Public Overrides Function InFigRectangle(ByVal x_pic As Integer, ByVal y_pic As Integer, ByRef zm As Single, ByRef ofs As System.Drawing.Point) As Boolean
         Dim result As Boolean = False
