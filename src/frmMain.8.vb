@@ -155,6 +155,7 @@ Partial Public Class frmMain
 	Private Sub SetSelFigOrder(ByVal mode As Boolean)
 		SetOrder(mode)
 		DrawFig()
+		SetSelPoint()
 		SetDirty()
 	End Sub
 
