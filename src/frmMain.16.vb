@@ -34,6 +34,7 @@ Partial Public Class frmMain
             Case Else
                 For i = 0 To selPointNum - 1
                     pnt = GetSelPointAreaLocation(selPoint(i), Fig(Sel(0)).O, Fig(Sel(0)).U, Fig(Sel(0)).V)
+                    If selPoint(i) = 8 Then pnt = Fig(Sel(0)).FuncCenter
                     xEnabled = True
                     yEnabled = True
                     Select Case selPoint(i)
@@ -77,7 +78,7 @@ Partial Public Class frmMain
                         Select Case .FKind
                             Case clsFigure.EFKIND.FLINE : pnt = .P(selPoint(i))
                             Case clsFigure.EFKIND.FWORD : pnt = .O
-                            Case Else : pnt = GetSelPointAreaLocation(selPoint(i), .O, .U, .V)
+                            Case Else : pnt = If(selPoint(i) < 8, GetSelPointAreaLocation(selPoint(i), .O, .U, .V), .FuncCenter)
                         End Select
                         Dim old As PointF = pnt
                         If df.cboPosX.Enabled And df.cboPosX.Text <> INDETERMINATESTRING Then pnt.X = GetNumSng(df.cboPosX.Text, -MAXPARSIZEW, MAXPARSIZEW)
@@ -90,6 +91,8 @@ Partial Public Class frmMain
                                     Dim d As PointF = MultiplyInverseVector(.U, .V, New PointF(pnt.X - old.X, pnt.Y - old.Y))
                                     SetAreaExtend(selPoint(i), .O, .U, .V, d.X, d.Y, po2, pu2, pv2)
                                     .O = po2 : .U = pu2 : .V = pv2
+                                Else
+                                    .FuncCenter = pnt
                                 End If
                         End Select
                     Next
