@@ -324,16 +324,17 @@ Partial Public Class frmMain
         Dim i As Integer
         If Not initBool Then
             ' When nowUD sits on bndUD, the next slot holds the oldest snapshot, so advancing
-            ' bndUD drops it. If that slot was the saved state, clnUD becomes -1 and no slot
-            ' matches the saved file. This keeps at most 15 undo steps.
+            ' bndUD drops it. This keeps at most 15 undo steps.
             If nowUD = bndUD Then
                 bndUD += 1
                 If bndUD = 16 Then bndUD = 0
-                If bndUD = clnUD Then clnUD = -1
             End If
         End If
         nowUD += 1
         If nowUD = 16 Then nowUD = 0
+        ' A slot written over, the oldest one or a cut-off redo step, no longer holds the saved
+        ' state, so clnUD becomes -1 and no slot matches the saved file.
+        If Not initBool And nowUD = clnUD Then clnUD = -1
         ' Writing a new snapshot cuts off any redo steps beyond it.
         rbndUD = nowUD
         ' An initial snapshot counts as the saved state.
