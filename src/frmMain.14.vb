@@ -107,8 +107,9 @@ Partial Public Class frmMain
                                 ' with no stroke is flushed with ip, so it is shaded without an
                                 ' outline.
                                 If (Efig(i).Filled) Then
-                                    ' The grey level is the colour's HSL brightness, from 0 to 1.
-                                    FS.WriteLine("\special{sh " & System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness().ToString("0.###") & "}%")
+                                    ' The grey level runs from 0 (white) to 1 (black), so it is one
+                                    ' minus the colour's HSL brightness.
+                                    FS.WriteLine("\special{sh " & (1.0F - System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness()).ToString("0.###") & "}%")
                                     If (Efig(i).Stroked) Then
                                         FS.WriteLine("\special{" & GetSpecialCurveString(Efig(i)) & "}%")
                                     Else
@@ -119,7 +120,7 @@ Partial Public Class frmMain
                                 End If
                             Else
                                 If (Efig(i).Filled) Then
-                                    FS.WriteLine("\special{sh " & System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness().ToString("0.###") & "}%")
+                                    FS.WriteLine("\special{sh " & (1.0F - System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness()).ToString("0.###") & "}%")
                                     If (Efig(i).Stroked) Then
                                         FS.WriteLine("\special{" & GetSpecialLineString(Efig(i)) & "}%")
                                     Else
@@ -154,7 +155,7 @@ Partial Public Class frmMain
                             FS.WriteLine("\special{pa " & ((Efig(i).O.X + Efig(i).V.X) * POINTTOMILINCH).ToString("0.###") & " " & ((Efig(i).O.Y + Efig(i).V.Y) * POINTTOMILINCH).ToString("0.###") & "}%")
                             FS.WriteLine("\special{pa " & (Efig(i).O.X * POINTTOMILINCH).ToString("0.###") & " " & (Efig(i).O.Y * POINTTOMILINCH).ToString("0.###") & "}%")
                             If (Efig(i).Filled) Then
-                                FS.WriteLine("\special{sh " & System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness().ToString("0.###") & "}%")
+                                FS.WriteLine("\special{sh " & (1.0F - System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness()).ToString("0.###") & "}%")
                                 If (Efig(i).Stroked) Then
                                     FS.WriteLine("\special{" & GetSpecialLineString(Efig(i)) & "}%")
                                 Else
@@ -170,7 +171,7 @@ Partial Public Class frmMain
                             Dim us As Single = AbsVector(Efig(i).U)
                             Dim vs As Single = AbsVector(Efig(i).V)
                             If (Efig(i).Filled) Then
-                                FS.WriteLine("\special{sh " & System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness().ToString("0.###") & "}%")
+                                FS.WriteLine("\special{sh " & (1.0F - System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness()).ToString("0.###") & "}%")
                                 If (Efig(i).Stroked) Then
                                     FS.WriteLine("\special{ar " & ((Efig(i).O.X + (Efig(i).U.X + Efig(i).V.X) / 2.0F) * POINTTOMILINCH).ToString("0.###") & " " & ((Efig(i).O.Y + (Efig(i).U.Y + Efig(i).V.Y) / 2.0F) * POINTTOMILINCH).ToString("0.###") & " " & (us * POINTTOMILINCH / 2.0F).ToString("0.###") & " " & (vs * POINTTOMILINCH / 2.0F).ToString("0.###") & " " & DegToRad(360.0F - Efig(i).AngleE).ToString("0.###") & " " & DegToRad(360.0F - Efig(i).AngleS).ToString("0.###") & "}%")
                                 Else
