@@ -812,7 +812,7 @@ Public Class frmFig
         '*  引数説明  : なし
         '*  戻り値    : なし
         If cbo.Enabled = True Then
-            If (bool Xor cbo.SelectedIndex = 1 Or col <> System.Drawing.ColorTranslator.ToWin32(lbl.BackColor)) _
+            If ((bool Xor cbo.SelectedIndex = 1) Or col <> System.Drawing.ColorTranslator.ToWin32(lbl.BackColor)) _
                 And cbo.Text <> "(不定)" & Chr(&H1D) Then
 
                 '色が不定の時
