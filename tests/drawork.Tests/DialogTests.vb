@@ -1,5 +1,20 @@
 Public Class DialogTests
 
+    ''' <summary>Puts drawork.ini back as it was, since the dialogs write the next defaults into it.</summary>
+    Private Class IniKeep
+        Implements IDisposable
+        Public Shared ReadOnly IniPath As String = Path.Combine(Application.StartupPath, "drawork.ini")
+        Private ReadOnly bytes() As Byte = If(File.Exists(IniPath), File.ReadAllBytes(IniPath), Nothing)
+        Public Sub Dispose() Implements IDisposable.Dispose
+            If bytes Is Nothing Then File.Delete(IniPath) Else File.WriteAllBytes(IniPath, bytes)
+        End Sub
+    End Class
+
+    Private Shared Sub DoubleClick(ByVal h As Harness)
+        GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(h.F.pctMain, New Object() {EventArgs.Empty})
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>Presses OK on the next colour dialog, which opens on the colour the caller gave it.</summary>
     Private Shared Sub OnColorDialogOK()
         Dim tmr As New Timer With {.Interval = 50}
@@ -85,6 +100,262 @@ Public Class DialogTests
             Assert.Equal(3.0F, b.LWidth)
             Assert.Equal(0.2F, a.RoundRate.X)
             Assert.Equal(0.2F, b.RoundRate.X)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FigDialogByDoubleClickSetsRoundRateAndArc()
+        Using h As New Harness()
+            h.DrawBox(h.F.radModeRectangle, 20, 20, 120, 80)
+            h.DrawBox(h.F.radModeEllipse, 200, 20, 300, 80)
+            h.Click(70, 50)
+            h.Key(Keys.ControlKey, True) : h.Click(250, 50) : h.Key(Keys.ControlKey, False)
+            Assert.Equal(2, h.SelNum)
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboRoundX.Text = "0.5"
+                                            d.cboRoundY.Text = "0.25"
+                                            d.cboAngleStart.Text = "30"
+                                            d.cboAngleEnd.Text = "-90"
+                                            d.cheClose.Checked = True
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            DoubleClick(h)
+            Assert.Equal(New PointF(0.5F, 0.25F), h.Figs(0).RoundRate)
+            Assert.Equal(30.0F, h.Figs(1).AngleS)
+            Assert.Equal(270.0F, h.Figs(1).AngleE)
+            Assert.True(h.Figs(1).Closed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FigDialogSetsTextAndKeepsItAsNextDefault()
+        Using keep As New IniKeep(), h As New Harness()
+            h.F.radModeWord.Checked = True
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboWord.Text = "x^{2}"
+                                            d.cheWordCommand.Checked = True
+                                            d.cboFont.SelectedIndex = 10
+                                            d.cboFontStyle.SelectedIndex = 1
+                                            d.cboFontSize.Text = "20"
+                                            d.cboWordZoomX.Text = "2"
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(50, 50)
+            Dim f As clsFigure = Assert.Single(h.Figs)
+            Assert.Equal("x^{2}", f.TStr)
+            Assert.True(f.UseCommand)
+            Assert.Equal(clsPSFont.EFONT.Palatino_B, f.FontKind)
+            Assert.Equal(20.0F, f.FontSize)
+            Assert.Equal(New PointF(2, 1), f.Zoom)
+            Dim shown As String = Nothing
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            shown = d.cboWord.Text & "|" & d.cheWordCommand.Checked & "|" & d.cboFont.Text & "|" & d.cboFontStyle.SelectedIndex & "|" & d.cboFontSize.Text
+                                            d.btnCancel.PerformClick()
+                                        End Sub)
+            h.Click(150, 50)
+            Assert.Equal("x^{2}|True| Palatino|1|20", shown)
+            Assert.Single(h.Figs)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FigDialogSetsFunctionFormulasDomainAndScale()
+        Using keep As New IniKeep(), h As New Harness()
+            h.F.radModeFunc.Checked = True
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboFuncX.Text = "t"
+                                            d.cboFuncY.Text = "t*t"
+                                            d.cboTDomStart.Text = "-2"
+                                            d.cboTDomEnd.Text = "2"
+                                            d.cboTInterval.Text = "0.5"
+                                            d.cboFuncZoomX.Text = "20"
+                                            d.cboFuncZoomY.Text = "10"
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(100, 100) : h.Click(300, 200)
+            Dim fn As clsFigure = h.Figs(0)
+            Assert.Equal(clsFigure.EFKIND.FFUNC, fn.FKind)
+            Assert.Equal("t;t*t", fn.TStr)
+            Assert.Equal(-2.0F, fn.DomainS)
+            Assert.Equal(2.0F, fn.DomainE)
+            Assert.Equal(0.5F, fn.LWidth)
+            Assert.Equal(New PointF(20, 10), fn.Scale)
+            Assert.Equal(9, h.Figs(1).PNum)
+        End Using
+    End Sub
+
+    Private Shared Function Siz(ByVal h As Harness) As SizeF
+        Return CType(h.GetF("Siz"), SizeF)
+    End Function
+
+    <Fact>
+    Public Sub ExtendAllBy200DoublesSheetAndFigures()
+        Using h As New Harness()
+            Dim s0 As SizeF = Siz(h)
+            h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+            Harness.OnDialog(Of frmExtend)(Sub(d)
+                                               d.txtExtend.Text = "200"
+                                               d.btnOK.PerformClick()
+                                           End Sub)
+            h.F.mnuExtAll.PerformClick()
+            Assert.Equal(New SizeF(s0.Width * 2, s0.Height * 2), Siz(h))
+            Dim f As clsFigure = h.Figs(0)
+            Assert.Equal(New PointF(40, 60), f.O)
+            Assert.Equal(New PointF(200, 0), f.U)
+            Assert.Equal(New PointF(0, 100), f.V)
+            Assert.Equal(2.0F, f.LWidth)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub RotateAllBy90SwapsSheetSidesAndKeepsFiguresOnIt()
+        Using keep As New IniKeep(), h As New Harness()
+            Harness.OnDialog(Of frmParts)(Sub(d)
+                                              d.txtWidth.Text = "400"
+                                              d.txtHeight.Text = "300"
+                                              d.btnOK.PerformClick()
+                                          End Sub)
+            h.F.mnuParts.PerformClick()
+            h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+            Harness.OnDialog(Of frmExtend)(Sub(d)
+                                               d.radRotateL.Checked = True
+                                               d.cboRotate.Text = "90"
+                                               d.btnOK.PerformClick()
+                                           End Sub)
+            h.F.mnuExtAll.PerformClick()
+            Assert.Equal(300.0, Siz(h).Width, 3)
+            Assert.Equal(400.0, Siz(h).Height, 3)
+            Dim f As clsFigure = h.Figs(0)
+            Assert.Equal(30.0, f.S.X, 3) : Assert.Equal(280.0, f.S.Y, 3)
+            Assert.Equal(80.0, f.E.X, 3) : Assert.Equal(380.0, f.E.Y, 3)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TransformSelectedMirrorsThenMovesOnlyTheSelection()
+        Using h As New Harness()
+            h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+            h.DrawBox(h.F.radModeRectangle, 200, 30, 300, 80)
+            h.Click(70, 50)
+            Harness.OnDialog(Of frmExtend)(Sub(d)
+                                               d.radMirrorL.Checked = True
+                                               d.btnOK.PerformClick()
+                                           End Sub)
+            h.F.mnuExtFig.PerformClick()
+            Assert.Equal(New PointF(120, 30), h.Figs(0).O)
+            Assert.Equal(New PointF(-100, 0), h.Figs(0).U)
+            Harness.OnDialog(Of frmExtend)(Sub(d)
+                                               d.radMove.Checked = True
+                                               d.txtMoveX.Text = "15"
+                                               d.txtMoveY.Text = "-10"
+                                               d.btnOK.PerformClick()
+                                           End Sub)
+            h.F.mnuExtFig.PerformClick()
+            Assert.Equal(New PointF(135, 20), h.Figs(0).O)
+            Assert.Equal(New PointF(200, 30), h.Figs(1).O)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub SheetSizeDialogMovesFiguresByAnchorAndIsKeptForNewDrawings()
+        Using keep As New IniKeep()
+            Dim shown As String = Nothing
+            Using h As New Harness()
+                Dim s0 As SizeF = Siz(h)
+                h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+                Harness.OnDialog(Of frmParts)(Sub(d)
+                                                  shown = d.lblSizeOldText.Text
+                                                  d.txtWidth.Text = (s0.Width + 200).ToString
+                                                  d.txtHeight.Text = (s0.Height + 100).ToString
+                                                  d.radABR.Checked = True
+                                                  d.btnOK.PerformClick()
+                                              End Sub)
+                h.F.mnuParts.PerformClick()
+                Assert.Equal(s0.Width & "×" & s0.Height, shown)
+                Assert.Equal(New SizeF(s0.Width + 200, s0.Height + 100), Siz(h))
+                Assert.Equal(New PointF(220, 130), h.Figs(0).O)
+                shown = Siz(h).ToString
+            End Using
+            Using h As New Harness()
+                Assert.Equal(shown, Siz(h).ToString)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EnvironmentDialogValuesSurviveRestartAndMissingKeysGiveDefaults()
+        Using keep As New IniKeep()
+            Using h As New Harness()
+                Harness.OnDialog(Of frmCustom)(Sub(d)
+                                                   d.cheGridShow.Checked = False
+                                                   d.txtGridWidth.Text = "25"
+                                                   d.cheAutoSave.Checked = False
+                                                   d.btnOK.PerformClick()
+                                               End Sub)
+                h.F.mnuEnvironment.PerformClick()
+                Assert.Equal("25", h.F.txtGridWidth.Text)
+            End Using
+            Dim shown As String = Nothing
+            Dim readBack As Action = Sub()
+                                         Using h As New Harness()
+                                             Harness.OnDialog(Of frmCustom)(Sub(d)
+                                                                                shown = d.cheGridShow.Checked & "|" & d.txtGridWidth.Text & "|" & d.cheAutoSave.Checked
+                                                                                d.btnCancel.PerformClick()
+                                                                            End Sub)
+                                             h.F.mnuEnvironment.PerformClick()
+                                         End Using
+                                     End Sub
+            readBack()
+            Assert.Equal("False|25|False", shown)
+            File.WriteAllLines(IniKeep.IniPath, File.ReadAllLines(IniKeep.IniPath).Where(Function(l) Not l.StartsWith("DrawGrid=") AndAlso Not l.StartsWith("GridWidth=") AndAlso Not l.StartsWith("AutoBackup=")))
+            readBack()
+            Assert.Equal("True|10|True", shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ShortcutMenuItemsDoWhatTheMainMenuDoes()
+        Using h As New Harness()
+            h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+            h.DrawBox(h.F.radModeRectangle, 200, 30, 300, 80)
+            h.F.cmnuAll.PerformClick()
+            Assert.Equal(2, h.SelNum)
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboLWidth.Text = "4"
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.F.cmnuFig.PerformClick()
+            Assert.All(h.Figs, Sub(f) Assert.Equal(4.0F, f.LWidth))
+            h.Click(150, 200) : h.Click(70, 50)
+            h.F.cmnuStaticN.PerformClick()
+            Assert.NotEqual(CByte(0), h.Figs(0).Layer)
+            h.Click(250, 50)
+            Assert.Equal(1, h.SelNum)
+            h.F.cmnuDelete.PerformClick()
+            Assert.Same(h.Figs(0), Assert.Single(h.Figs))
+            Assert.NotEqual(CByte(0), h.Figs(0).Layer)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub VersionDialogShowsTheVersion()
+        Using h As New Harness()
+            Dim shown As String = Nothing
+            Harness.OnDialog(Of frmVersion)(Sub(d)
+                                                shown = d.lblTitle.Text & " " & d.lblVersion.Text
+                                                d.btnOK.PerformClick()
+                                            End Sub)
+            h.F.mnuVersion.PerformClick()
+            Assert.Equal("drawork Version 1.3.1", shown)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HelpFileMissingRaisesFromProcessStart()
+        Using h As New Harness()
+            Assert.False(File.Exists(Path.Combine(Application.StartupPath, "drawork.chm")))
+            Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() h.F.mnuHelpFile.PerformClick())
+            Assert.False(h.F.IsDisposed)
         End Using
     End Sub
 
