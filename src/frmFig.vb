@@ -695,7 +695,7 @@ Public Class frmFig
             If fskind = EFONTSTYLEKIND.INDETERMINATE Then
                 cboFontStyle.SelectedIndex = 0
             Else
-                If fstext = "(不定)" & Chr(&H1D) Then
+                If fstext = "(不定)" & Chr(&H1D) And tmp = fskind Then
                     cboFontStyle.Items.Add("(不定)" & Chr(&H1D))
                     cboFontStyle.SelectedIndex = cboFontStyle.Items.Count - 1
                 Else

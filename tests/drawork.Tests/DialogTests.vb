@@ -184,6 +184,30 @@ Public Class DialogTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub FigDialogNewFontKindDropsMixedStyles()
+        Using keep As New IniKeep(), h As New Harness()
+            h.F.radModeWord.Checked = True
+            For Each style As Integer In New Integer() {0, 3}
+                Harness.OnDialog(Of frmFig)(Sub(d)
+                                                d.cboFont.SelectedIndex = 3
+                                                d.cboFontStyle.SelectedIndex = style
+                                                d.btnOK.PerformClick()
+                                            End Sub)
+                h.Click(50, 50 + style * 20)
+            Next
+            Assert.Equal(clsPSFont.EFONT.Times_BI, h.Figs(1).FontKind)
+            h.F.radModeArea.Checked = True
+            h.F.mnuAll.PerformClick()
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboFont.SelectedIndex = 14
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.F.mnuFig.PerformClick()
+            Assert.All(h.Figs, Sub(f) Assert.Equal(clsPSFont.EFONT.Ryumin_H, f.FontKind))
+        End Using
+    End Sub
+
     Private Shared Function Siz(ByVal h As Harness) As SizeF
         Return CType(h.GetF("Siz"), SizeF)
     End Function
