@@ -46,7 +46,7 @@ Public Class DialogTests
             h.Key(Keys.ControlKey, True) : h.Click(100, 20) : h.Key(Keys.ControlKey, False)
             h.Click(100, 60)
             h.F.radModeArea.Checked = True
-            h.F.mnuAll.PerformClick()
+            h.F.mnuAll.PerformClick() ' a click cannot hit an open line under Mono: libgdiplus lacks GdipWidenPath
             Harness.OnDialog(Of frmFig)(Sub(d)
                                             d.cboLKind.SelectedIndex = 2
                                             d.cboLWidth.Text = "2.5"
@@ -376,6 +376,7 @@ Public Class DialogTests
 
     <Fact>
     Public Sub HelpFileMissingRaisesFromProcessStart()
+        ' Nothing catches it: under Mono the default handler then ends the program, on Windows it shows the exception dialog.
         Using h As New Harness()
             Assert.False(File.Exists(Path.Combine(Application.StartupPath, "drawork.chm")))
             Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() h.F.mnuHelpFile.PerformClick())
