@@ -375,10 +375,10 @@ Public Class DialogTests
     End Sub
 
     <Fact>
-    Public Sub HelpFileMissingRaisesFromProcessStart()
-        ' Nothing catches it: under Mono the default handler then ends the program, on Windows it shows the exception dialog.
+    Public Sub HelpFileShipsAndIsHandedToTheSystem()
+        ' The build puts drawork.chm beside drawork.exe; Mono cannot shell-open a document, so Process.Start raises.
+        Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(New Uri(GetType(frmMain).Assembly.CodeBase).LocalPath), "drawork.chm")))
         Using h As New Harness()
-            Assert.False(File.Exists(Path.Combine(Application.StartupPath, "drawork.chm")))
             Assert.Throws(Of System.ComponentModel.Win32Exception)(Sub() h.F.mnuHelpFile.PerformClick())
             Assert.False(h.F.IsDisposed)
         End Using
