@@ -216,9 +216,9 @@ Module mdlMain
     ''' <returns>フォルダー名</returns>
     ''' <remarks></remarks>
     Public Function GetFolderName(ByVal NStr As String) As String
-        ' The path must contain a backslash. "C:\a\b.txt" gives "C:\a", without the trailing
-        ' separator.
-        Return Left(NStr, InStrRev(NStr, "\") - 1)
+        ' The path must contain a separator ("\" on Windows, "/" under Mono on Linux).
+        ' "C:\a\b.txt" gives "C:\a", without the trailing separator.
+        Return Left(NStr, InStrRev(NStr, IO.Path.DirectorySeparatorChar) - 1)
     End Function
     ''' <summary>
     ''' 文字列を数値にする(整数)
