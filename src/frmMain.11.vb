@@ -321,7 +321,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Any failure, including a missing DataVersion header, hands the whole file to
             ' LoadPar_ or LoadFig_ from the start; Fig, FigNum, Par and ParNum may already hold
-            ' part of this read.
+            ' part of this read. The reader is closed first so that they can open the file.
+            sr.Dispose()
             If parmode Then
                 LoadPar_(FStr)
             Else
