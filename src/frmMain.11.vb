@@ -103,8 +103,8 @@ Partial Public Class frmMain
                 ' 図面サイズ
                 sta = Split(sr.ReadLine, " ")
                 If Not parmode Then
-                    Siz.Width = CInt(sta(0))
-                    Siz.Height = CInt(sta(1))
+                    Siz.Width = CSng(sta(0))
+                    Siz.Height = CSng(sta(1))
                 End If
                 ' 図形数
                 sta = Split(sr.ReadLine, " ")
