@@ -177,13 +177,15 @@ Partial Public Class frmMain
                                 Fig(i).FStyle = CByte(sta(0))
                                 Fig(i).LWidth = CSng(sta(1))
                                 ' Ellipses have their point line only from version 5; older files
-                                ' go straight on to the colour line.
+                                ' go straight on to the colour line and hold whole ellipses.
                                 If iVER >= 5 Then
                                     For j = 0 To 0
                                         sta = Split(sr.ReadLine, " ")
                                         Fig(i).P(j).X = CSng(sta(0))
                                         Fig(i).P(j).Y = CSng(sta(1))
                                     Next
+                                Else
+                                    Fig(i).AngleE = 360
                                 End If
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).SColor = CInt(sta(0))

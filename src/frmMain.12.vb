@@ -73,6 +73,8 @@ Partial Public Class frmMain
                             Input(f, .FStyle)
                             .FStyle = clsOldVer.ChangeFStyle(.FStyle)
                             .LWidth = 1
+                            ' No angles are stored; the ellipse is whole.
+                            .AngleE = 360
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
@@ -238,6 +240,7 @@ Partial Public Class frmMain
                             Input(f, .FStyle)
                             .FStyle = clsOldVer.ChangeFStyle(.FStyle)
                             .LWidth = 1
+                            .AngleE = 360
 
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
