@@ -111,7 +111,8 @@ Partial Public Class frmMain
                 Dim kk As Integer
                 If Not parmode Then
                     FigNum = CInt(sta(0))
-                    If FigNum = 0 Then Fig = Nothing
+                    ' With no figures the part list is not read, so the old parts are dropped here.
+                    If FigNum = 0 Then Fig = Nothing : Par = Nothing : ParNum = 0
                 End If
                 If CInt(sta(0)) > 0 Then
                     ' Inserting as a part appends the file's figures after the current ones and

@@ -26,9 +26,11 @@ Partial Public Class frmMain
         Input(f, Siz.Height)
         Input(f, FigNum)
 
-        ' With no figures, the part list is not read.
+        ' With no figures, the part list is not read and the current parts are dropped.
         If FigNum = 0 Then
             Fig = Nothing
+            Par = Nothing
+            ParNum = 0
         Else
             ReDim Fig(FigNum - 1)
 
