@@ -103,15 +103,16 @@ Partial Public Class frmMain
                 ' 図面サイズ
                 sta = Split(sr.ReadLine, " ")
                 If Not parmode Then
-                    Siz.Width = CInt(sta(0))
-                    Siz.Height = CInt(sta(1))
+                    Siz.Width = CSng(sta(0))
+                    Siz.Height = CSng(sta(1))
                 End If
                 ' 図形数
                 sta = Split(sr.ReadLine, " ")
                 Dim kk As Integer
                 If Not parmode Then
                     FigNum = CInt(sta(0))
-                    If FigNum = 0 Then Fig = Nothing
+                    ' With no figures the part list is not read, so the old parts are dropped here.
+                    If FigNum = 0 Then Fig = Nothing : Par = Nothing : ParNum = 0
                 End If
                 If CInt(sta(0)) > 0 Then
                     ' Inserting as a part appends the file's figures after the current ones and
@@ -177,13 +178,15 @@ Partial Public Class frmMain
                                 Fig(i).FStyle = CByte(sta(0))
                                 Fig(i).LWidth = CSng(sta(1))
                                 ' Ellipses have their point line only from version 5; older files
-                                ' go straight on to the colour line.
+                                ' go straight on to the colour line and hold whole ellipses.
                                 If iVER >= 5 Then
                                     For j = 0 To 0
                                         sta = Split(sr.ReadLine, " ")
                                         Fig(i).P(j).X = CSng(sta(0))
                                         Fig(i).P(j).Y = CSng(sta(1))
                                     Next
+                                Else
+                                    Fig(i).AngleE = 360
                                 End If
                                 sta = Split(sr.ReadLine, " ")
                                 Fig(i).SColor = CInt(sta(0))
@@ -321,7 +324,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Any failure, including a missing DataVersion header, hands the whole file to
             ' LoadPar_ or LoadFig_ from the start; Fig, FigNum, Par and ParNum may already hold
-            ' part of this read.
+            ' part of this read. The reader is closed first so that they can open the file.
+            sr.Dispose()
             If parmode Then
                 LoadPar_(FStr)
             Else

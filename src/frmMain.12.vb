@@ -26,9 +26,11 @@ Partial Public Class frmMain
         Input(f, Siz.Height)
         Input(f, FigNum)
 
-        ' With no figures, the part list is not read.
+        ' With no figures, the part list is not read and the current parts are dropped.
         If FigNum = 0 Then
             Fig = Nothing
+            Par = Nothing
+            ParNum = 0
         Else
             ReDim Fig(FigNum - 1)
 
@@ -73,6 +75,8 @@ Partial Public Class frmMain
                             Input(f, .FStyle)
                             .FStyle = clsOldVer.ChangeFStyle(.FStyle)
                             .LWidth = 1
+                            ' No angles are stored; the ellipse is whole.
+                            .AngleE = 360
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
                             Input(f, .FColor)   '内部の色
@@ -238,6 +242,7 @@ Partial Public Class frmMain
                             Input(f, .FStyle)
                             .FStyle = clsOldVer.ChangeFStyle(.FStyle)
                             .LWidth = 1
+                            .AngleE = 360
 
                             '色設定
                             Input(f, .SColor)   '枠の色,文字色
