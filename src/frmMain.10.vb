@@ -600,24 +600,16 @@ Last:
         Dim i As Integer
         Dim cc As Integer
         Dim ncc As Integer
-        Dim tpc() As Integer
         Dim tpd() As String
         Dim f() As Boolean
         zm = zmpower
         mve = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
         ReDim f(FigNum - 1)
-        ReDim tpc(FigNum - 1)
         ReDim tpd(-1)
 
         '予給作業
         '移動・複写の開始位置を設定
         SetSelMove(False, zm, mve)
-        '図形が属する作図を記録
-        For i = 0 To ParNum - 1
-            ' Only a group's first figure gets an entry, so one group record is written per copied
-            ' first figure. A later group starting at the same figure overwrites an earlier one.
-            tpc(Par(i).SI) = i + 1 '0 を空けておく
-        Next i
         '選択されている図形のフラグを立てる
         For i = 0 To SelNum - 1
             f(Sel(i)) = True
@@ -635,13 +627,16 @@ Last:
             If f(i) Then
                 dstr &= FigToString(Fig(i))
                 '作図に含まれているならば
-                If tpc(i) > 0 Then
+                ' One record for every group starting here: nested groups and a function's own
+                ' part often start at the same figure.
+                For j As Integer = 0 To ParNum - 1
+                    If Par(j).SI <> i Then Continue For
                     ncc += 1
                     ReDim Preserve tpd(ncc - 1)
                     ' Stores the position within the copied set, not the Fig index, so PasteFig
                     ' can rebase it.
-                    tpd(ncc - 1) = cc.ToString & Chr(29) & Par(tpc(i) - 1).PFNum.ToString
-                End If
+                    tpd(ncc - 1) = cc.ToString & Chr(29) & Par(j).PFNum.ToString
+                Next j
                 cc += 1
             End If
         Next
