@@ -97,7 +97,8 @@ Partial Public Class frmMain
             Else
                 Fig(Sel(i)) = Nothing : Fig(Sel(i)) = fg(0)
                 For j = 1 To fg.Length - 1
-                    AddFig(FigNum) : Fig(FigNum - 1) = fg(j)
+                    ' Appended outside any group (AddFig(FigNum) would join a group ending last).
+                    AddFig(clsFigure.EFKIND.FLINE, 0, 0, 0, 0) : Fig(FigNum - 1) = fg(j)
                     AddSel(FigNum - 1) : ExchangeSel(SelNum - 1)
                 Next
                 fg = Nothing

@@ -35,4 +35,28 @@ Public Class InternalsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub PieToLinesLeavesTheLastGroupAlone()
+        Using h As New Harness()
+            h.DrawBox(h.F.radModeEllipse, 200, 100, 300, 150)
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cheClose.Checked = True
+                                            d.cboAngleEnd.Text = "270"
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(220, 135)
+            h.F.mnuFig.PerformClick()
+            h.DrawBox(h.F.radModeRectangle, 10, 10, 50, 50)
+            h.DrawBox(h.F.radModeRectangle, 100, 10, 150, 50)
+            h.Click(30, 30)
+            h.Key(Keys.ControlKey, True) : h.Click(120, 30) : h.Key(Keys.ControlKey, False)
+            h.F.mnuGroupN.PerformClick()
+            h.Click(220, 135)
+            h.F.mnuToLine.PerformClick()
+            Assert.Equal(4, h.Figs.Length)
+            Assert.Equal("[1,2]", Parts(h))
+            Assert.Equal(2, h.SelNum)
+        End Using
+    End Sub
+
 End Class
