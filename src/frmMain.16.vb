@@ -644,8 +644,8 @@ Partial Public Class frmMain
         FigNum = 0
         ParNum = 0
         'size
-        Siz.Width = ini.GetIniInt(SEC_NAME, "SizeWidth", 400)
-        Siz.Height = ini.GetIniInt(SEC_NAME, "SizeHeight", 400)
+        Siz.Width = CSng(ini.GetIniStr(SEC_NAME, "SizeWidth", "400"))
+        Siz.Height = CSng(ini.GetIniStr(SEC_NAME, "SizeHeight", "400"))
 
         If Not fileinf Is Nothing Then fileinf.Dispose()
         fileinf = New clsFile("", "dpr")
