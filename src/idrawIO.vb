@@ -127,7 +127,8 @@ Friend Class clsOldVer
                     b = True
                 Case Else
             End Select
-        ElseIf (verOld <= 2) And (verNew >= 3) Then
+        End If
+        If (verOld <= 2) And (verNew >= 3) Then
             Select Case num
                 Case &H11
                     b = True
