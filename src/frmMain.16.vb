@@ -725,18 +725,21 @@ Partial Public Class frmMain
         SetPictureSize()
         PaintGrid()
         DrawFig()
+        SetSelPoint()
     End Sub
     Private Sub hscrMain_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles hscrMain.Scroll
         Call SetPictureSize(zmpower, False, False)
         Call PaintGrid()
         '描画
         Call DrawFig()
+        Call SetSelPoint()
     End Sub
     Private Sub vscrMain_Scroll(ByVal sender As Object, ByVal e As System.Windows.Forms.ScrollEventArgs) Handles vscrMain.Scroll
         Call SetPictureSize(zmpower, False, False)
         Call PaintGrid()
         '描画
         Call DrawFig()
+        Call SetSelPoint()
     End Sub
     Private Sub cboZoom_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboZoom.SelectedIndexChanged
         ' Drop the last character of the zoom text and divide by 100, so "150%" gives 1.5. The
