@@ -1,15 +1,5 @@
 Public Class DialogLogicTests
 
-    ''' <summary>Puts drawork.ini back as it was, since the dialogs write the next defaults into it.</summary>
-    Private Class IniKeep
-        Implements IDisposable
-        Private Shared ReadOnly IniPath As String = Path.Combine(Application.StartupPath, "drawork.ini")
-        Private ReadOnly bytes() As Byte = If(File.Exists(IniPath), File.ReadAllBytes(IniPath), Nothing)
-        Public Sub Dispose() Implements IDisposable.Dispose
-            If bytes Is Nothing Then File.Delete(IniPath) Else File.WriteAllBytes(IniPath, bytes)
-        End Sub
-    End Class
-
     <Fact>
     Public Sub DecimalSheetSizeIsKeptForTheNextNewDrawing()
         Using keep As New IniKeep(), h As New Harness()

@@ -1,15 +1,5 @@
 Public Class DialogTests
 
-    ''' <summary>Puts drawork.ini back as it was, since the dialogs write the next defaults into it.</summary>
-    Private Class IniKeep
-        Implements IDisposable
-        Public Shared ReadOnly IniPath As String = Path.Combine(Application.StartupPath, "drawork.ini")
-        Private ReadOnly bytes() As Byte = If(File.Exists(IniPath), File.ReadAllBytes(IniPath), Nothing)
-        Public Sub Dispose() Implements IDisposable.Dispose
-            If bytes Is Nothing Then File.Delete(IniPath) Else File.WriteAllBytes(IniPath, bytes)
-        End Sub
-    End Class
-
     Private Shared Sub DoubleClick(ByVal h As Harness)
         GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(h.F.pctMain, New Object() {EventArgs.Empty})
         Application.DoEvents()

@@ -1,22 +1,7 @@
 Public Class DrawTests
 
-    ''' <summary>Puts drawork.ini back as it was, since the tests share it with every run.</summary>
-    Private Class IniKeep
-        Implements IDisposable
-        Public Shared ReadOnly FileName As String = Path.Combine(Application.StartupPath, "drawork.ini")
-        Private ReadOnly old As String = If(File.Exists(FileName), File.ReadAllText(FileName), Nothing)
-        Public Sub Dispose() Implements IDisposable.Dispose
-            If old Is Nothing Then File.Delete(FileName) Else File.WriteAllText(FileName, old)
-        End Sub
-    End Class
-
     Private Shared Sub PressEnter(ByVal c As Control)
         GetType(Control).GetMethod("OnKeyDown", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(c, New Object() {New KeyEventArgs(Keys.Enter)})
-    End Sub
-
-    Private Shared Sub Scroll(ByVal s As ScrollBar, ByVal v As Integer)
-        s.Value = v
-        GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(s, New Object() {New ScrollEventArgs(ScrollEventType.ThumbPosition, v)})
     End Sub
 
     Private Shared Function Ink(ByVal h As Harness, ByVal x As Single, ByVal y As Single) As Boolean
@@ -30,7 +15,7 @@ Public Class DrawTests
         Dim size As Size, gridText As String = Nothing, gridShown As Boolean = True, tile As Bitmap = Nothing
         Dim menus, tools As Integer, status As String = Nothing, hasImage As Boolean, siz As SizeF
         Using New IniKeep()
-            File.WriteAllText(IniKeep.FileName, "[Customize]" & vbLf & "FormWidth=640" & vbLf & "FormHeight=560" & vbLf & "GridWidth=20" & vbLf & "DrawGrid=0" & vbLf)
+            File.WriteAllText(IniKeep.IniPath, "[Customize]" & vbLf & "FormWidth=640" & vbLf & "FormHeight=560" & vbLf & "GridWidth=20" & vbLf & "DrawGrid=0" & vbLf)
             Harness.OnDialog(Of frmMain)(Sub(f)
                                              size = f.Size : gridText = f.txtGridWidth.Text : gridShown = f.cheGridShow.Checked
                                              tile = New Bitmap(f.pctMain.BackgroundImage) : hasImage = f.pctMain.Image IsNot Nothing
@@ -221,8 +206,8 @@ Public Class DrawTests
             h.F.cheGridFit.Checked = True
 
             h.F.cboZoom.SelectedIndex = 1
-            Scroll(h.F.vscrMain, 250)
-            Scroll(h.F.hscrMain, 77)
+            Harness.Scroll(h.F.vscrMain, 250)
+            Harness.Scroll(h.F.hscrMain, 77)
             Dim ofs As Point = CType(h.GetF("picOffset"), Point)
             Assert.Equal(2.0F, CSng(h.GetF("zmpower")))
             Assert.Equal(New Point(128 - 77, 128 - 250), ofs)

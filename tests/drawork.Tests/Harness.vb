@@ -98,6 +98,12 @@ Friend Class Harness
         tmr.Start()
     End Sub
 
+    ''' <summary>Moves a scroll bar as a user does, raising its Scroll event.</summary>
+    Public Shared Sub Scroll(ByVal s As ScrollBar, ByVal v As Integer)
+        s.Value = v
+        GetType(ScrollBar).GetMethod("OnScroll", BF).Invoke(s, New Object() {New ScrollEventArgs(ScrollEventType.ThumbPosition, v)})
+    End Sub
+
     Public Shared Function TempFile(ByVal ext As String) As String
         Return Path.Combine(Path.GetTempPath(), "drawork_" & Guid.NewGuid().ToString("N") & "." & ext)
     End Function
@@ -107,5 +113,15 @@ Friend Class Harness
         F.Close()
         F.Dispose()
         Application.DoEvents()
+    End Sub
+End Class
+
+''' <summary>Puts drawork.ini back as it was, since the tests share it with every run.</summary>
+Friend Class IniKeep
+    Implements IDisposable
+    Public Shared ReadOnly IniPath As String = Path.Combine(Application.StartupPath, "drawork.ini")
+    Private ReadOnly bytes() As Byte = If(File.Exists(IniPath), File.ReadAllBytes(IniPath), Nothing)
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If bytes Is Nothing Then File.Delete(IniPath) Else File.WriteAllBytes(IniPath, bytes)
     End Sub
 End Class

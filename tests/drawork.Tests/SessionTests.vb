@@ -10,11 +10,6 @@ Public Class SessionTests
         Return New Point(CInt(x * zm) + ofs.X - 2, CInt(y * zm) + ofs.Y - 2)
     End Function
 
-    Private Shared Sub Scroll(ByVal s As ScrollBar, ByVal v As Integer)
-        s.Value = v
-        GetType(ScrollBar).GetMethod("OnScroll", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(s, New Object() {New ScrollEventArgs(ScrollEventType.ThumbPosition, v)})
-    End Sub
-
     <Fact>
     Public Sub HandlesFollowSheetOnResizeAndScroll()
         Using h As New Harness()
@@ -27,9 +22,9 @@ Public Class SessionTests
             Assert.NotEqual(before, CType(h.GetF("picOffset"), Point))
             Assert.Equal(Expected(h, 40, 60), Handle0(h))
             h.F.cboZoom.SelectedIndex = 1
-            Scroll(h.F.hscrMain, 90)
+            Harness.Scroll(h.F.hscrMain, 90)
             Assert.Equal(Expected(h, 40, 60), Handle0(h))
-            Scroll(h.F.vscrMain, 70)
+            Harness.Scroll(h.F.vscrMain, 70)
             Assert.Equal(New Point(128 - 90, 128 - 70), CType(h.GetF("picOffset"), Point))
             Assert.Equal(Expected(h, 40, 60), Handle0(h))
         End Using
