@@ -285,7 +285,7 @@ Public Class clsFigure
         Return ret
     End Function
     '座標空間のピクチャー空間での領域を作成する
-    Private Function GetFigRegion_pic(ByRef zm As Single, ByRef ofs As Point) As Region
+    Private Function GetFigRegion_pic(ByRef zm As Single, ByRef ofs As Point, ByVal pt As Point, ByRef onLine As Boolean) As Region
         ' With the default prepend order, points are scaled first and then offset: picture =
         ' logical × zm + ofs. InFigRectangle uses the same mapping.
         Using mm As New Matrix
@@ -301,8 +301,8 @@ Public Class clsFigure
                             If Me.Closed = False Then
                                 ' Or evaluates every operand, so P must hold at least two points.
                                 ' Widening is skipped only when a two-point line has coincident
-                                ' ends.
-                                If Me.PNum > 2 Or Math.Abs(Me.P(0).X - Me.P(1).X) >= 0.001 Or Math.Abs(Me.P(0).Y - Me.P(1).Y) >= 0.001 Then gg.Widen(pn)
+                                ' ends. Such a line is hit within the pen's band, and its region is left empty.
+                                If Me.PNum > 2 Or Math.Abs(Me.P(0).X - Me.P(1).X) >= 0.001 Or Math.Abs(Me.P(0).Y - Me.P(1).Y) >= 0.001 Then onLine = gg.IsOutlineVisible(pt, pn) : gg.Reset()
                             End If
                     End Select
                     Return New Region(gg)
@@ -315,8 +315,9 @@ Public Class clsFigure
     ''' </summary>
     Public Function InFigRegion(ByVal x_pic As Integer, ByVal y_pic As Integer,
                                 ByRef zm As Single, ByRef ofs As Point) As Boolean
-        Using rr As Region = Me.GetFigRegion_pic(zm, ofs)
-            Return rr.IsVisible(New Point(x_pic, y_pic))
+        Dim onLine As Boolean = False
+        Using rr As Region = Me.GetFigRegion_pic(zm, ofs, New Point(x_pic, y_pic), onLine)
+            Return onLine Or rr.IsVisible(New Point(x_pic, y_pic))
         End Using
     End Function
     '返値がTRUEであれば、指定座標は図形内部の四角形領域内にある(線の場合は幅５の四角内にあるということ)

@@ -28,8 +28,7 @@ Partial Public Class frmMain
         ' offset on Main dialog
         picO.X = picOffset.X - pctMain.Left
         picO.Y = picOffset.Y - pctMain.Top
-        ' -1 means no thickening. Thicken runs only when LW > 0, so a factor of 0 also leaves line
-        ' widths alone.
+        ' -1 means no thickening. Thicken runs only when LW > 0.
         LW = -1
         ShowDialogExtend = DialogResult.Cancel
 
@@ -54,20 +53,20 @@ Partial Public Class frmMain
                     ' Get transform
                     Select Case Level
                         Case clsFigure.EEXT.Extend
-                            Ext.X = GetNumSng(.txtExtend.Text, 0, 10000)
+                            Ext.X = GetNumSng(.txtExtend.Text, 0.001, 10000)
                             Ext.Y = Ext.X
                             ' The same factor is used for line widths only when the check box is
                             ' ticked.
                             If .cheExtendLW.Checked Then LW = Ext.X
                         Case clsFigure.EEXT.ExtendH
-                            Ext.X = GetNumSng(.txtExtend.Text, 0, 10000)
+                            Ext.X = GetNumSng(.txtExtend.Text, 0.001, 10000)
                             ' 100 leaves the other axis unchanged, so the factor appears to be a
                             ' percentage.
                             Ext.Y = 100
                             If .cheExtendLW.Checked Then LW = Ext.X
                         Case clsFigure.EEXT.ExtendV
                             Ext.X = 100
-                            Ext.Y = GetNumSng(.txtExtend.Text, 0, 10000)
+                            Ext.Y = GetNumSng(.txtExtend.Text, 0.001, 10000)
                             If .cheExtendLW.Checked Then LW = Ext.Y
                         Case clsFigure.EEXT.MOVE
                             Ext.X = GetNumSng(.txtMoveX.Text, -10000, 10000)

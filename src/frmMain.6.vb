@@ -160,6 +160,7 @@ Partial Public Class frmMain
                             ' drag.
                             If (shift And &H2) > 0 Then
                                 RemoveSel(resIdx)
+                                SetSelEnabled(SelNum > 0)
                                 SetSelPoint()
                             Else
                                 gridmargin_pic = SnapToGridP(A_pic, shift, True, m, margin_pic)

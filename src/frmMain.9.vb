@@ -301,7 +301,7 @@ Partial Public Class frmMain
         End If
     End Function
     Private Sub RemoveSelFigPoint()
-        Dim i As Integer, j As Integer
+        Dim i As Integer, j As Integer, k As Integer
         If SelNum = 0 Then Exit Sub
         If Fig(Sel(0)).FKind <> clsFigure.EFKIND.FLINE Then Exit Sub
         ' At least two points must remain on the line, otherwise nothing is removed.
@@ -309,11 +309,12 @@ Partial Public Class frmMain
         ' Points are removed from the last selection backwards. Selected indices above a removed
         ' point are lowered by one so they still name the same point.
         For i = selPointNum - 1 To 0 Step -1
-            Fig(Sel(0)).RemoveFigPoint(selPoint(i))
+            k = selPoint(i)
+            Fig(Sel(0)).RemoveFigPoint(k)
             For j = selPointNum - 1 To 0 Step -1
-                If selPoint(j) > selPoint(i) Then
+                If selPoint(j) > k Then
                     selPoint(j) -= 1
-                ElseIf selPoint(j) = selPoint(i) Then
+                ElseIf selPoint(j) = k Then
                     RemoveSelPoint(j)
                 End If
             Next

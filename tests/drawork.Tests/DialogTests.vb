@@ -271,6 +271,20 @@ Public Class DialogTests
     End Sub
 
     <Fact>
+    Public Sub ExtendByNonNumberLeavesTheSelectionDrawable()
+        Using h As New Harness()
+            h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+            h.Click(70, 50)
+            Harness.OnDialog(Of frmExtend)(Sub(d)
+                                               d.txtExtend.Text = "abc"
+                                               d.btnOK.PerformClick()
+                                           End Sub)
+            h.F.mnuExtFig.PerformClick()
+            Assert.True(h.Figs(0).U.X > 0 And h.Figs(0).V.Y > 0)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub SheetSizeDialogMovesFiguresByAnchorAndIsKeptForNewDrawings()
         Using keep As New IniKeep()
             Dim shown As String = Nothing

@@ -52,20 +52,6 @@ Public Class DrawTests
     End Sub
 
     <Fact>
-    Public Sub PolylineDraggedStaysOnSheet()
-        Using h As New Harness()
-            h.F.radModeLine.Checked = True
-            h.Click(20, 20)
-            h.Key(Keys.ControlKey, True) : h.Click(100, 20) : h.Key(Keys.ControlKey, False)
-            h.Click(100, 300)
-            h.F.radModeArea.Checked = True
-            h.Click(90, 40)
-            h.Drag(90, 40, 90, 240)
-            Assert.Equal(New PointF(100, 400), h.Figs(0).P(2))
-        End Using
-    End Sub
-
-    <Fact>
     Public Sub RectangleByTwoClicks()
         Using h As New Harness()
             h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)

@@ -16,10 +16,13 @@ Public Class EditTests
         Handle(h, idx, "Up", x1, y1)
     End Sub
 
-    Private Shared Sub DrawLine(ByVal h As Harness, ByVal x0 As Single, ByVal y0 As Single, ByVal x1 As Single, ByVal y1 As Single)
+    ''' <summary>Draws a line through the points (x, y), with Ctrl held for the passing ones.</summary>
+    Private Shared Sub DrawLine(ByVal h As Harness, ParamArray xy() As Single)
         h.F.radModeLine.Checked = True
-        h.Click(x0, y0)
-        h.Click(x1, y1)
+        For i As Integer = 0 To xy.Length - 1 Step 2
+            h.Key(Keys.ControlKey, i > 0 And i < xy.Length - 2)
+            h.Click(xy(i), xy(i + 1))
+        Next
         h.F.radModeArea.Checked = True
     End Sub
 
@@ -80,6 +83,28 @@ Public Class EditTests
     End Sub
 
     <Fact>
+    Public Sub OpenLineIsHitOnlyNearIt()
+        Using h As New Harness()
+            DrawLine(h, 100, 100, 200, 200, 300, 100)
+            h.Click(200, 170)
+            Assert.Equal(0, h.SelNum)
+            h.Click(150, 150)
+            Assert.Equal(1, h.SelNum)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CtrlClickOnTheOnlySelectedFigureDisablesSelectionCommands()
+        Using h As New Harness()
+            h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
+            h.Click(70, 50)
+            h.Key(Keys.ControlKey, True) : h.Click(70, 50) : h.Key(Keys.ControlKey, False)
+            Assert.Equal(0, h.SelNum)
+            Assert.False(h.F.mnuGroup.Enabled Or h.F.mnuOrder.Enabled Or h.F.mnuCut.Enabled)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub MoveByDragStopsAtSheetEdgeUnlessShift()
         Using h As New Harness()
             h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
@@ -117,6 +142,21 @@ Public Class EditTests
             Assert.Equal({2}, SelPoints(h))
             h.F.mnuDeletePnt.PerformClick()
             Assert.Equal({New PointF(100, 100), New PointF(300, 100)}, Pts(h.Figs(0)))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DeletingTwoSelectedPointsKeepsTheOthers()
+        Using h As New Harness()
+            DrawLine(h, 100, 100, 200, 100, 200, 200, 100, 200)
+            h.F.mnuAll.PerformClick()
+            h.F.mnuAllPnt.PerformClick()
+            h.Key(Keys.ControlKey, True)
+            DragHandle(h, 1, 200, 100, 200, 100)
+            DragHandle(h, 2, 200, 200, 200, 200)
+            h.Key(Keys.ControlKey, False)
+            h.F.mnuDeletePnt.PerformClick()
+            Assert.Equal({New PointF(200, 100), New PointF(200, 200)}, Pts(h.Figs(0)))
         End Using
     End Sub
 
