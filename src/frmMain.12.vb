@@ -389,15 +389,13 @@ Partial Public Class frmMain
         End Using
     End Sub
 
-    '文字列を Unicode（UTF‐16）の 16進数に変換して、結果を返す
+    '文字列を FILEENCODING(Shift-JIS)のバイト列の 16進数に変換して、結果を返す
     '   引数    : 変換する文字列
     '   戻り値  : 16 進数に変換した文字列
     Private Function GetStrCode(ByVal wStr As String) As String
         Dim temp As String = ""
-        For i As Integer = 1 To wStr.Length
-            ' Masking with &HFFFF keeps a negative Asc result to at most four hex digits; -1 gives
-            ' FFFF instead of FFFFFFFF.
-            temp = temp & Hex(Asc(Mid(wStr, i, 1)) And &HFFFF)
+        For Each b As Byte In System.Text.Encoding.GetEncoding(FILEENCODING).GetBytes(wStr)
+            temp = temp & b.ToString("X2")
         Next
         Return temp
     End Function

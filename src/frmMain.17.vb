@@ -48,7 +48,11 @@ Partial Public Class frmMain
             g.MultiplyTransform(mat)
         End Using
         For i As Integer = 0 To dr - 1
-            g.DrawString(If(dw(i).Kind = clsPSFont.EFONT.Symbol, clsSym.DecodeStr(dw(i).Str), dw(i).Str), dw(i).Fnt, br, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
+            '文字の輪郭を塗る(縦横の倍率が違っても送り幅が字形に合う)
+            Using gp As New System.Drawing.Drawing2D.GraphicsPath
+                gp.AddString(If(dw(i).Kind = clsPSFont.EFONT.Symbol, clsSym.DecodeStr(dw(i).Str), dw(i).Str), dw(i).Fnt.FontFamily, CInt(dw(i).Fnt.Style), dw(i).Fnt.Size, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
+                g.FillPath(br, gp)
+            End Using
             dw(i).Fnt.Dispose()
             dw(i).SF.Dispose()
         Next

@@ -265,7 +265,7 @@ Public Class clsPSFont
         uFont(FONT_TIMES) = SearchFont(New String() {FONT_DEFAULT})
         uFont(FONT_ZAPFCHANCERY) = SearchFont(New String() {"Monotype Corsiva"})
         uFont(FONT_ZAPFDINGBATS) = SearchFont(New String() {"Monotype Sorts"})
-        uFont(FONT_SYMBOL) = SearchFont(New String() {"Symbol"})
+        uFont(FONT_SYMBOL) = SearchFont(New String() {"Symbol", "Standard Symbols PS"})
         uFont(FONT_RYUMIN) = SearchFont(New String() {"ＭＳ 明朝", "MS Mincho"})
         uFont(FONT_GOTHIC) = SearchFont(New String() {"ＭＳ ゴシック", "MS Gothic"})
     End Sub

@@ -101,6 +101,8 @@ Public Class DrawTests
             ' The command sets a smaller 2 raised above the line: narrower, taller.
             Assert.True(b.U.X < a.U.X)
             Assert.True(b.V.Y > a.V.Y)
+            ' Symbol codes are drawn in a Symbol-encoded font, not the Latin default.
+            Assert.Equal("Standard Symbols PS", CType(h.GetF("psFont"), clsPSFont).GetFontName(clsPSFont.EFONT.Symbol))
         End Using
     End Sub
 

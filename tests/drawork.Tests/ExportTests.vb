@@ -208,6 +208,36 @@ Public Class ExportTests
     End Sub
 
     <Fact>
+    Public Sub BitmapTextZoomedTwiceAcrossIsTwiceAsWide()
+        Using ik As New IniKeep(), h As New Harness()
+            h.F.radModeWord.Checked = True
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboWord.Text = "WWWW" : d.cheWordCommand.Checked = False
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(40, 60)
+            h.F.radModeArea.Checked = True
+            Dim widths(1) As Integer
+            For k As Integer = 0 To 1
+                h.Figs(0).Zoom = New PointF(k + 1, 1)
+                Dim path As String = Harness.TempFile("png")
+                h.Run("SaveBmp", path, "png")
+                Using bmp As New Bitmap(path)
+                    Dim x0 As Integer = bmp.Width, x1 As Integer = 0
+                    For x As Integer = 0 To bmp.Width - 1
+                        For y As Integer = 0 To bmp.Height - 1
+                            If bmp.GetPixel(x, y).GetBrightness() < 0.5F Then x0 = Math.Min(x0, x) : x1 = x
+                        Next
+                    Next
+                    widths(k) = x1 - x0
+                End Using
+                File.Delete(path)
+            Next
+            Assert.InRange(widths(1) / widths(0), 1.8, 2.2)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub EpsWritesEachLineKind()
         Using h As New Harness()
             Lines(h, 2)
@@ -249,6 +279,24 @@ Public Class ExportTests
             Assert.Contains("Font12 20 (a)", eps)
             Dim b As Integer = Array.IndexOf(eps, "Font09 20 (b)")
             Assert.True(CSng(eps(b - 2).Split(" "c)(1)) < -20)
+            File.Delete(path)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EpsJapaneseTextIsShiftJisHex()
+        Using ik As New IniKeep(), h As New Harness()
+            h.F.radModeWord.Checked = True
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboWord.Text = "日本" : d.cheWordCommand.Checked = False
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(40, 60)
+            h.Figs(0).FontKind = clsPSFont.EFONT.Ryumin_H
+            Dim path As String = Harness.TempFile("eps")
+            h.Run("SaveEps", path)
+            Assert.Contains("Font35 ", File.ReadAllText(path))
+            Assert.Contains(" <93FA967B>", File.ReadAllText(path))
             File.Delete(path)
         End Using
     End Sub
