@@ -111,7 +111,6 @@ Partial Public Class frmMain
                 Dim kk As Integer
                 If Not parmode Then
                     FigNum = CInt(sta(0))
-                    ' With no figures the part list is not read, so the old parts are dropped here.
                     If FigNum = 0 Then Fig = Nothing : Par = Nothing : ParNum = 0
                 End If
                 If CInt(sta(0)) > 0 Then
@@ -324,7 +323,7 @@ Partial Public Class frmMain
         Catch ex As Exception
             ' Any failure, including a missing DataVersion header, hands the whole file to
             ' LoadPar_ or LoadFig_ from the start; Fig, FigNum, Par and ParNum may already hold
-            ' part of this read. The reader is closed first so that they can open the file.
+            ' part of this read.
             sr.Dispose()
             If parmode Then
                 LoadPar_(FStr)

@@ -107,8 +107,6 @@ Partial Public Class frmMain
                                 ' with no stroke is flushed with ip, so it is shaded without an
                                 ' outline.
                                 If (Efig(i).Filled) Then
-                                    ' The grey level runs from 0 (white) to 1 (black), so it is one
-                                    ' minus the colour's HSL brightness.
                                     FS.WriteLine("\special{sh " & (1.0F - System.Drawing.ColorTranslator.FromWin32(Efig(i).FColor).GetBrightness()).ToString("0.###") & "}%")
                                     If (Efig(i).Stroked) Then
                                         FS.WriteLine("\special{" & GetSpecialCurveString(Efig(i)) & "}%")

@@ -153,9 +153,7 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' Resizes the sheet for a transform of all figures about its centre: the extend levels
-    ''' scale it by the percentages in Ext, the rotations take the box of the turned sheet (Ext
-    ''' holds the cosine and sine). Move and mirror leave it.
+    ''' Resizes the sheet for a transform of all figures (Ext: percentages, or cosine and sine).
     ''' </summary>
     Private Sub ChangeSize(ByVal Level As clsFigure.EEXT, ByVal Ext As PointF)
         Dim w As Single = Siz.Width, h As Single = Siz.Height
@@ -165,7 +163,6 @@ Partial Public Class frmMain
             Case clsFigure.EEXT.ROTATEL, clsFigure.EEXT.ROTATER
                 Siz = New SizeF(Math.Abs(w * Ext.X) + Math.Abs(h * Ext.Y), Math.Abs(w * Ext.Y) + Math.Abs(h * Ext.X))
         End Select
-        SetPictureSize()
     End Sub
 
     Private Sub InitDialogFig(ByRef f As frmFig)
@@ -191,7 +188,7 @@ Partial Public Class frmMain
                     f.SetCheckBox(f.cheUnlock, Fig(Sel(i)).Unlocked)
             End Select
 
-            ' FTABLEmm is left out here because it shows LWidth as its interval in cboTInterval.
+            ' FFUNC is left out here because it shows LWidth as its interval in cboTInterval.
             Select Case Fig(Sel(i)).FKind   'for figures have LWidth/LKind tag. FKind distingush FFig type.
                 Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
                     f.SetComboBox(f.cboLWidth, Fig(Sel(i)).LWidth.ToString)
@@ -200,7 +197,7 @@ Partial Public Class frmMain
 
             ' Set parameters if it is avairable
             Select Case Fig(Sel(i)).FKind
-                ' FAXIS Contains Closed
+                ' FLINE Contains Closed
                 Case clsFigure.EFKIND.FLINE
                     f.SetCheckBox(f.cheCurve, Fig(Sel(i)).Curved)
                     f.SetCheckBox(f.cheClose, Fig(Sel(i)).Closed)
@@ -226,7 +223,7 @@ Partial Public Class frmMain
                     f.SetComboBox(f.cboTDomStart, Fig(Sel(i)).DomainS.ToString)
                     f.SetComboBox(f.cboTDomEnd, Fig(Sel(i)).DomainE.ToString)
                     f.SetComboBox(f.cboTInterval, Fig(Sel(i)).LWidth.ToString)
-                    ' For FTABLEmm, TStr is split into the X and Y expressions, and LWidth is
+                    ' For FFUNC, TStr is split into the X and Y expressions, and LWidth is
                     ' shown as the interval.
                     buf = GetStrSplit(Fig(Sel(i)).TStr, ";"c, 2)
                     f.SetComboBox(f.cboFuncX, buf(0))
@@ -419,7 +416,7 @@ Partial Public Class frmMain
                 ' Set the parameter to the figures
                 i = 0
                 ' Do While re-reads SelNum and i on every pass, and i can be reassigned inside the
-                ' FTABLEmm branch, so a For loop would not behave the same.
+                ' FFUNC branch, so a For loop would not behave the same.
                 Do While i < SelNum
 
                     ' Invalidate FStyle
@@ -527,7 +524,7 @@ Partial Public Class frmMain
                             ' Set zoom parameter if it is not invalid
                             If df.cboFuncZoomX.Text <> INDEFINITE Then
                                 tmpP.X = GetNumSng(df.cboFuncZoomX.Text, 0.001, 10000)
-                                ' bFunc plays the same role as b: only the first FTABLEmm figure's
+                                ' bFunc plays the same role as b: only the first FFUNC figure's
                                 ' function settings are saved.
                                 If bFunc = False Then
                                     ini.WriteIni(SEC_NAME, ("FunctionScaleX"), tmpP.X)

@@ -62,13 +62,11 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Shows frmPoint for the selected points and writes back the X and Y typed. A box left
-    ''' indeterminate or disabled changes nothing.
+    ''' Shows frmPoint and writes back the X and Y typed; a box left indeterminate changes nothing.
     ''' </summary>
     Private Function ShowDialogPnt() As DialogResult
         Dim ret As DialogResult = DialogResult.Cancel
         Dim i As Integer, pnt As PointF, po2, pu2, pv2 As PointF
-        If SelNum = 0 Or selPointNum = 0 Then Return ret
         Using df As New frmPoint
             InitDialogPnt(df)
             ret = df.ShowDialog(Me)
@@ -78,7 +76,8 @@ Partial Public Class frmMain
                         Select Case .FKind
                             Case clsFigure.EFKIND.FLINE : pnt = .P(selPoint(i))
                             Case clsFigure.EFKIND.FWORD : pnt = .O
-                            Case Else : pnt = If(selPoint(i) < 8, GetSelPointAreaLocation(selPoint(i), .O, .U, .V), .FuncCenter)
+                            Case Else
+                                If selPoint(i) < 8 Then pnt = GetSelPointAreaLocation(selPoint(i), .O, .U, .V) Else pnt = .FuncCenter
                         End Select
                         Dim old As PointF = pnt
                         If df.cboPosX.Enabled And df.cboPosX.Text <> INDETERMINATESTRING Then pnt.X = GetNumSng(df.cboPosX.Text, -MAXPARSIZEW, MAXPARSIZEW)
@@ -685,9 +684,7 @@ Partial Public Class frmMain
         SetPictureSize(zmpower, True, False)
     End Sub
     ''' <summary>
-    ''' Lays the sheet out in pnlMain at zoom zm: picOffset is where sheet point 0,0 lands, and
-    ''' pctMain covers the visible part of the sheet. b1 recomputes the scroll ranges, b2 also
-    ''' resets the scroll position.
+    ''' Lays the sheet out at zoom zm; b1 recomputes the scroll ranges, b2 also resets them.
     ''' </summary>
     Private Sub SetPictureSize(ByVal zm As Single, ByVal b1 As Boolean, ByVal b2 As Boolean)
         Dim sz As New Size(CInt(Siz.Width * zm) + 1, CInt(Siz.Height * zm) + 1)
@@ -697,14 +694,14 @@ Partial Public Class frmMain
         r = Rectangle.Intersect(New Rectangle(picOffset, sz), pnlMain.ClientRectangle)
         r.Size = New Size(Math.Max(r.Width, 1), Math.Max(r.Height, 1))
         pctMain.Bounds = r
-        If pctMain.Image Is Nothing OrElse pctMain.Image.Size <> r.Size Then
-            If Not pctMain.Image Is Nothing Then pctMain.Image.Dispose()
-            pctMain.Image = New Bitmap(r.Width, r.Height)
+        If Not pctMain.Image Is Nothing Then
+            If pctMain.Image.Size = r.Size Then Exit Sub
+            pctMain.Image.Dispose()
         End If
+        pctMain.Image = New Bitmap(r.Width, r.Height)
     End Sub
     ''' <summary>
-    ''' Returns the panel position of the sheet's edge along one axis. A sheet that fits with its
-    ''' margins is centred and the bar disabled.
+    ''' Returns the panel position of the sheet's edge; a sheet that fits is centred.
     ''' </summary>
     Private Function SetScrollBar(ByVal scr As ScrollBar, ByVal size_pic As Integer, ByVal view_pic As Integer, ByVal b1 As Boolean, ByVal b2 As Boolean) As Integer
         If size_pic + SCROLLMARGIN * 2 <= view_pic Then

@@ -332,8 +332,7 @@ Partial Public Class frmMain
         End If
         nowUD += 1
         If nowUD = 16 Then nowUD = 0
-        ' A slot written over, the oldest one or a cut-off redo step, no longer holds the saved
-        ' state, so clnUD becomes -1 and no slot matches the saved file.
+        ' The slot written over no longer holds the saved file.
         If Not initBool And nowUD = clnUD Then clnUD = -1
         ' Writing a new snapshot cuts off any redo steps beyond it.
         rbndUD = nowUD

@@ -88,8 +88,7 @@ Partial Public Class frmMain
         Dim i As Integer, j As Integer
         Dim fg() As clsFigure = Nothing
         ' The loop range is fixed at the start, so extra figures appended and selected here are
-        ' not converted again. AddSel puts each at Sel(0), so it is swapped back to the end to keep
-        ' the entries still to be converted in place.
+        ' not converted again.
         For i = SelNum - 1 To 0 Step -1
             fg = Fig(Sel(i)).MakeLineFigure
             If fg Is Nothing Then
@@ -97,7 +96,6 @@ Partial Public Class frmMain
             Else
                 Fig(Sel(i)) = Nothing : Fig(Sel(i)) = fg(0)
                 For j = 1 To fg.Length - 1
-                    ' Appended outside any group (AddFig(FigNum) would join a group ending last).
                     AddFig(clsFigure.EFKIND.FLINE, 0, 0, 0, 0) : Fig(FigNum - 1) = fg(j)
                     AddSel(FigNum - 1) : ExchangeSel(SelNum - 1)
                 Next

@@ -216,8 +216,8 @@ Module mdlMain
     ''' <returns>フォルダー名</returns>
     ''' <remarks></remarks>
     Public Function GetFolderName(ByVal NStr As String) As String
-        ' The path must contain a separator ("\" on Windows, "/" under Mono on Linux).
-        ' "C:\a\b.txt" gives "C:\a", without the trailing separator.
+        ' The path must contain a separator. "C:\a\b.txt" gives "C:\a", without the trailing
+        ' separator.
         Return Left(NStr, InStrRev(NStr, IO.Path.DirectorySeparatorChar) - 1)
     End Function
     ''' <summary>

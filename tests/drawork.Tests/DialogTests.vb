@@ -5,21 +5,6 @@ Public Class DialogTests
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Presses OK on the next colour dialog, which opens on the colour the caller gave it.</summary>
-    Private Shared Sub OnColorDialogOK()
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms
-                                     If frm.Visible AndAlso Not TypeOf frm Is frmFig AndAlso Not TypeOf frm Is frmMain Then
-                                         tmr.Stop() : tmr.Dispose()
-                                         ClickButton(frm, "OK")
-                                         Exit For
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
-    End Sub
-
     Private Shared Function ClickButton(ByVal c As Control, ByVal text As String) As Boolean
         For Each k As Control In c.Controls
             If TypeOf k Is Button AndAlso k.Text = text Then CType(k, Button).PerformClick() : Return True
@@ -36,7 +21,7 @@ Public Class DialogTests
             h.Key(Keys.ControlKey, True) : h.Click(100, 20) : h.Key(Keys.ControlKey, False)
             h.Click(100, 60)
             h.F.radModeArea.Checked = True
-            h.F.mnuAll.PerformClick() ' a click cannot hit an open line under Mono: libgdiplus lacks GdipWidenPath
+            h.F.mnuAll.PerformClick()
             Harness.OnDialog(Of frmFig)(Sub(d)
                                             d.cboLKind.SelectedIndex = 2
                                             d.cboLWidth.Text = "2.5"
@@ -45,7 +30,7 @@ Public Class DialogTests
                                             d.cheClose.Checked = True
                                             d.cheUnlock.Checked = True
                                             d.lblColor.BackColor = Color.Blue
-                                            OnColorDialogOK()
+                                            Harness.OnDialog(Of Form)(Sub(c) ClickButton(c, "OK"))
                                             d.cboColor.SelectedIndex = 1
                                             d.btnOK.PerformClick()
                                         End Sub)
@@ -293,15 +278,15 @@ Public Class DialogTests
                 h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
                 Harness.OnDialog(Of frmParts)(Sub(d)
                                                   shown = d.lblSizeOldText.Text
-                                                  d.txtWidth.Text = (s0.Width + 200).ToString
-                                                  d.txtHeight.Text = (s0.Height + 100).ToString
+                                                  d.txtWidth.Text = (s0.Width + 200.5).ToString
+                                                  d.txtHeight.Text = (s0.Height + 100.25).ToString
                                                   d.radABR.Checked = True
                                                   d.btnOK.PerformClick()
                                               End Sub)
                 h.F.mnuParts.PerformClick()
                 Assert.Equal(s0.Width & "×" & s0.Height, shown)
-                Assert.Equal(New SizeF(s0.Width + 200, s0.Height + 100), Siz(h))
-                Assert.Equal(New PointF(220, 130), h.Figs(0).O)
+                Assert.Equal(New SizeF(s0.Width + 200.5F, s0.Height + 100.25F), Siz(h))
+                Assert.Equal(New PointF(220.5F, 130.25F), h.Figs(0).O)
                 shown = Siz(h).ToString
             End Using
             Using h As New Harness()

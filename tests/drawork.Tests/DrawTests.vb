@@ -192,10 +192,12 @@ Public Class DrawTests
             h.DrawBox(h.F.radModeRectangle, 23, 37, 61, 77)
             Assert.Equal(New PointF(23, 37), h.Figs(0).O)
             h.F.cheGridFit.Checked = True
+            h.Click(40, 50)
 
             h.F.cboZoom.SelectedIndex = 1
             Harness.Scroll(h.F.vscrMain, 250)
             Harness.Scroll(h.F.hscrMain, 77)
+            Assert.Equal(h.HandleAt(23, 37), CType(h.GetF("lblPlace"), Label())(0).Location)
             Dim ofs As Point = CType(h.GetF("picOffset"), Point)
             Assert.Equal(2.0F, CSng(h.GetF("zmpower")))
             Assert.Equal(New Point(128 - 77, 128 - 250), ofs)
@@ -213,6 +215,20 @@ Public Class DrawTests
             Assert.True(Ink(h, 108, 204))
             Assert.True(Ink(h, 61, 77))
             Assert.False(Ink(h, 84, 180))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub HandlesFollowSheetOnResize()
+        Using h As New Harness()
+            h.F.Size = New Size(600, 600)
+            h.DrawBox(h.F.radModeRectangle, 40, 60, 120, 100)
+            h.Click(80, 80)
+            Dim before As Point = CType(h.GetF("picOffset"), Point)
+            h.F.Size = New Size(1000, 1000)
+            Application.DoEvents()
+            Assert.NotEqual(before, CType(h.GetF("picOffset"), Point))
+            Assert.Equal(h.HandleAt(40, 60), CType(h.GetF("lblPlace"), Label())(0).Location)
         End Using
     End Sub
 

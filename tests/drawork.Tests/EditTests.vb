@@ -49,13 +49,6 @@ Public Class EditTests
         Return a
     End Function
 
-    ''' <summary>Where SetSelPoint puts the handle of sheet point (x, y).</summary>
-    Private Shared Function HandleAt(ByVal h As Harness, ByVal x As Single, ByVal y As Single) As Point
-        Dim zm As Single = CSng(h.GetF("zmpower"))
-        Dim ofs As Point = CType(h.GetF("picOffset"), Point)
-        Return New Point(CInt(x * zm) + ofs.X - 2, CInt(y * zm) + ofs.Y - 2)
-    End Function
-
     <Fact>
     Public Sub SelectByClickCtrlPageDownAreaAndAll()
         Using h As New Harness()
@@ -219,10 +212,7 @@ Public Class EditTests
             h.Click(120, 30)
             h.F.mnuDelete.PerformClick()
             Assert.Equal({10.0F, 200.0F, 300.0F}, Array.ConvertAll(h.Figs, Function(f) f.O.X))
-            Dim par As Array = CType(h.GetF("Par"), Array)
-            Dim p As Object = par.GetValue(0)
-            Assert.Equal(1, CInt(p.GetType().GetField("SI").GetValue(p)))
-            Assert.Equal(2, CInt(p.GetType().GetField("PFNum").GetValue(p)))
+            Assert.Equal("[1,2]", h.Parts())
         End Using
     End Sub
 
@@ -288,7 +278,7 @@ Public Class EditTests
     End Sub
 
     <Fact>
-    Public Sub ToLinesConvertsEverySelectedFigureBesideAPie()
+    Public Sub ToLinesConvertsEverySelectedFigureAndAddsAPieLineOutsideTheLastGroup()
         Using h As New Harness()
             h.DrawBox(h.F.radModeRectangle, 100, 100, 150, 150)
             h.DrawBox(h.F.radModeEllipse, 200, 100, 300, 150)
@@ -299,9 +289,16 @@ Public Class EditTests
                                         End Sub)
             h.Click(250, 125)
             h.F.mnuFig.PerformClick()
+            h.DrawBox(h.F.radModeRectangle, 10, 10, 50, 50)
+            h.DrawBox(h.F.radModeRectangle, 100, 10, 150, 50)
+            h.Click(30, 30)
+            h.Key(Keys.ControlKey, True) : h.Click(120, 30) : h.Key(Keys.ControlKey, False)
+            h.F.mnuGroupN.PerformClick()
             h.F.mnuAll.PerformClick()
             h.F.mnuToLine.PerformClick()
-            Assert.Equal({clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FLINE}, Array.ConvertAll(h.Figs, Function(f) f.FKind))
+            Assert.All(h.Figs, Sub(f) Assert.Equal(clsFigure.EFKIND.FLINE, f.FKind))
+            Assert.Equal(5, h.Figs.Length)
+            Assert.Equal("[2,2]", h.Parts())
         End Using
     End Sub
 
@@ -332,7 +329,7 @@ Public Class EditTests
             h.Key(Keys.ControlKey, False)
             h.F.mnuOrderFront.PerformClick()
             Dim f As clsFigure = h.Figs(Sel(h)(0))
-            Assert.Equal(HandleAt(h, f.O.X + f.U.X, f.O.Y + f.V.Y), CType(h.GetF("lblPlace"), Label())(4).Location)
+            Assert.Equal(h.HandleAt(f.O.X + f.U.X, f.O.Y + f.V.Y), CType(h.GetF("lblPlace"), Label())(4).Location)
         End Using
     End Sub
 

@@ -2,22 +2,14 @@ Public Class ExportTests
 
     ''' <summary>Types path into the next Mono save dialog and presses its Save button.</summary>
     Private Shared Sub OnSaveDialog(ByVal path As String)
-        Dim tmr As New Timer With {.Interval = 50}
-        AddHandler tmr.Tick, Sub()
-                                 For Each frm As Form In Application.OpenForms
-                                     If Not TypeOf frm Is frmMain AndAlso frm.Visible Then
-                                         tmr.Stop() : tmr.Dispose()
-                                         For Each c As Control In frm.Controls
-                                             If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
-                                         Next
-                                         For Each c As Control In frm.Controls
-                                             If TypeOf c Is Button AndAlso c.Text = "Save" Then CType(c, Button).PerformClick()
-                                         Next
-                                         Exit For
-                                     End If
-                                 Next
-                             End Sub
-        tmr.Start()
+        Harness.OnDialog(Of Form)(Sub(frm)
+                                      For Each c As Control In frm.Controls
+                                          If TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown Then c.Text = path
+                                      Next
+                                      For Each c As Control In frm.Controls
+                                          If TypeOf c Is Button AndAlso c.Text = "Save" Then CType(c, Button).PerformClick()
+                                      Next
+                                  End Sub)
     End Sub
 
     Private Shared Sub Lines(ByVal h As Harness, ByVal width As Single)
@@ -119,10 +111,7 @@ Public Class ExportTests
             Assert.Single(h.Figs)
             h.F.mnuPaste.PerformClick()
             Assert.Equal(3, h.Figs.Length)
-            Dim par() As mdlMain.TImport = CType(h.GetF("Par"), mdlMain.TImport())
-            Assert.Equal(1, CInt(h.GetF("ParNum")))
-            Assert.Equal(1, par(0).SI)
-            Assert.Equal(2, par(0).PFNum)
+            Assert.Equal("[1,2]", h.Parts())
             h.Click(300, 300)
             h.Click(h.Figs(2).Center.X, h.Figs(2).Center.Y)
             Assert.Equal(2, h.SelNum)
@@ -130,6 +119,32 @@ Public Class ExportTests
             h.F.mnuPaste.PerformClick()
             Assert.Equal(3, h.Figs.Length)
             Assert.Equal(0, h.SelNum)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CopyPasteKeepsEveryGroupStartingAtOneFigure()
+        Using h As New Harness()
+            h.F.radModeFunc.Checked = True
+            h.Click(100, 100)
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboFuncZoomX.Text = "10" : d.cboFuncZoomY.Text = "10"
+                                            d.cboTDomStart.Text = "-5" : d.cboTDomEnd.Text = "5"
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(200, 200)
+            h.DrawBox(h.F.radModeRectangle, 300, 100, 350, 150)
+            h.Click(150, 150)
+            h.Key(Keys.ControlKey, True) : h.Click(320, 120) : h.Key(Keys.ControlKey, False)
+            h.F.mnuGroupN.PerformClick()
+            Assert.Equal("[0,2][0,3]", h.Parts())
+            h.F.mnuCopy.PerformClick()
+            h.Mouse("Move", 50, 250)
+            h.F.mnuPaste.PerformClick()
+            Assert.Equal("[0,2][0,3][3,2][3,3]", h.Parts())
+            ' Ungrouped, the pasted graph still owns its line.
+            h.F.mnuGroupR.PerformClick()
+            Assert.Equal("[0,2][0,3][3,2]", h.Parts())
         End Using
     End Sub
 

@@ -27,14 +27,6 @@ Public Class FileTests
         Return fn
     End Function
 
-    Private Shared Function ParOf(ByVal h As Harness) As mdlMain.TImport()
-        Dim n As Integer = CInt(h.GetF("ParNum"))
-        Dim a() As mdlMain.TImport = CType(h.GetF("Par"), mdlMain.TImport())
-        If n = 0 Then Return New mdlMain.TImport() {}
-        ReDim Preserve a(n - 1)
-        Return a
-    End Function
-
     <Fact>
     Public Sub SaveNewOpenRoundTripsEachKind()
         Using h As New Harness()
@@ -66,8 +58,7 @@ Public Class FileTests
             Assert.Equal(f(3).FontKind, g(3).FontKind) : Assert.Equal(New PointF(2, 1.5), g(3).Zoom)
             Assert.Equal("t;t*t/4", g(4).TStr) : Assert.Equal(f(4).DomainS, g(4).DomainS) : Assert.Equal(f(4).Scale, g(4).Scale)
             Assert.Equal(f(4).FuncCenter, g(4).FuncCenter) : Assert.Equal(f(5).PNum, g(5).PNum)
-            Dim p As mdlMain.TImport = Assert.Single(ParOf(h))
-            Assert.Equal(4, p.SI) : Assert.Equal(2, p.PFNum)
+            Assert.Equal("[4,2]", h.Parts())
             ' saving what was read writes the same file
             Assert.Equal(File.ReadAllText(fn), File.ReadAllText(Save(h)))
         End Using
@@ -85,7 +76,7 @@ Public Class FileTests
             h.SetF("dirty", False)
             h.Run("SetNewOpen", fn)
             Assert.Equal(New SizeF(210.5F, 297.25F), CType(h.GetF("Siz"), SizeF))
-            Assert.Empty(ParOf(h))
+            Assert.Equal("", h.Parts())
             h.DrawBox(h.F.radModeRectangle, 20, 30, 120, 80)
             h.Click(20, 50)
             Assert.Equal(1, h.SelNum)
@@ -107,9 +98,7 @@ Public Class FileTests
             Assert.Equal(New clsFigure.EFKIND() {clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE},
                          Array.ConvertAll(h.Figs, Function(x) x.FKind))
             Assert.Equal(New PointF(140, 30), h.Figs(2).O)
-            Dim p() As mdlMain.TImport = ParOf(h)
-            Assert.Equal(2, p.Length)
-            Assert.Equal(New Integer() {1, 2, 1, 2}, New Integer() {p(0).SI, p(0).PFNum, p(1).SI, p(1).PFNum})
+            Assert.Equal("[1,2][1,2]", h.Parts())
             Assert.Equal(400.0F, CType(h.GetF("Siz"), SizeF).Width)
         End Using
     End Sub
@@ -143,17 +132,15 @@ Public Class FileTests
             Assert.True(g(2).GetFigRegionPath().PointCount > 0)
             Assert.Equal("Old text", g(3).TStr) : Assert.Equal(12.0F, g(3).FontSize)
             Assert.Equal(0.0F, g(3).U.X) : Assert.True(g(3).U.Y < 0) : Assert.Equal(New PointF(-1, 1), g(3).Zoom)
-            Dim p As mdlMain.TImport = Assert.Single(ParOf(h))
-            Assert.Equal(New Integer() {1, 2}, New Integer() {p.SI, p.PFNum})
+            Assert.Equal("[1,2]", h.Parts())
             h.Run("LoadFig", fn, True)
             Assert.Equal(10, h.Figs.Length)
-            Dim q() As mdlMain.TImport = ParOf(h)
-            Assert.Equal(New Integer() {1, 2, 5, 5, 6, 2}, New Integer() {q(0).SI, q(0).PFNum, q(1).SI, q(1).PFNum, q(2).SI, q(2).PFNum})
+            Assert.Equal("[1,2][5,5][6,2]", h.Parts())
             Assert.Equal(New PointF(0.2, 0.2), h.Figs(6).RoundRate)
             Assert.True(h.Figs(7).GetFigRegionPath().PointCount > 0)
             File.WriteAllText(fn, "300,200,0" & vbCrLf)
             h.Run("SetNewOpen", fn)
-            Assert.Empty(h.Figs) : Assert.Empty(ParOf(h))
+            Assert.Empty(h.Figs) : Assert.Equal("", h.Parts())
         End Using
     End Sub
 
@@ -168,6 +155,21 @@ Public Class FileTests
             Assert.Equal(New PointF(0, 40), e.V)
             Assert.True(e.GetFigRegionPath().PointCount > 0)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub Version2CommandFontTextOpensAsCommandText()
+        Dim fn As String = Harness.TempFile("dpr")
+        File.WriteAllText(fn, "DataVersion 2" & vbCrLf & "400 400" & vbCrLf & "1" & vbCrLf & "4" & vbCrLf & "50 50 1 0 0 1" & vbCrLf & "0" & vbCrLf &
+                          "x^{2}" & vbCrLf & "40 17" & vbCrLf & "1 1" & vbCrLf & "255" & vbCrLf & "0" & vbCrLf)
+        Using h As New Harness()
+            h.Run("SetNewOpen", fn)
+            Dim w As clsFigure = Assert.Single(h.Figs)
+            ' font 17 was the command font before version 3, as &H27 was before version 5
+            Assert.Equal(clsPSFont.EFONT.Times_R, w.FontKind)
+            Assert.True(w.UseCommand)
+        End Using
+        File.Delete(fn)
     End Sub
 
     <Fact>
@@ -202,9 +204,8 @@ Public Class FileTests
         ' the program as built in src (its copy here loads other library versions)
         Dim exe As String = Path.GetFullPath(Path.Combine(Path.GetDirectoryName(New Uri(GetType(FileTests).Assembly.CodeBase).LocalPath), "../../../../../src/bin/Debug/net48/drawork.exe"))
         Dim ini As String = Path.Combine(Path.GetDirectoryName(exe), "drawork.ini")
-        Dim saved() As Byte = If(File.Exists(ini), File.ReadAllBytes(ini), Nothing)
         Dim psi As New System.Diagnostics.ProcessStartInfo("mono", """" & exe & """ """ & fn & """") With {.UseShellExecute = False}
-        Using p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
+        Using ik As New IniKeep(ini), p As System.Diagnostics.Process = System.Diagnostics.Process.Start(psi)
             ' the program opens the file and remembers its folder in drawork.ini
             Dim t As DateTime = DateTime.Now.AddSeconds(30)
             While Not (File.Exists(ini) AndAlso File.ReadAllText(ini).Contains("Dir_dpr=" & dir)) AndAlso DateTime.Now < t AndAlso Not p.HasExited
@@ -212,7 +213,6 @@ Public Class FileTests
             End While
             Dim ok As Boolean = File.Exists(ini) AndAlso File.ReadAllText(ini).Contains("Dir_dpr=" & dir)
             If Not p.HasExited Then p.Kill() : p.WaitForExit()
-            If saved IsNot Nothing Then File.WriteAllBytes(ini, saved)
             Assert.True(ok)
         End Using
     End Sub

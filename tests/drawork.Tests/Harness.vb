@@ -83,20 +83,38 @@ Friend Class Harness
         F.radModeArea.Checked = True
     End Sub
 
-    ''' <summary>Runs act on the next modal dialog of type T once it shows.</summary>
+    ''' <summary>Runs act on the next modal dialog of type T once it shows (the newest form of T open).</summary>
     Public Shared Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
         Dim tmr As New Timer With {.Interval = 50}
         AddHandler tmr.Tick, Sub()
+                                 Dim top As T = Nothing
                                  For Each frm As Form In Application.OpenForms
-                                     If TypeOf frm Is T AndAlso frm.Visible Then
-                                         tmr.Stop() : tmr.Dispose()
-                                         act(CType(frm, T))
-                                         Exit For
-                                     End If
+                                     If TypeOf frm Is T AndAlso frm.Visible Then top = CType(frm, T)
                                  Next
+                                 If top IsNot Nothing Then
+                                     tmr.Stop() : tmr.Dispose()
+                                     act(top)
+                                 End If
                              End Sub
         tmr.Start()
     End Sub
+
+    ''' <summary>The parts (groups) as [first figure,figure count]...</summary>
+    Public Function Parts() As String
+        Dim par() As mdlMain.TImport = CType(GetF("Par"), mdlMain.TImport())
+        Dim s As String = ""
+        For i As Integer = 0 To CInt(GetF("ParNum")) - 1
+            s &= "[" & par(i).SI & "," & par(i).PFNum & "]"
+        Next
+        Return s
+    End Function
+
+    ''' <summary>Where SetSelPoint puts the handle of sheet point (x, y).</summary>
+    Public Function HandleAt(ByVal x As Single, ByVal y As Single) As Point
+        Dim zm As Single = CSng(GetF("zmpower"))
+        Dim ofs As Point = CType(GetF("picOffset"), Point)
+        Return New Point(CInt(x * zm) + ofs.X - 2, CInt(y * zm) + ofs.Y - 2)
+    End Function
 
     ''' <summary>Moves a scroll bar as a user does, raising its Scroll event.</summary>
     Public Shared Sub Scroll(ByVal s As ScrollBar, ByVal v As Integer)
@@ -116,12 +134,16 @@ Friend Class Harness
     End Sub
 End Class
 
-''' <summary>Puts drawork.ini back as it was, since the tests share it with every run.</summary>
+''' <summary>Puts drawork.ini (the test host's, or the one given) back as it was, since the tests share it with every run.</summary>
 Friend Class IniKeep
     Implements IDisposable
     Public Shared ReadOnly IniPath As String = Path.Combine(Application.StartupPath, "drawork.ini")
-    Private ReadOnly bytes() As Byte = If(File.Exists(IniPath), File.ReadAllBytes(IniPath), Nothing)
+    Private ReadOnly ini As String, bytes() As Byte
+    Public Sub New(Optional ByVal iniFile As String = Nothing)
+        ini = If(iniFile, IniPath)
+        If File.Exists(ini) Then bytes = File.ReadAllBytes(ini)
+    End Sub
     Public Sub Dispose() Implements IDisposable.Dispose
-        If bytes Is Nothing Then File.Delete(IniPath) Else File.WriteAllBytes(IniPath, bytes)
+        If bytes Is Nothing Then File.Delete(ini) Else File.WriteAllBytes(ini, bytes)
     End Sub
 End Class
