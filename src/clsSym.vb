@@ -3,29 +3,26 @@
 ''' </summary>
 Public Class clsSym
 
-    'コマンド名 → Symbol フォントの文字コード
-    Private Shared ReadOnly SymCode As New Dictionary(Of String, Integer) From {
-        {"alpha", &H61}, {"beta", &H62}, {"gamma", &H67}, {"delta", &H64}, {"epsilon", &H65}, {"zeta", &H7A},
-        {"eta", &H68}, {"theta", &H71}, {"iota", &H69}, {"kappa", &H6B}, {"lambda", &H6C}, {"mu", &H6D},
-        {"nu", &H6E}, {"xi", &H78}, {"pi", &H70}, {"rho", &H72}, {"sigma", &H73}, {"tau", &H74},
-        {"upsilon", &H75}, {"phi", &H66}, {"chi", &H63}, {"psi", &H79}, {"omega", &H77},
-        {"vartheta", &H4A}, {"varpi", &H76}, {"varsigma", &H56}, {"varphi", &H6A},
-        {"Gamma", &H47}, {"Delta", &H44}, {"Theta", &H51}, {"Lambda", &H4C}, {"Xi", &H58}, {"Pi", &H50},
-        {"Sigma", &H53}, {"Upsilon", &HA1}, {"Phi", &H46}, {"Psi", &H59}, {"Omega", &H57},
-        {"pm", &HB1}, {"times", &HB4}, {"div", &HB8}, {"cap", &HC7}, {"cup", &HC8}, {"vee", &HDA},
-        {"wedge", &HD9}, {"oplus", &HC5}, {"otimes", &HC4}, {"cdot", &HD7}, {"bullet", &HB7}, {"ast", &H2A},
-        {"le", &HA3}, {"leq", &HA3}, {"ge", &HB3}, {"geq", &HB3}, {"subset", &HCC}, {"subseteq", &HCD},
-        {"supset", &HC9}, {"supseteq", &HCA}, {"in", &HCE}, {"notin", &HCF}, {"ni", &H27},
-        {"equiv", &HBA}, {"approx", &HBB}, {"cong", &H40}, {"neq", &HB9}, {"ne", &HB9}, {"propto", &HB5},
-        {"perp", &H5E}, {"sim", &H7E}, {"mid", &H7C},
-        {"leftarrow", &HAC}, {"uparrow", &HAD}, {"rightarrow", &HAE}, {"to", &HAE}, {"downarrow", &HAF},
-        {"leftrightarrow", &HAB}, {"Leftarrow", &HDC}, {"Uparrow", &HDD}, {"Rightarrow", &HDE},
-        {"Downarrow", &HDF}, {"Leftrightarrow", &HDB},
-        {"Re", &HC2}, {"Im", &HC1}, {"aleph", &HC0}, {"wp", &HC3}, {"partial", &HB6}, {"infty", &HA5},
-        {"angle", &HD0}, {"nabla", &HD1}, {"forall", &H22}, {"exists", &H24}, {"emptyset", &HC6},
-        {"neg", &HD8}, {"lnot", &HD8}, {"prime", &HA2}, {"ldots", &HBC}, {"therefore", &H5C}, {"surd", &HD6},
-        {"sum", &HE5}, {"prod", &HD5}, {"int", &HF2}, {"langle", &HE1}, {"rangle", &HF1}, {"lozenge", &HE0},
-        {"clubsuit", &HA7}, {"diamondsuit", &HA8}, {"heartsuit", &HA9}, {"spadesuit", &HAA}}
+    'コマンド名と、同じ順にその Symbol フォントの文字コード
+    Private Shared ReadOnly SymName() As String = {
+        "alpha", "beta", "gamma", "delta", "epsilon", "zeta", "eta", "theta", "iota", "kappa", "lambda",
+        "mu", "nu", "xi", "pi", "rho", "sigma", "tau", "upsilon", "phi", "chi", "psi", "omega", "vartheta",
+        "varpi", "varsigma", "varphi", "Gamma", "Delta", "Theta", "Lambda", "Xi", "Pi", "Sigma", "Upsilon",
+        "Phi", "Psi", "Omega", "pm", "times", "div", "cap", "cup", "vee", "wedge", "oplus", "otimes",
+        "cdot", "bullet", "ast", "le", "leq", "ge", "geq", "subset", "subseteq", "supset", "supseteq", "in",
+        "notin", "ni", "equiv", "approx", "cong", "neq", "ne", "propto", "perp", "sim", "mid", "leftarrow",
+        "uparrow", "rightarrow", "to", "downarrow", "leftrightarrow", "Leftarrow", "Uparrow", "Rightarrow",
+        "Downarrow", "Leftrightarrow", "Re", "Im", "aleph", "wp", "partial", "infty", "angle", "nabla",
+        "forall", "exists", "emptyset", "neg", "lnot", "prime", "ldots", "therefore", "surd", "sum", "prod",
+        "int", "langle", "rangle", "lozenge", "clubsuit", "diamondsuit", "heartsuit", "spadesuit"}
+    Private Shared ReadOnly SymCode() As Integer = {
+        &H61, &H62, &H67, &H64, &H65, &H7A, &H68, &H71, &H69, &H6B, &H6C, &H6D, &H6E, &H78, &H70, &H72,
+        &H73, &H74, &H75, &H66, &H63, &H79, &H77, &H4A, &H76, &H56, &H6A, &H47, &H44, &H51, &H4C, &H58,
+        &H50, &H53, &HA1, &H46, &H59, &H57, &HB1, &HB4, &HB8, &HC7, &HC8, &HDA, &HD9, &HC5, &HC4, &HD7,
+        &HB7, &H2A, &HA3, &HA3, &HB3, &HB3, &HCC, &HCD, &HC9, &HCA, &HCE, &HCF, &H27, &HBA, &HBB, &H40,
+        &HB9, &HB9, &HB5, &H5E, &H7E, &H7C, &HAC, &HAD, &HAE, &HAE, &HAF, &HAB, &HDC, &HDD, &HDE, &HDF,
+        &HDB, &HC2, &HC1, &HC0, &HC3, &HB6, &HA5, &HD0, &HD1, &H22, &H24, &HC6, &HD8, &HD8, &HA2, &HBC,
+        &H5C, &HD6, &HE5, &HD5, &HF2, &HE1, &HF1, &HE0, &HA7, &HA8, &HA9, &HAA}
 
     '通常フォント(立体)で名前をそのまま書く関数名
     Private Shared ReadOnly FuncName() As String = {
@@ -33,18 +30,14 @@ Public Class clsSym
         "gcd", "hom", "inf", "ker", "lg", "lim", "liminf", "limsup", "ln", "log", "max", "min", "Pr", "sec",
         "sin", "sinh", "sup", "tan", "tanh"}
 
-    ''' <summary>
-    ''' Returns what a command writes: for a symbol (sym = True) the Symbol font code, as the
-    ''' character itself below &amp;H80 and as a PostScript octal escape (\ooo) from &amp;H80 and for the
-    ''' backslash, so the EPS gets the byte whatever the encoding; for a function name the name.
-    ''' Nothing when the command is unknown.
-    ''' </summary>
+    '記号なら sym = True で Symbol の文字(&H80 以上と \ は EPS にそのバイトが出るよう 8進表記 \ooo)、
+    '関数名なら名前そのもの、未知のコマンドなら Nothing を返す
     Public Shared Function GetCommandStr(ByVal name As String, ByRef sym As Boolean) As String
-        Dim code As Integer
-        sym = SymCode.TryGetValue(name, code)
+        Dim n As Integer = Array.IndexOf(SymName, name)
+        sym = n >= 0
         If sym Then
-            If code < &H80 AndAlso code <> &H5C Then Return ChrW(code).ToString
-            Return "\" & Convert.ToString(code, 8)
+            If SymCode(n) < &H80 And SymCode(n) <> &H5C Then Return ChrW(SymCode(n)).ToString
+            Return "\" & Convert.ToString(SymCode(n), 8)
         End If
         If Array.IndexOf(FuncName, name) >= 0 Then Return name
         Return Nothing
@@ -52,7 +45,19 @@ Public Class clsSym
 
     '8進表記(\ooo)を文字に戻す(画面表示用)
     Public Shared Function DecodeStr(ByVal str As String) As String
-        Return System.Text.RegularExpressions.Regex.Replace(str, "\\([0-7]{3})", Function(m) ChrW(Convert.ToInt32(m.Groups(1).Value, 8)).ToString)
+        Dim r As String = ""
+        Dim o As String
+        Dim i As Integer = 0
+        Do While i < str.Length
+            o = ""
+            If i + 3 < str.Length Then o = str.Substring(i, 4)
+            If o Like "\[0-7][0-7][0-7]" Then
+                r &= ChrW(Convert.ToInt32(o.Substring(1), 8)) : i += 4
+            Else
+                r &= str(i) : i += 1
+            End If
+        Loop
+        Return r
     End Function
 
     '日本語など ASCII 以外の文字を含むなら True

@@ -25,6 +25,15 @@ Partial Public Class frmMain
         Public Rise As Single      '基準線からの持ち上げ
         Public One As Boolean      '次の1文字(1コマンド)だけに効く
     End Structure
+    'GetWordData の組み立て中の状態
+    Private Structure TWordLayout
+        Public W() As TWord, N As Integer           '断片とその数
+        Public St() As TWordState, D As Integer     '読み取り状態の積み重ねとその深さ
+        Public Buf As String, Kind As clsPSFont.EFONT, Siz, Rise As Single '書きかけの断片とその書体・大きさ・持ち上げ
+        Public X, Y, Bw As Single                   '行内の送り、行の上端、全体の幅
+        Public LineTop As Integer                   '今の行の最初の断片
+        Public Font As clsPSFont.EFONT, Asc, Desc As Single '元の書体と、その基準線より上と下の高さ
+    End Structure
 
     ''' <summary>
     ''' Draws a text figure at s, turned by the unit vectors of u and v and stretched by zoom, and
@@ -34,6 +43,7 @@ Partial Public Class frmMain
         Dim dw() As TWord = Nothing
         Dim dr As Integer
         Dim bx As SizeF
+        Dim t As String
         Dim eu As New PointF(u.X / AbsVector(u), u.Y / AbsVector(u))
         Dim ev As New PointF(v.X / AbsVector(v), v.Y / AbsVector(v))
 
@@ -49,8 +59,10 @@ Partial Public Class frmMain
         End Using
         For i As Integer = 0 To dr - 1
             '文字の輪郭を塗る(縦横の倍率が違っても送り幅が字形に合う)
+            t = dw(i).Str
+            If dw(i).Kind = clsPSFont.EFONT.Symbol Then t = clsSym.DecodeStr(t)
             Using gp As New System.Drawing.Drawing2D.GraphicsPath
-                gp.AddString(If(dw(i).Kind = clsPSFont.EFONT.Symbol, clsSym.DecodeStr(dw(i).Str), dw(i).Str), dw(i).Fnt.FontFamily, CInt(dw(i).Fnt.Style), dw(i).Fnt.Size, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
+                gp.AddString(t, dw(i).Fnt.FontFamily, CInt(dw(i).Fnt.Style), dw(i).Fnt.Size, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
                 g.FillPath(br, gp)
             End Using
             dw(i).Fnt.Dispose()
@@ -59,154 +71,163 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Lays the text out into pieces of one font each, in figure units (points: a piece of size
-    ''' Siz has an em of Siz units), from the top left of the text box, whose size comes back in br.
-    ''' Ofs is the piece's box (left, top, advance, ascent + descent), Rect its measured size with
-    ''' Rect.X the offset of the PostScript origin from Ofs.X, and BL the offset of that origin (the
-    ''' baseline) below Ofs.Y; vertical fonts have it at the top centre. Without useCommand the whole
-    ''' text is one piece. Symbol pieces hold codes as clsSym.GetCommandStr gives them. There is
-    ''' always at least one piece. o is not needed.
+    ''' Lays the text out into pieces of one font each, in figure units from the top left of the
+    ''' text box, whose size comes back in br. Ofs is a piece's box, Rect its measured size (Rect.X:
+    ''' the PostScript origin right of Ofs.X), BL the baseline below Ofs.Y. o is not needed.
     ''' </summary>
     Private Sub GetWordData(ByVal g As Graphics, ByRef dw() As TWord, ByRef dr As Integer, ByRef br As SizeF, ByVal tStr As String, ByVal o As PointF, ByVal fontKind As clsPSFont.EFONT, ByVal fontSize As Single, ByVal useCommand As Boolean)
-        Dim pcs As New List(Of TWord)
-        Dim st As New Stack(Of TWordState)
-        Dim s As String = If(tStr, "")
+        Dim L As New TWordLayout
+        Dim s As String = tStr
         Dim i As Integer = 0
-        Dim buf As String = ""                  '書きかけの断片とその書体・大きさ・持ち上げ
-        Dim bk As clsPSFont.EFONT = fontKind
-        Dim bs As Single = fontSize
-        Dim bRise As Single = 0.0!
-        Dim x, y, bw As Single                  '行内の送り、行の上端、全体の幅
-        Dim lineTop As Integer = 0              '今の行の最初の断片
-        Dim baseAsc, baseDesc As Single
         Dim inMath As Boolean                   '$..$ の中
 
+        If s Is Nothing Then s = ""
         '測るときと拡大して描くときの幅をそろえる
         g.TextRenderingHint = System.Drawing.Text.TextRenderingHint.AntiAlias
-        GetWordFont(fontKind, fontSize, baseAsc, baseDesc).Dispose()
-        st.Push(New TWordState With {.Siz = fontSize})
-
-        Dim flush As Action(Of Boolean) =
-            Sub(force As Boolean)
-                If buf = "" AndAlso Not force Then Exit Sub
-                Dim w As New TWord
-                Dim asc, desc As Single
-                w.Str = buf : w.Kind = bk : w.Siz = bs
-                w.Fnt = GetWordFont(bk, bs, asc, desc)
-                w.SF = New StringFormat(StringFormat.GenericTypographic)
-                w.SF.FormatFlags = w.SF.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
-                If bk = clsPSFont.EFONT.Ryumin_V OrElse bk = clsPSFont.EFONT.Gothic_V Then
-                    w.SF.FormatFlags = w.SF.FormatFlags Or StringFormatFlags.DirectionVertical
-                End If
-                Dim sz As SizeF = g.MeasureString(If(bk = clsPSFont.EFONT.Symbol, clsSym.DecodeStr(buf), buf), w.Fnt, PointF.Empty, w.SF)
-                If (w.SF.FormatFlags And StringFormatFlags.DirectionVertical) <> 0 Then
-                    asc = sz.Height : desc = 0.0!
-                    w.Rect = New RectangleF(sz.Width / 2.0!, 0.0!, sz.Width, sz.Height)
-                Else
-                    w.Rect = New RectangleF(0.0!, 0.0!, sz.Width, sz.Height)
-                    w.BL = asc
-                End If
-                'Y は行の基準線から。行を閉じるときに基準線の位置を足す
-                w.Ofs = New RectangleF(x, -bRise - asc, sz.Width, asc + desc)
-                x += sz.Width
-                pcs.Add(w)
-                buf = ""
-            End Sub
-        Dim endLine As Action =
-            Sub()
-                flush(False)
-                Dim a, d As Single
-                If lineTop = pcs.Count Then a = baseAsc : d = baseDesc '空の行
-                For j As Integer = lineTop To pcs.Count - 1
-                    a = Math.Max(a, -pcs(j).Ofs.Y)
-                    d = Math.Max(d, pcs(j).Ofs.Bottom)
-                Next
-                For j As Integer = lineTop To pcs.Count - 1
-                    Dim w As TWord = pcs(j)
-                    w.Ofs.Y += y + a
-                    pcs(j) = w
-                Next
-                y += a + d : bw = Math.Max(bw, x) : x = 0.0! : lineTop = pcs.Count
-            End Sub
-        Dim put As Action(Of String, Boolean, Boolean) =
-            Sub(t As String, italic As Boolean, sym As Boolean)
-                Dim ws As TWordState = st.Peek()
-                Dim k As clsPSFont.EFONT = If(sym, clsPSFont.EFONT.Symbol, GetWordKind(fontKind, ws.Bold, italic))
-                If k <> bk OrElse ws.Siz <> bs OrElse ws.Rise <> bRise Then
-                    flush(False)
-                    bk = k : bs = ws.Siz : bRise = ws.Rise
-                End If
-                buf &= t
-                Do While st.Count > 1 AndAlso st.Peek().One
-                    st.Pop()
-                Loop
-            End Sub
-        Dim push As Action(Of TWordState) =
-            Sub(ns As TWordState)
-                '直後が { ならその組の終わりまで、でなければ次の1文字だけに効く
-                ns.One = Not (i < s.Length AndAlso s(i) = "{"c)
-                If Not ns.One Then i += 1
-                st.Push(ns)
-            End Sub
+        L.Buf = "" : L.Kind = fontKind : L.Siz = fontSize : L.Font = fontKind
+        GetWordFont(fontKind, fontSize, L.Asc, L.Desc).Dispose()
+        ReDim L.St(0)
+        L.St(0).Siz = fontSize
+        L.D = 1
 
         If Not useCommand Then
-            buf = s
+            L.Buf = s
         Else
             Do While i < s.Length
                 Dim c As Char = s(i)
-                Dim ns As TWordState = st.Peek()
+                Dim ns As TWordState = L.St(L.D - 1)
                 i += 1
                 Select Case c
                     Case "$"c
                         inMath = Not inMath
                     Case "{"c
                         ns.One = False
-                        st.Push(ns)
+                        ReDim Preserve L.St(L.D)
+                        L.St(L.D) = ns : L.D += 1
                     Case "}"c
-                        If st.Count > 1 Then st.Pop()
-                        Do While st.Count > 1 AndAlso st.Peek().One
-                            st.Pop()
+                        If L.D > 1 Then L.D -= 1
+                        Do While L.D > 1 And L.St(L.D - 1).One
+                            L.D -= 1
                         Loop
                     Case "^"c, "_"c
-                        ns.Rise += If(c = "^"c, 0.4!, -0.2!) * ns.Siz
+                        If c = "^"c Then ns.Rise += 0.4! * ns.Siz Else ns.Rise -= 0.2! * ns.Siz
                         ns.Siz *= 0.7!
-                        push(ns)
+                        PushWord(L, ns, s, i)
                     Case "\"c
                         '英字の続くかぎりがコマンド名、ほかは次の1文字(\\ は改行)
                         Dim j As Integer = i
-                        Do While j < s.Length AndAlso s(j) Like "[A-Za-z]"
+                        Do While j < s.Length
+                            If Not s(j) Like "[A-Za-z]" Then Exit Do
                             j += 1
                         Loop
-                        If j = i AndAlso j < s.Length Then j += 1
+                        If j = i And j < s.Length Then j += 1
                         Dim nm As String = s.Substring(i, j - i)
                         i = j
                         '後ろの空白1つは区切り
-                        If (nm = "\" OrElse nm Like "[A-Za-z]*") AndAlso i < s.Length AndAlso s(i) = " "c Then i += 1
+                        If i < s.Length Then
+                            If (nm = "\" Or nm Like "[A-Za-z]*") And s(i) = " "c Then i += 1
+                        End If
                         If nm = "\" Then
-                            endLine()
+                            EndWordLine(g, L)
                         ElseIf nm = "textbf" Then
                             ns.Bold = True
-                            push(ns)
+                            PushWord(L, ns, s, i)
                         Else
                             Dim sym As Boolean
                             Dim t As String = clsSym.GetCommandStr(nm, sym)
                             '未知のコマンドはそのまま、\{ \$ などは記号そのもの
-                            If t Is Nothing Then t = If(nm Like "[A-Za-z]*" OrElse nm = "", "\" & nm, nm)
-                            put(t, False, sym)
+                            If t Is Nothing Then
+                                t = nm
+                                If nm Like "[A-Za-z]*" Or nm = "" Then t = "\" & nm
+                            End If
+                            PutWord(g, L, t, False, sym)
                         End If
                     Case " "c
-                        If Not inMath Then put(" ", False, False)
+                        If Not inMath Then PutWord(g, L, " ", False, False)
                     Case Else
                         '数式中の英字は斜体(\textbf の中は立体の太字)
-                        put(c, inMath AndAlso Not ns.Bold AndAlso c Like "[A-Za-z]", False)
+                        PutWord(g, L, c, inMath And Not ns.Bold And c Like "[A-Za-z]", False)
                 End Select
             Loop
         End If
-        flush(pcs.Count = 0)
-        endLine()
-        dw = pcs.ToArray()
-        dr = pcs.Count
-        br = New SizeF(bw, y)
+        FlushWord(g, L, L.N = 0)
+        EndWordLine(g, L)
+        dw = L.W
+        dr = L.N
+        br = New SizeF(L.Bw, L.Y)
+    End Sub
+
+    '書きかけの断片を測って足す(force なら空でも足す)
+    Private Sub FlushWord(ByVal g As Graphics, ByRef L As TWordLayout, ByVal force As Boolean)
+        Dim w As New TWord
+        Dim asc, desc As Single
+        Dim t As String = L.Buf
+
+        If L.Buf = "" And Not force Then Exit Sub
+        w.Str = L.Buf : w.Kind = L.Kind : w.Siz = L.Siz
+        w.Fnt = GetWordFont(L.Kind, L.Siz, asc, desc)
+        w.SF = New StringFormat(StringFormat.GenericTypographic)
+        w.SF.FormatFlags = w.SF.FormatFlags Or StringFormatFlags.MeasureTrailingSpaces Or StringFormatFlags.NoWrap
+        If L.Kind = clsPSFont.EFONT.Ryumin_V Or L.Kind = clsPSFont.EFONT.Gothic_V Then
+            w.SF.FormatFlags = w.SF.FormatFlags Or StringFormatFlags.DirectionVertical
+        End If
+        If L.Kind = clsPSFont.EFONT.Symbol Then t = clsSym.DecodeStr(t)
+        Dim sz As SizeF = g.MeasureString(t, w.Fnt, PointF.Empty, w.SF)
+        If (w.SF.FormatFlags And StringFormatFlags.DirectionVertical) <> 0 Then
+            asc = sz.Height : desc = 0.0!
+            w.Rect = New RectangleF(sz.Width / 2.0!, 0.0!, sz.Width, sz.Height)
+        Else
+            w.Rect = New RectangleF(0.0!, 0.0!, sz.Width, sz.Height)
+            w.BL = asc
+        End If
+        'Y は行の基準線から。行を閉じるときに基準線の位置を足す
+        w.Ofs = New RectangleF(L.X, -L.Rise - asc, sz.Width, asc + desc)
+        L.X += sz.Width
+        ReDim Preserve L.W(L.N)
+        L.W(L.N) = w : L.N += 1
+        L.Buf = ""
+    End Sub
+
+    '行を閉じる: 行の断片を基準線にそろえて行の位置へ下ろす
+    Private Sub EndWordLine(ByVal g As Graphics, ByRef L As TWordLayout)
+        Dim a, d As Single
+
+        FlushWord(g, L, False)
+        If L.LineTop = L.N Then a = L.Asc : d = L.Desc '空の行
+        For j As Integer = L.LineTop To L.N - 1
+            a = Math.Max(a, -L.W(j).Ofs.Y)
+            d = Math.Max(d, L.W(j).Ofs.Bottom)
+        Next
+        For j As Integer = L.LineTop To L.N - 1
+            L.W(j).Ofs.Y += L.Y + a
+        Next
+        L.Y += a + d : L.Bw = Math.Max(L.Bw, L.X) : L.X = 0.0! : L.LineTop = L.N
+    End Sub
+
+    '文字列を今の状態の書体で足し、次の1文字だけに効く状態を外す
+    Private Sub PutWord(ByVal g As Graphics, ByRef L As TWordLayout, ByVal t As String, ByVal italic As Boolean, ByVal sym As Boolean)
+        Dim ws As TWordState = L.St(L.D - 1)
+        Dim k As clsPSFont.EFONT = clsPSFont.EFONT.Symbol
+
+        If Not sym Then k = GetWordKind(L.Font, ws.Bold, italic)
+        If k <> L.Kind Or ws.Siz <> L.Siz Or ws.Rise <> L.Rise Then
+            FlushWord(g, L, False)
+            L.Kind = k : L.Siz = ws.Siz : L.Rise = ws.Rise
+        End If
+        L.Buf &= t
+        Do While L.D > 1 And L.St(L.D - 1).One
+            L.D -= 1
+        Loop
+    End Sub
+
+    '状態を積む。直後が { ならその組の終わりまで、でなければ次の1文字だけに効く
+    Private Sub PushWord(ByRef L As TWordLayout, ByVal ns As TWordState, ByVal s As String, ByRef i As Integer)
+        ns.One = True
+        If i < s.Length Then
+            If s(i) = "{"c Then ns.One = False : i += 1
+        End If
+        ReDim Preserve L.St(L.D)
+        L.St(L.D) = ns : L.D += 1
     End Sub
 
     '書体と大きさからフォントを作り、基準線より上(asc)と下(desc)の高さを返す
@@ -224,12 +245,15 @@ Partial Public Class frmMain
         Dim top As Integer
         If n <= CInt(clsPSFont.EFONT.Times_BI) Then
             top = n - n Mod 4
-        ElseIf n >= CInt(clsPSFont.EFONT.AvantGarde_B) AndAlso n <= CInt(clsPSFont.EFONT.Palatino_BI) Then
+        ElseIf n >= CInt(clsPSFont.EFONT.AvantGarde_B) And n <= CInt(clsPSFont.EFONT.Palatino_BI) Then
             top = n - (n - CInt(clsPSFont.EFONT.AvantGarde_B)) Mod 4
         Else
             Return kind
         End If
-        Return CType(top + ((n - top) Or If(bold, 1, 0) Or If(italic, 2, 0)), clsPSFont.EFONT)
+        n -= top
+        If bold Then n = n Or 1
+        If italic Then n = n Or 2
+        Return CType(top + n, clsPSFont.EFONT)
     End Function
 #End Region
 
