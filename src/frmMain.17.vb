@@ -2,9 +2,6 @@ Partial Public Class frmMain
     Inherits Form
 
 #Region "PS文字列構造体"
-    ''' <summary>
-    ''' Value type: an element read from a list is a copy, so edits must be stored back.
-    ''' </summary>
     Private Structure TWord
         Public Str As String
         Public Kind As clsPSFont.EFONT

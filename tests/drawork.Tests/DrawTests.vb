@@ -80,17 +80,8 @@ Public Class DrawTests
     <Fact>
     Public Sub TextPlainAndWithCommands()
         Using ik As New IniKeep(), h As New Harness()
-            h.F.radModeWord.Checked = True
-            Harness.OnDialog(Of frmFig)(Sub(d)
-                                            d.cboWord.Text = "x2" : d.cheWordCommand.Checked = False
-                                            d.btnOK.PerformClick()
-                                        End Sub)
-            h.Click(40, 60)
-            Harness.OnDialog(Of frmFig)(Sub(d)
-                                            d.cboWord.Text = "x^{2}" : d.cheWordCommand.Checked = True
-                                            d.btnOK.PerformClick()
-                                        End Sub)
-            h.Click(40, 160)
+            h.DrawText(40, 60, "x2", False)
+            h.DrawText(40, 160, "x^{2}", True)
             Dim a As clsFigure = h.Figs(0), b As clsFigure = h.Figs(1)
             Assert.Equal(clsFigure.EFKIND.FWORD, a.FKind)
             Assert.Equal(New PointF(40, 60), a.O)

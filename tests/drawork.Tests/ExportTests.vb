@@ -225,13 +225,7 @@ Public Class ExportTests
     <Fact>
     Public Sub BitmapTextZoomedTwiceAcrossIsTwiceAsWide()
         Using ik As New IniKeep(), h As New Harness()
-            h.F.radModeWord.Checked = True
-            Harness.OnDialog(Of frmFig)(Sub(d)
-                                            d.cboWord.Text = "WWWW" : d.cheWordCommand.Checked = False
-                                            d.btnOK.PerformClick()
-                                        End Sub)
-            h.Click(40, 60)
-            h.F.radModeArea.Checked = True
+            h.DrawText(40, 60, "WWWW", False)
             Dim widths(1) As Integer
             For k As Integer = 0 To 1
                 h.Figs(0).Zoom = New PointF(k + 1, 1)
@@ -301,12 +295,7 @@ Public Class ExportTests
     <Fact>
     Public Sub EpsJapaneseTextIsShiftJisHex()
         Using ik As New IniKeep(), h As New Harness()
-            h.F.radModeWord.Checked = True
-            Harness.OnDialog(Of frmFig)(Sub(d)
-                                            d.cboWord.Text = "日本" : d.cheWordCommand.Checked = False
-                                            d.btnOK.PerformClick()
-                                        End Sub)
-            h.Click(40, 60)
+            h.DrawText(40, 60, "日本", False)
             h.Figs(0).FontKind = clsPSFont.EFONT.Ryumin_H
             Dim path As String = Harness.TempFile("eps")
             h.Run("SaveEps", path)

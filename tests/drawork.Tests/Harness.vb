@@ -83,6 +83,17 @@ Friend Class Harness
         F.radModeArea.Checked = True
     End Sub
 
+    ''' <summary>Puts a text figure at (x, y) through the figure dialog of mode 文字, then returns to mode 範囲.</summary>
+    Public Sub DrawText(ByVal x As Single, ByVal y As Single, ByVal text As String, ByVal command As Boolean)
+        F.radModeWord.Checked = True
+        OnDialog(Of frmFig)(Sub(d)
+                                d.cboWord.Text = text : d.cheWordCommand.Checked = command
+                                d.btnOK.PerformClick()
+                            End Sub)
+        Click(x, y)
+        F.radModeArea.Checked = True
+    End Sub
+
     ''' <summary>Runs act on the next modal dialog of type T once it shows (the newest form of T open).</summary>
     Public Shared Sub OnDialog(Of T As Form)(ByVal act As Action(Of T))
         Dim tmr As New Timer With {.Interval = 50}
