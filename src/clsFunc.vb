@@ -16,38 +16,11 @@ Public Class clsFunc
     Private Structure Item
         Public Kind As Integer
         Public Num As Double
-        Public Name As String
-        Public F1 As Func(Of Double, Double)
-        Public F2 As Func(Of Double, Double, Double)
+        Public Name As String       '変数名・演算子名・関数名
     End Structure
 
-    '単項演算子と1引数関数(記号のキーは単項演算子)
-    Private Shared ReadOnly Fn1 As New Dictionary(Of String, Func(Of Double, Double)) From {
-        {"-", Function(a) -a}, {"!", Function(a) B(a = 0)},
-        {"sin", AddressOf Math.Sin}, {"cos", AddressOf Math.Cos}, {"tan", AddressOf Math.Tan},
-        {"atan", AddressOf Math.Atan}, {"sinh", AddressOf Math.Sinh}, {"cosh", AddressOf Math.Cosh},
-        {"tanh", AddressOf Math.Tanh}, {"exp", AddressOf Math.Exp}, {"log", AddressOf Math.Log10},
-        {"ln", Function(a) Math.Log(a)}, {"sqrt", AddressOf Math.Sqrt}, {"abs", Function(a) Math.Abs(a)},
-        {"sgn", Function(a) If(Double.IsNaN(a), a, Math.Sign(a))},
-        {"floor", Function(a) Math.Floor(a)}, {"ceil", Function(a) Math.Ceiling(a)},
-        {"round", Function(a) Math.Round(a, MidpointRounding.AwayFromZero)}}   '四捨五入
-
-    '二項演算子と2引数関数
-    Private Shared ReadOnly Fn2 As New Dictionary(Of String, Func(Of Double, Double, Double)) From {
-        {"||", Function(a, c) B(a <> 0 OrElse c <> 0)}, {"&&", Function(a, c) B(a <> 0 AndAlso c <> 0)},
-        {"==", Function(a, c) B(a = c)}, {"!=", Function(a, c) B(a <> c)},
-        {"<", Function(a, c) B(a < c)}, {">", Function(a, c) B(a > c)},
-        {"<=", Function(a, c) B(a <= c)}, {">=", Function(a, c) B(a >= c)},
-        {"+", Function(a, c) a + c}, {"-", Function(a, c) a - c},
-        {"*", Function(a, c) a * c}, {"/", Function(a, c) a / c},
-        {"%", Function(a, c) a Mod c},                      '切り捨て剰余(fmod)
-        {"\", Function(a, c) Math.Truncate(a / c)},         '整数除算
-        {"^", AddressOf Math.Pow}, {"max", Function(a, c) Math.Max(a, c)}, {"min", Function(a, c) Math.Min(a, c)}}
-
-    '優先順位の低い順の二項演算子(長い記号を先に)
-    Private Shared ReadOnly Levels()() As String = {
-        New String() {"||"}, New String() {"&&"}, New String() {"==", "!="},
-        New String() {"<=", ">=", "<", ">"}, New String() {"+", "-"}, New String() {"*", "/", "%", "\"}}
+    '優先順位の低い順の二項演算子(空白区切り、長い記号を先に)
+    Private Shared ReadOnly Levels() As String = {"||", "&&", "== !=", "<= >= < >", "+ -", "* / % \"}
 
     Private ReadOnly mX() As Item   'x式(Nothing は構文エラー)
     Private ReadOnly mY() As Item   'y式
@@ -55,7 +28,8 @@ Public Class clsFunc
     '構文解析の作業領域
     Private mSrc As String
     Private mPos As Integer
-    Private mOut As List(Of Item)
+    Private mOut() As Item
+    Private mCnt As Integer
 
     Public Sub New(ByVal fx As String, ByVal fy As String)
         mX = Compile(fx)
@@ -93,34 +67,81 @@ Public Class clsFunc
                             errflag = True : Return 0     '未定義の名前
                         End If
                     Case K_UN
-                        st(sp) = it.F1(st(sp))
+                        st(sp) = Apply1(it.Name, st(sp))
                     Case K_BIN
-                        sp -= 1 : st(sp) = it.F2(st(sp), st(sp + 1))
+                        sp -= 1 : st(sp) = Apply2(it.Name, st(sp), st(sp + 1))
                     Case Else
-                        sp -= 2 : st(sp) = If(st(sp) <> 0, st(sp + 1), st(sp + 2))
+                        sp -= 2 : If st(sp) = 0 Then st(sp) = st(sp + 2) Else st(sp) = st(sp + 1)
                 End Select
             Next
             r = st(0)
         Catch
             r = Double.NaN
         End Try
-        If Double.IsNaN(r) OrElse Double.IsInfinity(r) Then errflag = True : Return 0
+        If Double.IsNaN(r) Or Double.IsInfinity(r) Then errflag = True : Return 0
         Return r
     End Function
 
+    '単項演算子と1引数関数
+    Private Shared Function Apply1(ByVal op As String, ByVal a As Double) As Double
+        Select Case op
+            Case "-" : Return -a
+            Case "!" : Return B(a = 0)
+            Case "sin" : Return Math.Sin(a)
+            Case "cos" : Return Math.Cos(a)
+            Case "tan" : Return Math.Tan(a)
+            Case "atan" : Return Math.Atan(a)
+            Case "sinh" : Return Math.Sinh(a)
+            Case "cosh" : Return Math.Cosh(a)
+            Case "tanh" : Return Math.Tanh(a)
+            Case "exp" : Return Math.Exp(a)
+            Case "log" : Return Math.Log10(a)
+            Case "ln" : Return Math.Log(a)
+            Case "sqrt" : Return Math.Sqrt(a)
+            Case "abs" : Return Math.Abs(a)
+            Case "sgn" : If Double.IsNaN(a) Then Return a Else Return Math.Sign(a)
+            Case "floor" : Return Math.Floor(a)
+            Case "ceil" : Return Math.Ceiling(a)
+            Case Else : Return Math.Round(a, MidpointRounding.AwayFromZero)   'round(四捨五入)
+        End Select
+    End Function
+
+    '二項演算子と2引数関数
+    Private Shared Function Apply2(ByVal op As String, ByVal a As Double, ByVal c As Double) As Double
+        Select Case op
+            Case "||" : Return B(a <> 0 Or c <> 0)
+            Case "&&" : Return B(a <> 0 And c <> 0)
+            Case "==" : Return B(a = c)
+            Case "!=" : Return B(a <> c)
+            Case "<" : Return B(a < c)
+            Case ">" : Return B(a > c)
+            Case "<=" : Return B(a <= c)
+            Case ">=" : Return B(a >= c)
+            Case "+" : Return a + c
+            Case "-" : Return a - c
+            Case "*" : Return a * c
+            Case "/" : Return a / c
+            Case "%" : Return a Mod c                   '切り捨て剰余(fmod)
+            Case "\" : Return Math.Truncate(a / c)      '整数除算
+            Case "^" : Return Math.Pow(a, c)
+            Case "max" : Return Math.Max(a, c)
+            Case Else : Return Math.Min(a, c)           'min
+        End Select
+    End Function
+
     Private Shared Function B(ByVal v As Boolean) As Double
-        Return If(v, -1.0, 0.0)     '真 = -1, 偽 = 0
+        If v Then Return -1 Else Return 0     '真 = -1, 偽 = 0
     End Function
 
     '---- 構文解析(再帰下降 → RPN) ----
     Private Function Compile(ByVal f As String) As Item()
         If f Is Nothing Then Return Nothing
-        mSrc = f : mPos = 0 : mOut = New List(Of Item)
+        mSrc = f : mPos = 0 : mOut = Nothing : mCnt = 0
         Try
             ParseBinary(0)
             SkipWs()
             If mPos < mSrc.Length Then Return Nothing   '余分な文字
-            Return mOut.ToArray()
+            Return mOut
         Catch
             Return Nothing
         Finally
@@ -130,49 +151,46 @@ Public Class clsFunc
 
     Private Sub ParseBinary(ByVal level As Integer)
         If level >= Levels.Length Then ParseUnary() : Return
+        Dim ops() As String = Levels(level).Split(" "c)
         ParseBinary(level + 1)
-        Dim found As Boolean = True
-        While found
-            found = False
-            For i As Integer = 0 To Levels(level).Length - 1
-                If Accept(Levels(level)(i)) Then
-                    ParseBinary(level + 1)
-                    EmitBin(Levels(level)(i))
-                    found = True
-                    Exit For
-                End If
-            Next
+        Dim i As Integer = 0
+        While i < ops.Length
+            If Accept(ops(i)) Then
+                ParseBinary(level + 1) : Emit(K_BIN, 0, ops(i))
+                i = 0                       '左結合で続きを読む
+            Else
+                i += 1
+            End If
         End While
     End Sub
 
     Private Sub ParseUnary()
         If Accept("-") Then
-            ParseUnary() : EmitUn("-")
+            ParseUnary() : Emit(K_UN, 0, "-")
         ElseIf Accept("+") Then
             ParseUnary()
         ElseIf Accept("!") Then
-            ParseUnary() : EmitUn("!")
+            ParseUnary() : Emit(K_UN, 0, "!")
         Else
             ParsePrimary()
-            If Accept("^") Then ParseUnary() : EmitBin("^")   '右結合
+            If Accept("^") Then ParseUnary() : Emit(K_BIN, 0, "^")   '右結合
         End If
     End Sub
 
     Private Sub ParsePrimary()
         SkipWs()
-        If mPos >= mSrc.Length Then Throw New FormatException()
-        Dim ch As Char = mSrc(mPos)
+        Dim ch As Char = Cur()
         Dim st As Integer = mPos
-        If Char.IsDigit(ch) OrElse ch = "."c Then
-            While mPos < mSrc.Length AndAlso (Char.IsDigit(mSrc(mPos)) OrElse mSrc(mPos) = "."c)
+        If Char.IsDigit(ch) Or ch = "."c Then
+            While Char.IsDigit(Cur()) Or Cur() = "."c
                 mPos += 1
             End While
-            Dim it As New Item With {.Kind = K_NUM}
+            Dim v As Double
             If Not Double.TryParse(mSrc.Substring(st, mPos - st), Globalization.NumberStyles.AllowDecimalPoint,
-                                   Globalization.CultureInfo.InvariantCulture, it.Num) Then Throw New FormatException()
-            mOut.Add(it)
-        ElseIf Char.IsLetter(ch) OrElse ch = "_"c Then
-            While mPos < mSrc.Length AndAlso (Char.IsLetterOrDigit(mSrc(mPos)) OrElse mSrc(mPos) = "_"c)
+                                   Globalization.CultureInfo.InvariantCulture, v) Then Throw New FormatException()
+            Emit(K_NUM, v, Nothing)
+        ElseIf Char.IsLetter(ch) Or ch = "_"c Then
+            While Char.IsLetterOrDigit(Cur()) Or Cur() = "_"c
                 mPos += 1
             End While
             Dim name As String = mSrc.Substring(st, mPos - st)
@@ -186,39 +204,42 @@ Public Class clsFunc
                 End If
                 EmitFunc(name, n)
             Else
-                mOut.Add(New Item With {.Kind = K_VAR, .Name = name})
+                Emit(K_VAR, 0, name)
             End If
         ElseIf Accept("(") Then
             ParseBinary(0)
             If Not Accept(")") Then Throw New FormatException()
         Else
-            Throw New FormatException()
+            Throw New FormatException()     '末尾も含む
         End If
     End Sub
 
     '関数名と引数の数を確認して出力
     Private Sub EmitFunc(ByVal name As String, ByVal n As Integer)
-        If n = 1 AndAlso Fn1.ContainsKey(name) Then   '名前は英字で始まるので記号キーとは一致しない
-            EmitUn(name)
-        ElseIf n = 2 AndAlso (name = "max" OrElse name = "min") Then
-            EmitBin(name)
-        ElseIf n = 3 AndAlso name = "if" Then
-            mOut.Add(New Item With {.Kind = K_IF})
-        Else
-            Throw New FormatException()     '未定義の関数・引数の数が違う
-        End If
+        Select Case name
+            Case "sin", "cos", "tan", "atan", "sinh", "cosh", "tanh", "exp", "log", "ln",
+                 "sqrt", "abs", "sgn", "floor", "ceil", "round"
+                If n = 1 Then Emit(K_UN, 0, name) : Return
+            Case "max", "min" : If n = 2 Then Emit(K_BIN, 0, name) : Return
+            Case "if" : If n = 3 Then Emit(K_IF, 0, name) : Return
+        End Select
+        Throw New FormatException()     '未定義の関数・引数の数が違う
     End Sub
 
-    Private Sub EmitUn(ByVal op As String)
-        mOut.Add(New Item With {.Kind = K_UN, .F1 = Fn1(op)})
+    Private Sub Emit(ByVal kind As Integer, ByVal num As Double, ByVal name As String)
+        ReDim Preserve mOut(mCnt)
+        mOut(mCnt).Kind = kind : mOut(mCnt).Num = num : mOut(mCnt).Name = name
+        mCnt += 1
     End Sub
 
-    Private Sub EmitBin(ByVal op As String)
-        mOut.Add(New Item With {.Kind = K_BIN, .F2 = Fn2(op)})
-    End Sub
+    '現在の文字(末尾では NUL)
+    Private Function Cur() As Char
+        If mPos < mSrc.Length Then Return mSrc(mPos)
+        Return ChrW(0)
+    End Function
 
     Private Sub SkipWs()
-        While mPos < mSrc.Length AndAlso Char.IsWhiteSpace(mSrc(mPos))
+        While Char.IsWhiteSpace(Cur())
             mPos += 1
         End While
     End Sub
@@ -226,11 +247,10 @@ Public Class clsFunc
     '記号が続けば読み進める
     Private Function Accept(ByVal tok As String) As Boolean
         SkipWs()
-        If mPos + tok.Length <= mSrc.Length AndAlso String.CompareOrdinal(mSrc, mPos, tok, 0, tok.Length) = 0 Then
-            mPos += tok.Length
-            Return True
-        End If
-        Return False
+        If mPos + tok.Length > mSrc.Length Then Return False
+        If String.CompareOrdinal(mSrc, mPos, tok, 0, tok.Length) <> 0 Then Return False
+        mPos += tok.Length
+        Return True
     End Function
 
 End Class
