@@ -300,8 +300,8 @@ Public Class clsFigure
                         Case EFKIND.FLINE
                             If Me.Closed = False Then
                                 ' Or evaluates every operand, so P must hold at least two points.
-                                ' Widening is skipped only when a two-point line has coincident
-                                ' ends. Such a line is hit within the pen's band, and its region is left empty.
+                                ' A line is hit within the pen's band around it, its region left empty,
+                                ' except a two-point line with coincident ends.
                                 If Me.PNum > 2 Or Math.Abs(Me.P(0).X - Me.P(1).X) >= 0.001 Or Math.Abs(Me.P(0).Y - Me.P(1).Y) >= 0.001 Then onLine = gg.IsOutlineVisible(pt, pn) : gg.Reset()
                             End If
                     End Select
