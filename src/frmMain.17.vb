@@ -44,10 +44,10 @@ Partial Public Class frmMain
         Dim eu As New PointF(u.X / AbsVector(u), u.Y / AbsVector(u))
         Dim ev As New PointF(v.X / AbsVector(v), v.Y / AbsVector(v))
 
+        g.ResetTransform()
         GetWordData(g, dw, dr, bx, tStr, s, fontKind, fontSize, useCommand)
         u = New PointF(eu.X * Math.Max(bx.Width, 1.0!), eu.Y * Math.Max(bx.Width, 1.0!))
         v = New PointF(ev.X * Math.Max(bx.Height, 1.0!), ev.Y * Math.Max(bx.Height, 1.0!))
-        g.ResetTransform()
         g.TranslateTransform(ofs.X, ofs.Y)
         g.ScaleTransform(zm, zm)
         g.TranslateTransform(s.X, s.Y)

@@ -225,16 +225,18 @@ Public Class ExportTests
     <Fact>
     Public Sub BitmapTextZoomedTwiceAcrossIsTwiceAsWide()
         Using ik As New IniKeep(), h As New Harness()
-            h.DrawText(40, 60, "WWWW", False)
-            Dim widths(1) As Integer
-            For k As Integer = 0 To 1
-                h.Figs(0).Zoom = New PointF(k + 1, 1)
+            h.DrawText(40, 60, "WW\alpha WW", True)
+            Dim widths(2) As Integer
+            For k As Integer = 0 To 2
+                'k = 2: the same text drawn below, after the one stretched twice across
+                If k = 2 Then h.DrawText(40, 160, "WW\alpha WW", True)
+                h.Figs(0).Zoom = New PointF(Math.Min(k, 1) + 1, 1)
                 Dim path As String = Harness.TempFile("png")
                 h.Run("SaveBmp", path, "png")
                 Using bmp As New Bitmap(path)
                     Dim x0 As Integer = bmp.Width, x1 As Integer = 0
                     For x As Integer = 0 To bmp.Width - 1
-                        For y As Integer = 0 To bmp.Height - 1
+                        For y As Integer = (k \ 2) * 120 To (k \ 2) * 120 + 119
                             If bmp.GetPixel(x, y).GetBrightness() < 0.5F Then x0 = Math.Min(x0, x) : x1 = x
                         Next
                     Next
@@ -243,6 +245,8 @@ Public Class ExportTests
                 File.Delete(path)
             Next
             Assert.InRange(widths(1) / widths(0), 1.8, 2.2)
+            Assert.InRange(widths(2), widths(0) - 2, widths(0) + 2)
+            Assert.Equal(h.Figs(0).U.X, h.Figs(1).U.X, 1)
         End Using
     End Sub
 
