@@ -95,10 +95,11 @@ Public Class clsFigEllipse
             If ea < sa Then ea = ea + 360
         End If
 
-        ' ds is the first 5.625 multiple above sa and de the last at or below ea. With sa 10 and
+        ' ds is the first 5.625 multiple above sa and de the last below ea. With sa 10 and
         ' ea 100 these are 11.25 and 95.625, and the exact end points are added around them.
         ds = sa + 5.625F - (sa Mod 5.625F)
         de = ea - (ea Mod 5.625F)
+        If de = ea Then de = ea - 5.625F
 
         pp = mdlMain.MultiplyVector(Me.U, Me.V, New PointF(CSng(Math.Cos(drawork.mdlMain.DegToRad(sa)) * w / 2), CSng(-Math.Sin(drawork.mdlMain.DegToRad(sa)) * h / 2)))
         fig.AddFigPoint(Me.Center.X + pp.X, Me.Center.Y + pp.Y)

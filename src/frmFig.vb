@@ -289,7 +289,7 @@ Public Class frmFig
             For Each ctl As Control In Me.Controls
                 '順番にコントロールのタグ番号を検出
                 If ctl.Tag <> "" Then           'ボタンの場合は Tag = '0'
-                    If CInt(ctl.Tag) > 0 And ctl.TabIndex = i + 1 Then
+                    If CInt(ctl.Tag) > 0 And ctl.TabIndex = i Then
                         ' The walk goes in reading order, so controls on one line are adjacent and
                         ' a new Top opens the next row number. lastTop starts at 0 and no designer
                         ' Top is 0, so the first match opens row 1.

@@ -413,7 +413,7 @@ Partial Public Class frmMain
         ' Positions are taken from the unchanged input, so inserts never shift the scan.
         For i = 0 To str.Length - 1
             Select Case str.Substring(i, 1)
-                Case "(", ")"
+                Case "(", ")", "\"
                     ' j counts the backslashes already inserted, so i + j is the matching position
                     ' in temp. "a(b)" becomes "a\(b\)".
                     temp = temp.Substring(0, i + j) & "\" & str.Substring(i)

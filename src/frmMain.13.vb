@@ -334,7 +334,7 @@ Partial Public Class frmMain
 									Case clsPSFont.EFONT.Ryumin_H, clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_H, clsPSFont.EFONT.Gothic_V
 										WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " <" & GetStrCode(DW(j).Str) & ">")
 									Case Else
-										WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " (" & DW(j).Str & ")")
+										WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " (" & ChangeEpsStringCommand(DW(j).Str) & ")")
 								End Select
 							End If
 							WR.WriteLine("PrintString")

@@ -482,14 +482,14 @@ Partial Public Class frmMain
     Private Function SnapToGrid(ByVal num As Integer, ByVal sft As Byte, ByVal maxnum As Integer, ByVal minnum As Integer, ByVal modeG As Boolean, ByRef zm As Single, ByRef ofsXY As Integer) As Integer
         Dim new_f As Single
         ' sft bit &H4 turns snapping off and bit &H1 turns clamping off. Half an interval is added
-        ' away from zero and \ truncates toward zero, giving the nearest multiple. Example:
+        ' away from zero and Fix and \ truncate toward zero, giving the nearest multiple. Example:
         ' interval 10, zm 2, ofs 5, num 33 gives (33-5)/2 = 14, then (19 \ 10) * 10 = 10, then
         ' 10*2+5 = 25 pixels.
         If FGridBool And ((sft And &H4) = 0) And modeG Then
             If num - ofsXY < 0 Then
-                new_f = (CLng(((num - ofsXY) / zm - gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                new_f = (CLng(Fix((num - ofsXY) / zm - gridInterval / 2.0#)) \ gridInterval) * gridInterval
             Else
-                new_f = (CLng(((num - ofsXY) / zm + gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                new_f = (CLng(Fix((num - ofsXY) / zm + gridInterval / 2.0#)) \ gridInterval) * gridInterval
             End If
         Else
             new_f = (num - ofsXY) / zm
@@ -502,9 +502,9 @@ Partial Public Class frmMain
         Dim new_f As Single
         If FGridBool And ((sft And &H4) = 0) And modeG Then
             If num - ofsXY < 0 Then
-                new_f = (CLng(((num - ofsXY) / zm - gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                new_f = (CLng(Fix((num - ofsXY) / zm - gridInterval / 2.0#)) \ gridInterval) * gridInterval
             Else
-                new_f = (CLng(((num - ofsXY) / zm + gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                new_f = (CLng(Fix((num - ofsXY) / zm + gridInterval / 2.0#)) \ gridInterval) * gridInterval
             End If
         Else
             new_f = (num - ofsXY) / zm
@@ -542,9 +542,9 @@ Partial Public Class frmMain
         If FGridBool And ((sft And &H4) = 0) And modeG Then
             If ubool Then
                 If new_csys.X < 0.0! Then
-                    new_csys.X = (CLng((new_csys.X - gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                    new_csys.X = (CLng(Fix(new_csys.X - gridInterval / 2.0#)) \ gridInterval) * gridInterval
                 Else
-                    new_csys.X = (CLng((new_csys.X + gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                    new_csys.X = (CLng(Fix(new_csys.X + gridInterval / 2.0#)) \ gridInterval) * gridInterval
                 End If
             Else
                 ' An axis whose flag is off is zeroed only while snapping is active.
@@ -552,9 +552,9 @@ Partial Public Class frmMain
             End If
             If vbool Then
                 If new_csys.Y < 0.0! Then
-                    new_csys.Y = (CLng((new_csys.Y - gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                    new_csys.Y = (CLng(Fix(new_csys.Y - gridInterval / 2.0#)) \ gridInterval) * gridInterval
                 Else
-                    new_csys.Y = (CLng((new_csys.Y + gridInterval / 2.0#)) \ gridInterval) * gridInterval
+                    new_csys.Y = (CLng(Fix(new_csys.Y + gridInterval / 2.0#)) \ gridInterval) * gridInterval
                 End If
             Else
                 new_csys.Y = 0.0!

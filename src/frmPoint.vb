@@ -25,7 +25,7 @@ Public Class frmPoint
     End Sub
     Public Sub SetComboBoxN(ByRef cbo As ComboBox, ByVal istr As String)
         If cbo.Enabled = False Then
-            If cbo.Text <> "" Then
+            If cbo.Text <> "" And cbo.Text <> istr Then
                 cbo.Text = INDETERMINATESTRING
             Else
                 cbo.Text = istr

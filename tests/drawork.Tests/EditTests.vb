@@ -298,6 +298,7 @@ Public Class EditTests
             h.F.mnuToLine.PerformClick()
             Assert.All(h.Figs, Sub(f) Assert.Equal(clsFigure.EFKIND.FLINE, f.FKind))
             Assert.Equal(5, h.Figs.Length)
+            Assert.Equal(49, h.Figs(1).PNum) ' 0 to 270 degrees in 5.625 steps, the end point once
             Assert.Equal("[2,2]", h.Parts())
         End Using
     End Sub

@@ -313,10 +313,12 @@ Public Class ExportTests
     Public Sub EpsMenuWritesTheChosenFile()
         Using h As New Harness()
             Lines(h, 1)
+            h.DrawText(40, 200, "f(x\y", False)
             Dim path As String = Harness.TempFile("eps")
             OnSaveDialog(path)
             h.F.mnuEps.PerformClick()
             Assert.Contains("[] 1 0", File.ReadAllText(path))
+            Assert.Contains(" (f\(x\\y)", File.ReadAllText(path))
             File.Delete(path)
         End Using
     End Sub
