@@ -84,8 +84,8 @@ Public Class clsFigEllipse
         ' +720 keeps the Mod dividend positive, since VB Mod takes the sign of the dividend.
         ' Unequal angles a whole turn apart become a full 0 to 360 ellipse.
         sweep = ((ea - sa + 720) Mod 360)
-        If Math.Abs(sa - ea) >= 0.001F _
-        And Math.Abs(sweep) < 0.001F Then
+        If Math.Abs(sa - ea) >= EPSILON _
+        And Math.Abs(sweep) < EPSILON Then
             sa = 0
             ea = 360
         Else
@@ -108,7 +108,7 @@ Public Class clsFigEllipse
             fig.AddFigPoint(Me.Center.X + pp.X, Me.Center.Y + pp.Y)
         Next d
         ' A full turn is closed rather than given a separate end point.
-        If Math.Abs(ea - sa - 360) < 0.001F Then
+        If Math.Abs(ea - sa - 360) < EPSILON Then
             fig.Closed = True
         Else
             pp = mdlMain.MultiplyVector(Me.U, Me.V, New PointF(CSng(Math.Cos(drawork.mdlMain.DegToRad(ea)) * w / 2), CSng(-Math.Sin(drawork.mdlMain.DegToRad(ea)) * h / 2)))
@@ -173,7 +173,7 @@ Public Class clsFigEllipse
         h = drawork.mdlMain.AbsVector(Me.V)
 
         ' Equal angles give an empty region.
-        If Math.Abs(sa - ea) < 0.001F Then
+        If Math.Abs(sa - ea) < EPSILON Then
             Return figPath
         End If
         ' AddPie measures angles on the drawn ellipse, not parametrically, so each angle is
@@ -184,8 +184,8 @@ Public Class clsFigEllipse
 
         sweep = ((ex - sx + 720) Mod 360)
         ' A zero sweep here means the angles were a whole turn apart, so the full ellipse is used.
-        If Math.Abs(sweep) < 0.001F Then sweep = 360
-        If Math.Abs(sweep - 360) < 0.001F Then
+        If Math.Abs(sweep) < EPSILON Then sweep = 360
+        If Math.Abs(sweep - 360) < EPSILON Then
             figPath.AddEllipse(0, 0, w, h)
         Else
             ' GDI+ angles run clockwise with y downward. Starting at 360 - ex and sweeping forward

@@ -45,19 +45,19 @@ Public Class clsFigLine
             End If
         Else
             For i As Integer = 0 To Me.PNum - 2
-                ' This 15 is in figure units, while the 15 margins below are picture pixels, so
+                ' This 15 is in figure units, while the SELSPACE margins below are picture pixels, so
                 ' which segments count as near-vertical does not change with zoom.
                 If Math.Abs(Me.P(i).X - Me.P(i + 1).X) < 15 Then
-                    If x_pic >= Math.Min(Me.P(i).X, Me.P(i + 1).X) * zm + ofs.X - 15 _
-                      And x_pic <= Math.Max(Me.P(i).X, Me.P(i + 1).X) * zm + ofs.X + 15 _
+                    If x_pic >= Math.Min(Me.P(i).X, Me.P(i + 1).X) * zm + ofs.X - SELSPACE _
+                      And x_pic <= Math.Max(Me.P(i).X, Me.P(i + 1).X) * zm + ofs.X + SELSPACE _
                       And Math.Sign(y_pic - (Me.P(i).Y * zm + ofs.Y)) * Math.Sign(y_pic - (Me.P(i + 1).Y * zm + ofs.Y)) <= 0 Then
                         result = True
                     End If
                 End If
                 If Math.Abs(Me.P(i).Y - Me.P(i + 1).Y) < 15 Then
                     If Math.Sign(x_pic - (Me.P(i).X * zm + ofs.X)) * Math.Sign(x_pic - (Me.P(i + 1).X * zm + ofs.X)) <= 0 _
-                      And y_pic >= Math.Min(Me.P(i).Y, Me.P(i + 1).Y) * zm + ofs.Y - 15 _
-                      And y_pic <= Math.Max(Me.P(i).Y, Me.P(i + 1).Y) * zm + ofs.Y + 15 Then
+                      And y_pic >= Math.Min(Me.P(i).Y, Me.P(i + 1).Y) * zm + ofs.Y - SELSPACE _
+                      And y_pic <= Math.Max(Me.P(i).Y, Me.P(i + 1).Y) * zm + ofs.Y + SELSPACE Then
                         result = True
                     End If
                 End If
@@ -90,13 +90,13 @@ Public Class clsFigLine
         Get
             ' A figure with two or fewer points never reads as closed, even with bit 32 set in
             ' FStyle.
-            Closed = (Me.FStyle And 32) > 0 And Me.PNum > 2
+            Closed = (Me.FStyle And STYLE_CLOSE) > 0 And Me.PNum > 2
         End Get
         Set(ByVal value As Boolean)
             If value Then
-                Me.FStyle = CByte(CInt(Me.FStyle) Or 32)
+                Me.FStyle = Me.FStyle Or STYLE_CLOSE
             Else
-                Me.FStyle = CByte(CInt(Me.FStyle) And (Not 32))
+                Me.FStyle = Me.FStyle And Not STYLE_CLOSE
             End If
         End Set
     End Property

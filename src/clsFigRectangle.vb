@@ -23,7 +23,7 @@ Public Class clsFigRectangle
 
         ' Either round rate below 0.001 gives the plain corner outline O, O+U, O+U+V, O+V. Because
         ' U and V are vectors, a skewed box stays skewed.
-        If Me.RoundRate.X < 0.001F Or Me.RoundRate.Y < 0.001F Then
+        If Me.RoundRate.X < EPSILON Or Me.RoundRate.Y < EPSILON Then
             fig.AddFigPoint(fig.O)
             fig.AddFigPoint(New PointF(fig.O.X + fig.U.X, fig.O.Y + fig.U.Y))
             fig.AddFigPoint(New PointF(fig.O.X + fig.U.X + fig.V.X, fig.O.Y + fig.U.Y + fig.V.Y))

@@ -293,16 +293,16 @@ Public Class clsFigure
             mm.Scale(zm, zm)
             Using gg As GraphicsPath = Me.GetFigRegionPath()
                 gg.Transform(mm)
-                ' The pen is applied after the transform, so the 15-pixel band around an open line
+                ' The pen is applied after the transform, so the SELSPACE-pixel band around an open line
                 ' stays the same on screen at any zoom.
-                Using pn As New Pen(Color.Transparent, 15)
+                Using pn As New Pen(Color.Transparent, SELSPACE)
                     Select Case Me.FKind
                         Case EFKIND.FLINE
                             If Me.Closed = False Then
                                 ' Or evaluates every operand, so P must hold at least two points.
                                 ' A line is hit within the pen's band around it, its region left empty,
                                 ' except a two-point line with coincident ends.
-                                If Me.PNum > 2 Or Math.Abs(Me.P(0).X - Me.P(1).X) >= 0.001 Or Math.Abs(Me.P(0).Y - Me.P(1).Y) >= 0.001 Then onLine = gg.IsOutlineVisible(pt, pn) : gg.Reset()
+                                If Me.PNum > 2 Or Math.Abs(Me.P(0).X - Me.P(1).X) >= EPSILON Or Math.Abs(Me.P(0).Y - Me.P(1).Y) >= EPSILON Then onLine = gg.IsOutlineVisible(pt, pn) : gg.Reset()
                             End If
                     End Select
                     Return New Region(gg)
@@ -355,7 +355,7 @@ Public Class clsFigure
     '座標空間図形が歪んでいるならば、TRUE デフォルトでは四角形のはず
     Public ReadOnly Property IsSloped() As Boolean
         Get
-            Return Math.Abs(InnerProduct(Me.U, Me.V)) >= 0.001
+            Return Math.Abs(InnerProduct(Me.U, Me.V)) >= EPSILON
         End Get
     End Property
     '座標空間図形が定型でないならばTRUEを戻す（当然のことながら指定より少なくとも大きくなっている）
@@ -364,7 +364,7 @@ Public Class clsFigure
         Get
             ' This is False only while U points along +X and V along +Y. Any mirror or rotation
             ' makes it True; positive scaling alone does not.
-            Return Me.U.X < 0 Or Math.Abs(Me.U.Y) >= 0.001 Or Math.Abs(Me.V.X) >= 0.001 Or Me.V.Y < 0
+            Return Me.U.X < 0 Or Math.Abs(Me.U.Y) >= EPSILON Or Math.Abs(Me.V.X) >= EPSILON Or Me.V.Y < 0
         End Get
     End Property
     '各種図形スタイル設定関係

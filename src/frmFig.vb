@@ -417,7 +417,7 @@ Public Class frmFig
                     ElseIf lblColor.Visible = False Then
                         ' Cancelling with no colour shown falls back to automatic. If a colour is
                         ' already shown, the old colour and selection stay.
-                        cboColor.SelectedIndex = 0
+                        cboColor.SelectedIndex = COLORMODEAUTO
                     End If
             End Select
             ComAct = False
@@ -448,7 +448,7 @@ Public Class frmFig
                         lblFColor.Visible = True
 
                     ElseIf lblFColor.Visible = False Then
-                        cboFColor.SelectedIndex = 0
+                        cboFColor.SelectedIndex = COLORMODEAUTO
                     End If
 
             End Select
@@ -487,10 +487,10 @@ Public Class frmFig
 
         ' The mixed item sits past the real entries and ComboFontToFontNormal would map it to 8,
         ' so it has to be excluded here.
-        If cboFont.Text <> "(不定)" & Chr(&H1D) Then
+        If cboFont.Text <> INDETERMINATESTRING Then
             i = ComboFontToFontNormal(cboFont.SelectedIndex)
         End If
-        If cboFontStyle.Text <> "(不定)" & Chr(&H1D) Then
+        If cboFontStyle.Text <> INDETERMINATESTRING Then
             j = cboFontStyle.SelectedIndex
         End If
 
@@ -607,10 +607,10 @@ Public Class frmFig
 
             If GetFontStyleKind(ifont) = fskind Then
                 'フォントスタイルに複数にわたる種別がある場合は不定
-                If cboFontStyle.SelectedIndex <> index And cboFontStyle.Text <> "(不定)" & Chr(&H1D) Then
-                    cboFontStyle.Items.Add("(不定)" & Chr(&H1D))
+                If cboFontStyle.SelectedIndex <> index And cboFontStyle.Text <> INDETERMINATESTRING Then
+                    cboFontStyle.Items.Add(INDETERMINATESTRING)
                     cboFontStyle.SelectedIndex = cboFontStyle.Items.Count - 1
-                    fstext = "(不定)" & Chr(&H1D)
+                    fstext = INDETERMINATESTRING
                 End If
             Else
                 ' Shapes whose fonts use different style lists leave only the mixed entry.
@@ -618,10 +618,10 @@ Public Class frmFig
                 ' returns it.
                 If fskind <> EFONTSTYLEKIND.INDETERMINATE Then
                     cboFontStyle.Items.Clear()
-                    cboFontStyle.Items.Add("(不定)" & Chr(&H1D))
+                    cboFontStyle.Items.Add(INDETERMINATESTRING)
                     cboFontStyle.SelectedIndex = cboFontStyle.Items.Count - 1
                     fskind = EFONTSTYLEKIND.INDETERMINATE
-                    fstext = "(不定)" & Chr(&H1D)
+                    fstext = INDETERMINATESTRING
                 End If
             End If
         Else
@@ -671,16 +671,16 @@ Public Class frmFig
                 '分類項目だった場合一つずらす
                 cboFont.SelectedIndex += 1
         End Select
-        If cboFont.Text = "(不定)" & Chr(&H1D) Then
+        If cboFont.Text = INDETERMINATESTRING Then
             'フォントに不定がある場合はスタイルが不定の時しか 設定や変更は出来ない
             If fskind = EFONTSTYLEKIND.INDETERMINATE Then
                 cboFontStyle.Items.Clear()
-                cboFontStyle.Items.Add("(不定)" & Chr(&H1D))
+                cboFontStyle.Items.Add(INDETERMINATESTRING)
                 cboFontStyle.SelectedIndex = cboFontStyle.Items.Count - 1
             Else
                 SetComboFontStyleKind(fskind)
-                If fstext = "(不定)" & Chr(&H1D) Then
-                    cboFontStyle.Items.Add("(不定)" & Chr(&H1D))
+                If fstext = INDETERMINATESTRING Then
+                    cboFontStyle.Items.Add(INDETERMINATESTRING)
                     cboFontStyle.SelectedIndex = cboFontStyle.Items.Count - 1
                 Else
                     cboFontStyle.Text = fstext
@@ -695,8 +695,8 @@ Public Class frmFig
             If fskind = EFONTSTYLEKIND.INDETERMINATE Then
                 cboFontStyle.SelectedIndex = 0
             Else
-                If fstext = "(不定)" & Chr(&H1D) And tmp = fskind Then
-                    cboFontStyle.Items.Add("(不定)" & Chr(&H1D))
+                If fstext = INDETERMINATESTRING And tmp = fskind Then
+                    cboFontStyle.Items.Add(INDETERMINATESTRING)
                     cboFontStyle.SelectedIndex = cboFontStyle.Items.Count - 1
                 Else
                     If tmp = fskind Then
@@ -754,10 +754,10 @@ Public Class frmFig
         '*  戻り値    : なし
         If cbo.Enabled = True Then
             ' A later shape with a different value turns the field into the mixed marker. The Text
-            ' check stops the marker from being added twice, and the marker string, with its
-            ' Chr(&H1D) suffix, must match exactly everywhere it is compared.
-            If cbo.SelectedIndex <> index And cbo.Text <> "(不定)" & Chr(&H1D) Then
-                cbo.Items.Add("(不定)" & Chr(&H1D))
+            ' check stops the marker from being added twice, and INDETERMINATESTRING, with its
+            ' Chr(29) suffix, must match exactly everywhere it is compared.
+            If cbo.SelectedIndex <> index And cbo.Text <> INDETERMINATESTRING Then
+                cbo.Items.Add(INDETERMINATESTRING)
                 cbo.SelectedIndex = cbo.Items.Count - 1
             End If
         Else
@@ -785,8 +785,8 @@ Public Class frmFig
         '*  引数説明  : なし
         '*  戻り値    : なし
         If cbo.Enabled = True Then
-            If cbo.Text <> istr And cbo.Text <> "(不定)" & Chr(&H1D) Then
-                cbo.Items.Add("(不定)" & Chr(&H1D))
+            If cbo.Text <> istr And cbo.Text <> INDETERMINATESTRING Then
+                cbo.Items.Add(INDETERMINATESTRING)
                 cbo.SelectedIndex = cbo.Items.Count - 1
             End If
 
@@ -812,24 +812,24 @@ Public Class frmFig
         '*  引数説明  : なし
         '*  戻り値    : なし
         If cbo.Enabled = True Then
-            If ((bool Xor cbo.SelectedIndex = 1) Or col <> System.Drawing.ColorTranslator.ToWin32(lbl.BackColor)) _
-                And cbo.Text <> "(不定)" & Chr(&H1D) Then
+            If ((bool Xor cbo.SelectedIndex = COLORMODESELECT) Or col <> System.Drawing.ColorTranslator.ToWin32(lbl.BackColor)) _
+                And cbo.Text <> INDETERMINATESTRING Then
 
                 '色が不定の時
-                cbo.Items.Add("(不定)" & Chr(&H1D))
+                cbo.Items.Add(INDETERMINATESTRING)
                 cbo.SelectedIndex = cbo.Items.Count - 1
                 ' A hidden swatch makes Closing report no explicit colour for a mixed field.
                 lbl.Visible = False
             End If
         Else
             If bool Then
-                cbo.SelectedIndex = 1
+                cbo.SelectedIndex = COLORMODESELECT
                 lbl.BackColor = System.Drawing.ColorTranslator.FromWin32(col)
                 lbl.Text = Hex(col)
                 lbl.ForeColor = GetVisibleColor(System.Drawing.ColorTranslator.FromWin32(col))
                 lbl.Visible = True
             Else
-                cbo.SelectedIndex = 0
+                cbo.SelectedIndex = COLORMODEAUTO
             End If
             cbo.Enabled = True
             cbo.Visible = True

@@ -175,7 +175,7 @@ Partial Public Class frmMain
             For i = 0 To FigNum - 1
                 ' Only layer 0 figures can be hit, and the region test runs only for figures
                 ' inside the rectangle.
-                If Fig(i).Layer = 0 Then
+                If Fig(i).Layer = LAYERNORMAL Then
                     If Fig(i).InFigRectangle(x_pic, y_pic, zm, ofs) = True Then
                         If Fig(i).InFigRegion(x_pic, y_pic, zm, ofs) Then
                             takeplace = i
@@ -247,11 +247,11 @@ Last:
                 Case clsFigure.EFKIND.FLINE
                     Cnt = .PNum
                 Case clsFigure.EFKIND.FWORD
-                    Cnt = 1
+                    Cnt = LBLNUMW
                 Case clsFigure.EFKIND.FFUNC
-                    Cnt = 9
+                    Cnt = LBLNUMF
                 Case Else
-                    Cnt = 8
+                    Cnt = LBLNUMA
             End Select
         End With
 
@@ -320,7 +320,7 @@ Last:
         ReDim Preserve lblPlace(lblPlaceNum)
         'ラベルの初期化
         lblPlace(lblPlaceNum) = New Label
-        lblPlace(lblPlaceNum).BackColor = Color.FromArgb(0, 0, SCROLLMARGIN)
+        lblPlace(lblPlaceNum).BackColor = Color.FromArgb(0, 0, 128)
         lblPlace(lblPlaceNum).Width = 5
         lblPlace(lblPlaceNum).Height = 5
         '追加
@@ -347,7 +347,7 @@ Last:
         Dim i As Integer
         For i = 0 To FigNum - 1
             'レイヤーをチェック
-            If Fig(i).Layer = 0 Then
+            If Fig(i).Layer = LAYERNORMAL Then
                 '図形の種類で処理を切り分け
                 Select Case Fig(i).FKind
                     Case clsFigure.EFKIND.FLINE
@@ -510,10 +510,10 @@ Last:
         Dim i As Integer
         For i = 0 To FigNum - 1
             ' Any layer other than 1, not only 0, becomes 1.
-            If Fig(i).Layer = 1 Then
-                Fig(i).Layer = 0
+            If Fig(i).Layer = LAYERSTATIC Then
+                Fig(i).Layer = LAYERNORMAL
             Else
-                Fig(i).Layer = 1
+                Fig(i).Layer = LAYERSTATIC
             End If
         Next i
     End Sub
@@ -527,32 +527,32 @@ Last:
         dstr = ""
         ' Field order must match StringToFig exactly. TStr is written as is, so it must not
         ' contain Chr(29).
-        dstr &= CType(f.FKind, Integer).ToString & Chr(29)
-        dstr &= f.O.X.ToString & Chr(29)
-        dstr &= f.O.Y.ToString & Chr(29)
-        dstr &= f.U.X.ToString & Chr(29)
-        dstr &= f.U.Y.ToString & Chr(29)
-        dstr &= f.V.X.ToString & Chr(29)
-        dstr &= f.V.Y.ToString & Chr(29)
-        dstr &= f.PNum.ToString & Chr(29)
+        dstr &= CType(f.FKind, Integer).ToString & COPYSPLCHAR
+        dstr &= f.O.X.ToString & COPYSPLCHAR
+        dstr &= f.O.Y.ToString & COPYSPLCHAR
+        dstr &= f.U.X.ToString & COPYSPLCHAR
+        dstr &= f.U.Y.ToString & COPYSPLCHAR
+        dstr &= f.V.X.ToString & COPYSPLCHAR
+        dstr &= f.V.Y.ToString & COPYSPLCHAR
+        dstr &= f.PNum.ToString & COPYSPLCHAR
         ' PNum and the length of P are written separately. A P of Nothing is written as length 0
         ' and read back without allocating P.
         If f.P Is Nothing Then
-            dstr &= "0" & Chr(29)
+            dstr &= "0" & COPYSPLCHAR
         Else
-            dstr &= f.P.Length.ToString & Chr(29)
+            dstr &= f.P.Length.ToString & COPYSPLCHAR
             For i = 0 To f.P.Length - 1
-                dstr &= f.P(i).X.ToString & Chr(29)
-                dstr &= f.P(i).Y.ToString & Chr(29)
+                dstr &= f.P(i).X.ToString & COPYSPLCHAR
+                dstr &= f.P(i).Y.ToString & COPYSPLCHAR
             Next i
         End If
-        dstr &= f.TStr & Chr(29)
-        dstr &= f.FStyle.ToString & Chr(29)
-        dstr &= f.FStyleL.ToString & Chr(29)
-        dstr &= f.FStyleW.ToString & Chr(29)
-        dstr &= f.LWidth.ToString & Chr(29)
-        dstr &= f.SColor.ToString & Chr(29)
-        dstr &= f.FColor.ToString & Chr(29)
+        dstr &= f.TStr & COPYSPLCHAR
+        dstr &= f.FStyle.ToString & COPYSPLCHAR
+        dstr &= f.FStyleL.ToString & COPYSPLCHAR
+        dstr &= f.FStyleW.ToString & COPYSPLCHAR
+        dstr &= f.LWidth.ToString & COPYSPLCHAR
+        dstr &= f.SColor.ToString & COPYSPLCHAR
+        dstr &= f.FColor.ToString & COPYSPLCHAR
         Return dstr
     End Function
 
@@ -616,13 +616,13 @@ Last:
         Next i
 
         '文字列に変換して配列に追加
-        dstr = COPYHEADER & Chr(29) '先頭に識別名を書き込む
+        dstr = COPYHEADER & COPYSPLCHAR '先頭に識別名を書き込む
         ' The origin is stored in figure units. With moveStart_pic.X 300, mve.X 100 and zm 2 this
         ' writes 100, and PasteFig reverses it as value * zm + mve. SetSelMove runs first, before
         ' moveStart_pic is read here.
-        dstr &= ((moveStart_pic.X - mve.X) / zm).ToString & Chr(29)
-        dstr &= ((moveStart_pic.Y - mve.Y) / zm).ToString & Chr(29)
-        dstr &= SelNum.ToString & Chr(29)
+        dstr &= ((moveStart_pic.X - mve.X) / zm).ToString & COPYSPLCHAR
+        dstr &= ((moveStart_pic.Y - mve.Y) / zm).ToString & COPYSPLCHAR
+        dstr &= SelNum.ToString & COPYSPLCHAR
         For i = 0 To FigNum - 1
             If f(i) Then
                 dstr &= FigToString(Fig(i))
@@ -635,14 +635,14 @@ Last:
                     ReDim Preserve tpd(ncc - 1)
                     ' Stores the position within the copied set, not the Fig index, so PasteFig
                     ' can rebase it.
-                    tpd(ncc - 1) = cc.ToString & Chr(29) & Par(j).PFNum.ToString
+                    tpd(ncc - 1) = cc.ToString & COPYSPLCHAR & Par(j).PFNum.ToString
                 Next j
                 cc += 1
             End If
         Next
-        dstr &= ncc.ToString & Chr(29)
+        dstr &= ncc.ToString & COPYSPLCHAR
         For i = 0 To ncc - 1
-            dstr &= tpd(i) & Chr(29)
+            dstr &= tpd(i) & COPYSPLCHAR
         Next i
         Clipboard.SetDataObject(dstr, True)
     End Sub
@@ -673,7 +673,7 @@ Last:
             dstr = CType(dObj.GetData(DataFormats.Text), String)
             ' Chr(29) is the separator CopyFig writes after every field, so a trailing empty
             ' element follows the last one.
-            dstrs = Split(dstr, Chr(29))
+            dstrs = Split(dstr, COPYSPLCHAR)
             dc = 0
             '正しい種類のデータならば
             If GetDataStr(dstrs, dc) = COPYHEADER Then
@@ -706,7 +706,7 @@ Last:
                     Par(j).PFNum = GetDataInt(dstrs, dc)
                 Next j
                 'マウスポインタとグリッドのオフセット
-                ts = SnapToGridP(ss, 1, True, zm, mve)
+                ts = SnapToGridP(ss, KEYSHIFT, True, zm, mve)
                 If onPic Then
                     ' Offset that moves the grid-snapped origin onto the mouse position. When the
                     ' mouse is off the picture, it moves the origin onto the snapped (0, 0)
@@ -714,7 +714,7 @@ Last:
                     ts = New PointF(mousePoint_pic.X - ts.X, mousePoint_pic.Y - ts.Y)
                 Else
                     '図形が画面上でない場合は絶対位置を使用
-                    zs = SnapToGridP(New PointF(0, 0), 1, True, zm, mve)
+                    zs = SnapToGridP(New PointF(0, 0), KEYSHIFT, True, zm, mve)
                     ts = New PointF(zs.X - ts.X, zs.Y - ts.Y)
                 End If
                 '全体を移動

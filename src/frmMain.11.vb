@@ -13,8 +13,7 @@ Partial Public Class frmMain
             ' 1.4    :3
             ' 1.5～  :4
             ' 2.2～  :5
-            Const VERNUM = 5
-            sw.WriteLine(FILEHEADER & " " & VERNUM.ToString)
+            sw.WriteLine(FILEHEADER & " " & FILEVERSION.ToString)
             ' VERSION 2(3.10)開始
             ' 図面サイズ
             sw.WriteLine(Siz.Width.ToString("0.###") & " " & Siz.Height.ToString("0.###"))

@@ -235,7 +235,7 @@ Partial Public Class frmMain
 					Case clsFigure.EFKIND.FRECTANGLE
 						' A rate under 0.001 on either axis draws sharp corners. The y components
 						' are negated because the PostScript y axis points up.
-						If Fig(i).RoundRate.X < 0.001 Or Fig(i).RoundRate.Y < 0.001 Then
+						If Fig(i).RoundRate.X < EPSILON Or Fig(i).RoundRate.Y < EPSILON Then
 							WR.WriteLine(Fig(i).O.X.ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y).ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & (-Fig(i).U.Y).ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & (-Fig(i).V.Y).ToString("0.###") & " " & C2.ToString)
 							WR.WriteLine("DrawRectangle")
 						Else
@@ -300,7 +300,7 @@ Partial Public Class frmMain
 								WR.WriteLine("InitString")
 								' A transform is written only when the figure is transformed or a
 								' zoom differs from 1 by 0.001 or more.
-								If Fig(i).IsTransFormed Or Abs(Fig(i).Zoom.X - 1.0!) >= 0.001 Or Abs(Fig(i).Zoom.Y - 1.0!) >= 0.001 Then
+								If Fig(i).IsTransFormed Or Abs(Fig(i).Zoom.X - 1.0!) >= EPSILON Or Abs(Fig(i).Zoom.Y - 1.0!) >= EPSILON Then
 									ReDim Fm(-1)
 									If Fig(i).IsSloped Then
 										SetTransRotateExpand(New PointF(Fig(i).Zoom.X * Fig(i).U.X / r, Fig(i).Zoom.X * Fig(i).U.Y / r), New PointF(Fig(i).Zoom.Y * Fig(i).V.X / cs, Fig(i).Zoom.Y * Fig(i).V.Y / cs), Fm)

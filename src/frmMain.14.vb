@@ -67,7 +67,7 @@ Partial Public Class frmMain
                             ' A rectangle with both rounding rates set is always replaced by its
                             ' line pieces. Otherwise it is written as the plain four-corner path
                             ' below.
-                            If (Efig(i).RoundRate.X >= 0.001F And Efig(i).RoundRate.Y >= 0.001F) Then
+                            If (Efig(i).RoundRate.X >= EPSILON And Efig(i).RoundRate.Y >= EPSILON) Then
                                 Dim Jfig() As clsFigure = Fig(i).MakeLineFigure()
                                 Efig(i) = Jfig(0).Clone()
                                 o = True
@@ -181,7 +181,7 @@ Partial Public Class frmMain
                         Case clsFigure.EFKIND.FWORD
                             Dim tatestr As String = ""
                             ' Text is scaled from a 10 pt base: a 12 pt font gives scalebox 1.2.
-                            Dim rsize As Single = (Efig(i).FontSize) / 10.0F
+                            Dim rsize As Single = (Efig(i).FontSize) / DEFFONTSIZETEX
                             Dim us As Single = AbsVector(Efig(i).U)
                             Dim vs As Single = AbsVector(Efig(i).V)
                             Select Case (Efig(i).FontKind)
@@ -191,7 +191,7 @@ Partial Public Class frmMain
                             ' Any transform, or a zoom differing from 1 by 0.001 or more, takes
                             ' the rotate/scale path. U and V must have non-zero length here, since
                             ' both are divided by it.
-                            If Efig(i).IsTransFormed Or Math.Abs(Efig(i).Zoom.X - 1.0F) >= 0.001F Or Math.Abs(Efig(i).Zoom.Y - 1.0F) >= 0.001F Then
+                            If Efig(i).IsTransFormed Or Math.Abs(Efig(i).Zoom.X - 1.0F) >= EPSILON Or Math.Abs(Efig(i).Zoom.Y - 1.0F) >= EPSILON Then
                                 Dim rearr() As Single = {}
                                 If (Efig(i).IsSloped) Then
                                     SetTransRotateExpand(New PointF(Efig(i).Zoom.X * Efig(i).U.X / us, Efig(i).Zoom.X * Efig(i).U.Y / us), New PointF(Efig(i).Zoom.Y * Efig(i).V.X / vs, Efig(i).Zoom.Y * Efig(i).V.Y / vs), rearr)

@@ -225,7 +225,7 @@ Partial Public Class frmMain
                     f.SetComboBox(f.cboTInterval, Fig(Sel(i)).LWidth.ToString)
                     ' For FFUNC, TStr is split into the X and Y expressions, and LWidth is
                     ' shown as the interval.
-                    buf = GetStrSplit(Fig(Sel(i)).TStr, ";"c, 2)
+                    buf = GetStrSplit(Fig(Sel(i)).TStr, FUNC_SPL_CHAR, 2)
                     f.SetComboBox(f.cboFuncX, buf(0))
                     f.SetComboBox(f.cboFuncY, buf(1))
                     f.SetComboBox(f.cboFuncZoomX, Fig(Sel(i)).Scale.X.ToString)
@@ -253,9 +253,6 @@ Partial Public Class frmMain
         ' assume   :
         ' date     : 4 Feb. 2003
         '--------------------------------------------------------------
-        ' text shown when the selected figures differ
-        Const INDEFINITE As String = "(不定)" & ChrW(29)
-
         ' local variable
         Dim f As Byte = 0               ' temp figure style
         Dim fl As Byte = 0
@@ -290,127 +287,127 @@ Partial Public Class frmMain
                     ' f starts at 0, and the False cases OR in nothing. That leaves the stroke and
                     ' fill bits at 0, which is the value wanted.
                     Case False : f = (f Or &H0)
-                    Case True : f = (f Or &H1)
+                    Case True : f = (f Or clsFigure.STYLE_STROKE)
                 End Select
 
                 ' Check Filled
                 Select Case df.fillBool
                     Case False : f = (f Or &H0)
-                    Case True : f = (f Or &H2)
+                    Case True : f = (f Or clsFigure.STYLE_FILL)
                 End Select
 
                 ' Check LeftBorder
                 Select Case df.cboLKind.SelectedIndex Mod 2
-                    ' SelectedIndex 0..3 packs two bits: Mod 2 gives the left bit (&H4) and \ 2
-                    ' gives the right bit (&H8). Index 3 sets both.
-                    Case 0 : f = f And &HFB
-                    Case 1 : f = f Or &H4
+                    ' SelectedIndex 0..3 packs two bits: Mod 2 gives the left bit (STYLE_DOT1) and
+                    ' \ 2 gives the right bit (STYLE_DOT2). Index 3 sets both.
+                    Case 0 : f = f And Not clsFigure.STYLE_DOT1
+                    Case 1 : f = f Or clsFigure.STYLE_DOT1
                 End Select
 
                 ' Check RightBorder
                 Select Case df.cboLKind.SelectedIndex \ 2
-                    Case 0 : f = f And &HF7
-                    Case 1 : f = f Or &H8
+                    Case 0 : f = f And Not clsFigure.STYLE_DOT2
+                    Case 1 : f = f Or clsFigure.STYLE_DOT2
                 End Select
 
                 ' Check Curved
                 Select Case df.cheCurve.Checked
-                    Case False : f = f And &HEF
-                    Case True : f = (f Or &H10)
+                    Case False : f = f And Not clsFigure.STYLE_CURVE
+                    Case True : f = (f Or clsFigure.STYLE_CURVE)
                 End Select
 
                 ' Check Closed
                 Select Case df.cheClose.Checked
-                    Case False : f = f And &HDF
-                    Case True : f = (f Or &H20)
+                    Case False : f = f And Not clsFigure.STYLE_CLOSE
+                    Case True : f = (f Or clsFigure.STYLE_CLOSE)
                 End Select
 
                 ' Check Unlocked
                 Select Case df.cheUnlock.Checked
-                    Case False : f = f And &HBF
-                    Case True : f = (f Or &H40)
+                    Case False : f = f And Not clsFigure.STYLE_UNL
+                    Case True : f = (f Or clsFigure.STYLE_UNL)
                 End Select
 
                 ' Invalidate Color
                 Select Case df.cboColor.Text
                     ' ft marks which FStyle bits the dialog really set. A control showing
-                    ' INDEFINITE clears its bit, so the figure keeps its own value.
-                    Case INDEFINITE : ft = (ft And &HFE)
-                    Case Else : ft = (ft Or &H1)
+                    ' INDETERMINATESTRING clears its bit, so the figure keeps its own value.
+                    Case INDETERMINATESTRING : ft = (ft And Not clsFigure.STYLE_STROKE)
+                    Case Else : ft = (ft Or clsFigure.STYLE_STROKE)
                 End Select
 
                 ' Invalidate Filled
                 Select Case df.cboFColor.Text
-                    Case INDEFINITE : ft = (ft And &HFD)
-                    Case Else : ft = (ft Or &H2)
+                    Case INDETERMINATESTRING : ft = (ft And Not clsFigure.STYLE_FILL)
+                    Case Else : ft = (ft Or clsFigure.STYLE_FILL)
                 End Select
 
                 ' Invalidate LeftBorder
                 Select Case df.cboLKind.Text
-                    Case INDEFINITE : ft = (ft And &HFB)
-                    Case Else : ft = (ft Or &H4)
+                    Case INDETERMINATESTRING : ft = (ft And Not clsFigure.STYLE_DOT1)
+                    Case Else : ft = (ft Or clsFigure.STYLE_DOT1)
                 End Select
 
                 ' Invalidate RightBorder
                 Select Case df.cboLKind.Text
-                    Case INDEFINITE : ft = (ft And &HF7)
-                    Case Else : ft = (ft Or &H8)
+                    Case INDETERMINATESTRING : ft = (ft And Not clsFigure.STYLE_DOT2)
+                    Case Else : ft = (ft Or clsFigure.STYLE_DOT2)
                 End Select
 
                 ' Invalidate Curved
                 Select Case df.cheCurve.CheckState
-                    Case CheckState.Indeterminate : ft = (ft And &HEF)
-                    Case Else : ft = (ft Or &H10)
+                    Case CheckState.Indeterminate : ft = (ft And Not clsFigure.STYLE_CURVE)
+                    Case Else : ft = (ft Or clsFigure.STYLE_CURVE)
                 End Select
 
                 ' Invalidate Closed
                 Select Case df.cheClose.CheckState
-                    Case CheckState.Indeterminate : ft = (ft And &HDF)
-                    Case Else : ft = (ft Or &H20)
+                    Case CheckState.Indeterminate : ft = (ft And Not clsFigure.STYLE_CLOSE)
+                    Case Else : ft = (ft Or clsFigure.STYLE_CLOSE)
                 End Select
 
                 ' Invalidate Unlocked
                 Select Case df.cheUnlock.CheckState
-                    Case CheckState.Indeterminate : ft = (ft And &HBF)
-                    Case Else : ft = (ft Or &H40)
+                    Case CheckState.Indeterminate : ft = (ft And Not clsFigure.STYLE_UNL)
+                    Case Else : ft = (ft Or clsFigure.STYLE_UNL)
                 End Select
 
                 ' Check LeftArrow
                 Select Case df.cboArrow.SelectedIndex Mod 2
                     ' The arrow index uses the same two-bit packing as cboLKind: Mod 2 gives the
                     ' left arrow and \ 2 gives the right.
-                    Case 0 : fl = (fl And &HFE)
-                    Case 1 : fl = (fl Or &H1)
+                    Case 0 : fl = (fl And Not clsFigure.STYLEL_ARROW1)
+                    Case 1 : fl = (fl Or clsFigure.STYLEL_ARROW1)
                 End Select
 
                 ' Check RightArrow
                 Select Case df.cboArrow.SelectedIndex \ 2
-                    Case 0 : fl = (fl And &HFD)
-                    Case 1 : fl = (fl Or &H2)
+                    Case 0 : fl = (fl And Not clsFigure.STYLEL_ARROW2)
+                    Case 1 : fl = (fl Or clsFigure.STYLEL_ARROW2)
                 End Select
 
                 ' Invalidate LeftArrow
                 Select Case df.cboArrow.Text
-                    Case INDEFINITE : flt = (flt And &HFE)
-                    Case Else : flt = (flt Or &H1)
+                    Case INDETERMINATESTRING : flt = (flt And Not clsFigure.STYLEL_ARROW1)
+                    Case Else : flt = (flt Or clsFigure.STYLEL_ARROW1)
                 End Select
 
                 ' Invalidate RightArrow
                 Select Case df.cboArrow.Text
-                    Case INDEFINITE : flt = (flt And &HFD)
-                    Case Else : flt = (flt Or &H2)
+                    Case INDETERMINATESTRING : flt = (flt And Not clsFigure.STYLEL_ARROW2)
+                    Case Else : flt = (flt Or clsFigure.STYLEL_ARROW2)
                 End Select
 
                 ' Check UseCommand
                 Select Case df.cheWordCommand.Checked
-                    Case False : wft = (wft And &HFE)
-                    Case True : wft = (wft Or &H1)
+                    Case False : wft = (wft And Not clsFigure.STYLEW_COMMAND)
+                    Case True : wft = (wft Or clsFigure.STYLEW_COMMAND)
                 End Select
 
                 ' Invalidate UseCommand
                 Select Case df.cheWordCommand.CheckState
-                    Case CheckState.Indeterminate : cft = (cft And &HFE)
-                    Case Else : cft = (cft Or &H1)
+                    Case CheckState.Indeterminate : cft = (cft And Not clsFigure.STYLEW_COMMAND)
+                    Case Else : cft = (cft Or clsFigure.STYLEW_COMMAND)
                 End Select
 
                 ' Set the parameter to the figures
@@ -427,16 +424,16 @@ Partial Public Class frmMain
                     ' Invalidate LWidth
                     Select Case Fig(Sel(i)).FKind  ' FFig type. for figures have LWidth tag.
                         Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE
-                            If df.cboLWidth.Text <> INDEFINITE Then Fig(Sel(i)).LWidth = GetNumSng(df.cboLWidth.Text, 0.001, 256)
+                            If df.cboLWidth.Text <> INDETERMINATESTRING Then Fig(Sel(i)).LWidth = GetNumSng(df.cboLWidth.Text, 0.001, 256)
                             ' ToWin32 stores the colour as a Win32 COLORREF integer, not as a
                             ' Color.
-                            If df.cboColor.Text <> INDEFINITE Then Fig(Sel(i)).SColor = ColorTranslator.ToWin32(df.lblColor.BackColor)
+                            If df.cboColor.Text <> INDETERMINATESTRING Then Fig(Sel(i)).SColor = ColorTranslator.ToWin32(df.lblColor.BackColor)
                     End Select
 
                     ' Invalidate FColor
                     Select Case Fig(Sel(i)).FKind  ' for figures have Fill tag.
                         Case clsFigure.EFKIND.FLINE, clsFigure.EFKIND.FRECTANGLE, clsFigure.EFKIND.FELLIPSE, clsFigure.EFKIND.FWORD
-                            If df.cboFColor.Text <> INDEFINITE Then Fig(Sel(i)).FColor = ColorTranslator.ToWin32(df.lblFColor.BackColor)
+                            If df.cboFColor.Text <> INDETERMINATESTRING Then Fig(Sel(i)).FColor = ColorTranslator.ToWin32(df.lblFColor.BackColor)
                     End Select
 
                     ' Set parameters if it is avairable
@@ -447,32 +444,32 @@ Partial Public Class frmMain
                             ' Get current rate
                             tmpP = Fig(Sel(i)).RoundRate
                             ' Modefied rate if not invalid
-                            If df.cboRoundX.Text <> INDEFINITE Then tmpP.X = GetNumSng(df.cboRoundX.Text, 0, 1)
-                            If df.cboRoundY.Text <> INDEFINITE Then tmpP.Y = GetNumSng(df.cboRoundY.Text, 0, 1)
+                            If df.cboRoundX.Text <> INDETERMINATESTRING Then tmpP.X = GetNumSng(df.cboRoundX.Text, 0, 1)
+                            If df.cboRoundY.Text <> INDETERMINATESTRING Then tmpP.Y = GetNumSng(df.cboRoundY.Text, 0, 1)
                             ' Set round rate
                             Fig(Sel(i)).RoundRate = tmpP
 
                         Case clsFigure.EFKIND.FELLIPSE
 
-                            If df.cboAngleStart.Text <> INDEFINITE Then Fig(Sel(i)).AngleS = GetModSpan(GetNumSng(df.cboAngleStart.Text, -360, 360), 360)
-                            If df.cboAngleEnd.Text <> INDEFINITE Then Fig(Sel(i)).AngleE = GetModSpan(GetNumSng(df.cboAngleEnd.Text, -360, 360), 360)
+                            If df.cboAngleStart.Text <> INDETERMINATESTRING Then Fig(Sel(i)).AngleS = GetModSpan(GetNumSng(df.cboAngleStart.Text, -360, 360), 360)
+                            If df.cboAngleEnd.Text <> INDETERMINATESTRING Then Fig(Sel(i)).AngleE = GetModSpan(GetNumSng(df.cboAngleEnd.Text, -360, 360), 360)
 
                         Case clsFigure.EFKIND.FWORD
                             ' Get working zoom
                             tmpP = Fig(Sel(i)).Zoom
                             ' Set Zoom.X parameter if it is not invalid
-                            If df.cboWordZoomX.Text <> INDEFINITE Then
+                            If df.cboWordZoomX.Text <> INDETERMINATESTRING Then
                                 tmpP.X = GetNumSng(df.cboWordZoomX.Text, 0.001, 100)
                             End If
                             ' Set Zoom.Y parameter if it is not invalid
-                            If df.cboWordZoomY.Text <> INDEFINITE Then
+                            If df.cboWordZoomY.Text <> INDETERMINATESTRING Then
                                 tmpP.Y = GetNumSng(df.cboWordZoomY.Text, 0.001, 100)
                             End If
                             ' Set Zoom parameter
                             Fig(Sel(i)).Zoom = tmpP
                             ' Set String parameter if it is not invalid
 
-                            If df.cboWord.Text <> INDEFINITE Then
+                            If df.cboWord.Text <> INDETERMINATESTRING Then
                                 Fig(Sel(i)).TStr = df.cboWord.Text
 
                                 ' b turns True after the first FWORD figure, so only that figure's
@@ -490,7 +487,7 @@ Partial Public Class frmMain
                             End If
 
                             ' Set FontSize parameter if it is not invalid
-                            If df.cboFontSize.Text <> INDEFINITE Then
+                            If df.cboFontSize.Text <> INDETERMINATESTRING Then
                                 Fig(Sel(i)).FontSize = GetNumSng(df.cboFontSize.Text, 1, 256)
 
                                 If b = False Then
@@ -499,7 +496,7 @@ Partial Public Class frmMain
                             End If
 
                             ' Set Font/FontStyle parameter if it is not invalid
-                            If df.cboFont.Text <> INDEFINITE Or df.cboFontStyle.Text <> INDEFINITE Then
+                            If df.cboFont.Text <> INDETERMINATESTRING Or df.cboFontStyle.Text <> INDETERMINATESTRING Then
                                 Fig(Sel(i)).FontKind = CType(df.GetComboFontAndFontStyle(Fig(Sel(i)).FontKind), clsPSFont.EFONT)
 
                                 If b = False Then
@@ -511,18 +508,18 @@ Partial Public Class frmMain
 
                         Case clsFigure.EFKIND.FFUNC 'function
                             ' Create string array from strings separeted by ";"
-                            strSplit = GetStrSplit(Fig(Sel(i)).TStr, ";"c, 2)
+                            strSplit = GetStrSplit(Fig(Sel(i)).TStr, FUNC_SPL_CHAR, 2)
                             ' Set either the first or the second parameter that is not invalid
-                            If df.cboFuncX.Text <> INDEFINITE Then strSplit(0) = df.cboFuncX.Text
-                            If df.cboFuncY.Text <> INDEFINITE Then strSplit(1) = df.cboFuncY.Text
+                            If df.cboFuncX.Text <> INDETERMINATESTRING Then strSplit(0) = df.cboFuncX.Text
+                            If df.cboFuncY.Text <> INDETERMINATESTRING Then strSplit(1) = df.cboFuncY.Text
                             ' Set Domain parameters
-                            Fig(Sel(i)).TStr = strSplit(0) & ";" & strSplit(1)
-                            If df.cboTDomStart.Text <> INDEFINITE Then Fig(Sel(i)).DomainS = GetNumSng(df.cboTDomStart.Text, -10000, 10000)
-                            If df.cboTDomEnd.Text <> INDEFINITE Then Fig(Sel(i)).DomainE = GetNumSng(df.cboTDomEnd.Text, -10000, 10000)
+                            Fig(Sel(i)).TStr = strSplit(0) & FUNC_SPL_CHAR & strSplit(1)
+                            If df.cboTDomStart.Text <> INDETERMINATESTRING Then Fig(Sel(i)).DomainS = GetNumSng(df.cboTDomStart.Text, -10000, 10000)
+                            If df.cboTDomEnd.Text <> INDETERMINATESTRING Then Fig(Sel(i)).DomainE = GetNumSng(df.cboTDomEnd.Text, -10000, 10000)
                             ' Get working zoom
                             tmpP = Fig(Sel(i)).Scale
                             ' Set zoom parameter if it is not invalid
-                            If df.cboFuncZoomX.Text <> INDEFINITE Then
+                            If df.cboFuncZoomX.Text <> INDETERMINATESTRING Then
                                 tmpP.X = GetNumSng(df.cboFuncZoomX.Text, 0.001, 10000)
                                 ' bFunc plays the same role as b: only the first FFUNC figure's
                                 ' function settings are saved.
@@ -531,7 +528,7 @@ Partial Public Class frmMain
                                 End If
                             End If
                             ' Set zoom parameter if it is not invalid
-                            If df.cboFuncZoomY.Text <> INDEFINITE Then
+                            If df.cboFuncZoomY.Text <> INDETERMINATESTRING Then
                                 tmpP.Y = GetNumSng(df.cboFuncZoomY.Text, 0.001, 10000)
                                 If bFunc = False Then
                                     ini.WriteIni(SEC_NAME, ("FunctionScaleY"), tmpP.Y)
@@ -541,7 +538,7 @@ Partial Public Class frmMain
                             ' Set Zoom parameter
                             Fig(Sel(i)).Scale = tmpP
                             ' Set LWidth parameter if it is not invalid
-                            If df.cboTInterval.Text <> INDEFINITE Then
+                            If df.cboTInterval.Text <> INDETERMINATESTRING Then
                                 ' For function figures, LWidth is the interval, not a line width,
                                 ' so its range differs from the 0.001..256 used at 411.
                                 Fig(Sel(i)).LWidth = GetNumSng(df.cboTInterval.Text, 0.001, 10000)
@@ -614,8 +611,8 @@ Partial Public Class frmMain
 
             If ret = DialogResult.OK Then
                 ' Get the new size
-                NewSiz.Width = GetNumSng(df.txtWidth.Text, 0, 32768)
-                NewSiz.Height = GetNumSng(df.txtHeight.Text, 0, 32768)
+                NewSiz.Width = GetNumSng(df.txtWidth.Text, 0, MAXPARSIZEW)
+                NewSiz.Height = GetNumSng(df.txtHeight.Text, 0, MAXPARSIZEH)
                 ini.WriteIni(SEC_NAME, ("SizeWidth"), NewSiz.Width)
                 ini.WriteIni(SEC_NAME, ("SizeHeight"), NewSiz.Height)
 

@@ -34,14 +34,14 @@ Partial Public Class frmMain
             Case Else
                 For i = 0 To selPointNum - 1
                     pnt = GetSelPointAreaLocation(selPoint(i), Fig(Sel(0)).O, Fig(Sel(0)).U, Fig(Sel(0)).V)
-                    If selPoint(i) = 8 Then pnt = Fig(Sel(0)).FuncCenter
+                    If selPoint(i) = LBLMC Then pnt = Fig(Sel(0)).FuncCenter
                     xEnabled = True
                     yEnabled = True
                     Select Case selPoint(i)
                         ' Points 1, 3, 5 and 7 go through SetComboBoxN and never enable the
                         ' labels. A label is enabled only when at least one selected point uses
                         ' SetComboBox.
-                        Case 1, 3, 5, 7
+                        Case LBLTC, LBLMR, LBLBC, LBLML
                             xEnabled = False
                             yEnabled = False
                     End Select
@@ -77,7 +77,7 @@ Partial Public Class frmMain
                             Case clsFigure.EFKIND.FLINE : pnt = .P(selPoint(i))
                             Case clsFigure.EFKIND.FWORD : pnt = .O
                             Case Else
-                                If selPoint(i) < 8 Then pnt = GetSelPointAreaLocation(selPoint(i), .O, .U, .V) Else pnt = .FuncCenter
+                                If selPoint(i) < LBLNUMA Then pnt = GetSelPointAreaLocation(selPoint(i), .O, .U, .V) Else pnt = .FuncCenter
                         End Select
                         Dim old As PointF = pnt
                         If df.cboPosX.Enabled And df.cboPosX.Text <> INDETERMINATESTRING Then pnt.X = GetNumSng(df.cboPosX.Text, -MAXPARSIZEW, MAXPARSIZEW)
@@ -86,7 +86,7 @@ Partial Public Class frmMain
                             Case clsFigure.EFKIND.FLINE : .P(selPoint(i)) = pnt
                             Case clsFigure.EFKIND.FWORD : .O = pnt
                             Case Else
-                                If selPoint(i) < 8 Then
+                                If selPoint(i) < LBLNUMA Then
                                     Dim d As PointF = MultiplyInverseVector(.U, .V, New PointF(pnt.X - old.X, pnt.Y - old.Y))
                                     SetAreaExtend(selPoint(i), .O, .U, .V, d.X, d.Y, po2, pu2, pv2)
                                     .O = po2 : .U = pu2 : .V = pv2
@@ -389,9 +389,9 @@ Partial Public Class frmMain
             frmC.txtGridWidth.Text = gridInterval.ToString
             frmC.cheAutoSave.Checked = autosavebool
             If frmC.ShowDialog(Me) = DialogResult.OK Then
-                ' The grid width text is converted by GetNumInt with 4 and MAXDOTWIDTH as its
+                ' The grid width text is converted by GetNumInt with MINDOTWIDTH and MAXDOTWIDTH as its
                 ' limits.
-                SetGrid(frmC.cheGridShow.Checked, frmC.cheGridFit.Checked, GetNumInt(frmC.txtGridWidth.Text, 4, MAXDOTWIDTH))
+                SetGrid(frmC.cheGridShow.Checked, frmC.cheGridFit.Checked, GetNumInt(frmC.txtGridWidth.Text, MINDOTWIDTH, MAXDOTWIDTH))
                 autosavebool = frmC.cheAutoSave.Checked
                 IniSetCustom()
             End If
@@ -532,8 +532,8 @@ Partial Public Class frmMain
         ' Suppress frmMain_Resize while the stored size is applied, because no drawing exists yet
         ' and the settings have not been read.
         autoResizeBool = True
-        Width = ini.GetIniInt(SEC_NAME, "FormWidth", 600)
-        Height = ini.GetIniInt(SEC_NAME, "FormHeight", 600)
+        Width = ini.GetIniInt(SEC_NAME, "FormWidth", DEFFORMSIZEW)
+        Height = ini.GetIniInt(SEC_NAME, "FormHeight", DEFFORMSIZEH)
         autoResizeBool = False
 
         IniGetCustom()
@@ -569,7 +569,7 @@ Partial Public Class frmMain
                 ' Only the first file opens in this window. Each further file starts its own
                 ' process, at most 15 more, so with 20 valid paths 4 are ignored. Quoting keeps
                 ' paths with spaces as one argument.
-                For i As Integer = 1 To Math.Min(cmd.Length, 16) - 1
+                For i As Integer = 1 To Math.Min(cmd.Length, MAXSHELLNUM) - 1
                     System.Diagnostics.Process.Start(Application.ExecutablePath, """" & cmd(i) & """")
                 Next
             End If
@@ -643,8 +643,8 @@ Partial Public Class frmMain
         FigNum = 0
         ParNum = 0
         'size
-        Siz.Width = CSng(ini.GetIniStr(SEC_NAME, "SizeWidth", "400"))
-        Siz.Height = CSng(ini.GetIniStr(SEC_NAME, "SizeHeight", "400"))
+        Siz.Width = CSng(ini.GetIniStr(SEC_NAME, "SizeWidth", DEFSIZEW.ToString))
+        Siz.Height = CSng(ini.GetIniStr(SEC_NAME, "SizeHeight", DEFSIZEH.ToString))
 
         If Not fileinf Is Nothing Then fileinf.Dispose()
         fileinf = New clsFile("", "dpr")
@@ -798,7 +798,7 @@ Partial Public Class frmMain
         ostrs = CType(e.Data.GetData(DataFormats.FileDrop), String())
         ' Dropped files are never loaded into this window. Each opens in a new process, up to 16
         ' of them.
-        For i As Integer = 0 To Math.Min(ostrs.Length, 16) - 1
+        For i As Integer = 0 To Math.Min(ostrs.Length, MAXSHELLNUM) - 1
             System.Diagnostics.Process.Start(Application.ExecutablePath, """" & ostrs(i) & """")
         Next
     End Sub

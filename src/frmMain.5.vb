@@ -730,7 +730,7 @@ Partial Public Class frmMain
         Me.txtGridWidth.BorderStyle = System.Windows.Forms.BorderStyle.None
         Me.txtGridWidth.Location = New System.Drawing.Point(160, 0)
         Me.txtGridWidth.Name = "txtGridWidth"
-        Me.txtGridWidth.Size = New System.Drawing.Size(SCROLLLARGECHANGE, 12)
+        Me.txtGridWidth.Size = New System.Drawing.Size(32, 12)
         Me.txtGridWidth.TabIndex = 3
         Me.txtGridWidth.Text = "10"
         Me.ttpMain.SetToolTip(Me.txtGridWidth, "グリッドの幅")
@@ -819,7 +819,7 @@ Partial Public Class frmMain
         '
         Me.vscrMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.vscrMain.Enabled = False
-        Me.vscrMain.LargeChange = MAXDOTWIDTH
+        Me.vscrMain.LargeChange = 100
         Me.vscrMain.Name = "vscrMain"
         Me.vscrMain.Size = New System.Drawing.Size(16, 320)
         Me.vscrMain.TabIndex = 0
@@ -837,7 +837,7 @@ Partial Public Class frmMain
         '
         Me.hscrMain.Dock = System.Windows.Forms.DockStyle.Fill
         Me.hscrMain.Enabled = False
-        Me.hscrMain.LargeChange = MAXDOTWIDTH
+        Me.hscrMain.LargeChange = 100
         Me.hscrMain.Name = "hscrMain"
         Me.hscrMain.Size = New System.Drawing.Size(464, 16)
         Me.hscrMain.TabIndex = 1

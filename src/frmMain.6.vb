@@ -3,13 +3,13 @@ Partial Public Class frmMain
 
 #Region "設定"
     Private Sub IniGetCustom()
-        SGridBool = ini.GetIniBool(SEC_NAME, "DrawGrid", True)
-        FGridBool = ini.GetIniBool(SEC_NAME, "SnapToGrid", True)
-        gridInterval = ini.GetIniInt(SEC_NAME, "GridWidth", 10)
-        ' The stored grid width is clamped to 4 through MAXDOTWIDTH, so a stored 2 becomes 4.
-        gridInterval = Math.Max(gridInterval, 4)
+        SGridBool = ini.GetIniBool(SEC_NAME, "DrawGrid", DEFSGRIDBOOL)
+        FGridBool = ini.GetIniBool(SEC_NAME, "SnapToGrid", DEFFGRIDBOOL)
+        gridInterval = ini.GetIniInt(SEC_NAME, "GridWidth", DEFDOTWIDTH)
+        ' The stored grid width is clamped to MINDOTWIDTH through MAXDOTWIDTH, so a stored 2 becomes 4.
+        gridInterval = Math.Max(gridInterval, MINDOTWIDTH)
         gridInterval = Math.Min(gridInterval, MAXDOTWIDTH)
-        autosavebool = ini.GetIniBool(SEC_NAME, "AutoBackup", True)
+        autosavebool = ini.GetIniBool(SEC_NAME, "AutoBackup", DEFAUTOSAVEBOOL)
     End Sub
     Private Sub IniSetCustom()
         ' These keys match the ones read in IniGetCustom.
@@ -36,15 +36,15 @@ Partial Public Class frmMain
         Select Case e.KeyCode
             Case Keys.ShiftKey
                 ' Flag bits: 1 Shift, 2 Ctrl, 4 Alt, 8 PageDown, 16 PageUp.
-                shift = shift Or &H1S
+                shift = shift Or KEYSHIFT
             Case Keys.ControlKey
-                shift = shift Or &H2S
+                shift = shift Or KEYCTRL
             Case Keys.Menu
-                shift = shift Or &H4S
+                shift = shift Or KEYALT
             Case Keys.PageDown
-                shift = shift Or &H8S
+                shift = shift Or KEYHIDE
             Case Keys.PageUp
-                shift = shift Or &H10S
+                shift = shift Or KEYAREA
             Case Keys.Escape
                 CancelArea()
         End Select
@@ -54,16 +54,16 @@ Partial Public Class frmMain
             Case Keys.ShiftKey
                 ' Each mask clears one bit and keeps only the low byte, which holds all five
                 ' flags.
-                shift = shift And &HFEs
+                shift = shift And Not KEYSHIFT
             Case Keys.ControlKey
-                shift = shift And &HFDs
+                shift = shift And Not KEYCTRL
                 ctrlCount = ctrlCount + 1
             Case Keys.Menu
-                shift = shift And &HFBs
+                shift = shift And Not KEYALT
             Case Keys.PageDown
-                shift = shift And &HF7s
+                shift = shift And Not KEYHIDE
             Case Keys.PageUp
-                shift = shift And &HEFs
+                shift = shift And Not KEYAREA
         End Select
     End Sub
     Private Sub frmMain_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Deactivate
@@ -124,10 +124,10 @@ Partial Public Class frmMain
                         SetMsg(1)
                     End If
                 Else
-                    selStartIdx = GetSelFig(A_pic.X, A_pic.Y, (shift And &H8) > 0, m, margin_pic)
+                    selStartIdx = GetSelFig(A_pic.X, A_pic.Y, (shift And KEYHIDE) > 0, m, margin_pic)
                     ' Holding PageUp makes any click act like a click on empty space, so a rubber
                     ' band can start over a figure.
-                    If (shift And &H10) > 0 Then
+                    If (shift And KEYAREA) > 0 Then
                         selStartIdx = -1
                     End If
                     ' Clicking empty space while something is selected only clears the selection.
@@ -158,7 +158,7 @@ Partial Public Class frmMain
                         If res Then
                             ' Ctrl-click on a selected figure deselects it instead of starting a
                             ' drag.
-                            If (shift And &H2) > 0 Then
+                            If (shift And KEYCTRL) > 0 Then
                                 RemoveSel(resIdx)
                                 SetSelEnabled(SelNum > 0)
                                 SetSelPoint()
@@ -177,7 +177,7 @@ Partial Public Class frmMain
                         Else
                             ' Without Ctrl, clicking an unselected figure replaces the selection;
                             ' with Ctrl it is added.
-                            If (shift And &H2) = 0 Then
+                            If (shift And KEYCTRL) = 0 Then
                                 RemoveSel()
                             End If
                             AddSel(selStartIdx)
@@ -205,14 +205,14 @@ Partial Public Class frmMain
                     SetDirty()
                     DrawFig()
                     LinkBool = False
-                    If (shift And &H2) > 0 Then
+                    If (shift And KEYCTRL) > 0 Then
                         LinkBool = True
                     End If
                 End If
                 ' AreaBool is still True after a finished segment, so only Ctrl keeps the line
                 ' going. The end point becomes the next start, and LinkBool makes the next click
                 ' extend the same figure.
-                If Not AreaBool Or (shift And &H2) > 0 Then
+                If Not AreaBool Or (shift And KEYCTRL) > 0 Then
                     dragStart_pic.X = selPoint.X
                     dragStart_pic.Y = selPoint.Y
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
@@ -307,11 +307,11 @@ Partial Public Class frmMain
                 End If
             Case EMODE.MWORD
                 AddFig(clsFigure.EFKIND.FWORD, selEnd_pic.X, selEnd_pic.Y, 1, 1)
-                Fig(FigNum - 1).AddFigPoint(ini.GetIniStr(SEC_NAME, "StringSize", DEFWORDSIZE), ini.GetIniInt(SEC_NAME, "StringFont", 8))
+                Fig(FigNum - 1).AddFigPoint(ini.GetIniStr(SEC_NAME, "StringSize", DEFWORDSIZE), ini.GetIniInt(SEC_NAME, "StringFont", DEFWORDFONT))
                 Fig(FigNum - 1).AddFigPoint(ini.GetIniInt(SEC_NAME, "StringScaleX", 1), ini.GetIniInt(SEC_NAME, "StringScaleY", 1))
-                Fig(FigNum - 1).TStr = ini.GetIniStr(SEC_NAME, DEFWORDSTR, DEFWORDSTR)
+                Fig(FigNum - 1).TStr = ini.GetIniStr(SEC_NAME, "String", DEFWORDSTR)
                 Fig(FigNum - 1).PNum = 0
-                Fig(FigNum - 1).UseCommand = ini.GetIniBool(SEC_NAME, "StringCommand", False)
+                Fig(FigNum - 1).UseCommand = ini.GetIniBool(SEC_NAME, "StringCommand", DEFWORDCOMMAND)
                 AddSel(FigNum - 1)
                 DrawFig()
                 ' Cancelling the dialog deletes the new text figure; OK keeps it. Either way the
@@ -359,7 +359,7 @@ Partial Public Class frmMain
                 Case EMODE.MAREA
                     Dim tPoint As PointF
                     tPoint = New PointF(selPoint.X, selPoint.Y)
-                    If (shift And &H1) = 0 Then
+                    If (shift And KEYSHIFT) = 0 Then
                         ' Without Shift, the drop point is clamped so the selection's box
                         ' (moveStart_pic to moveEnd_pic, in picture pixels) stays on the canvas.
                         ' For example, margin 10, moveStart_pic.X 60 and dragStart_pic.X 100 give
@@ -390,7 +390,7 @@ Partial Public Class frmMain
                     DragBool = False
                     tPoint.X = selPoint.X
                     tPoint.Y = selPoint.Y
-                    If (shift And &H1) = 0 Then
+                    If (shift And KEYSHIFT) = 0 Then
                         ' This clamp must match the one in ScreenMouseMove, or the figures land
                         ' somewhere other than where the preview showed them.
                         tPoint.X = Math.Max(tPoint.X, dragStart_pic.X - moveStart_pic.X + margin_pic.X)

@@ -66,14 +66,14 @@ Partial Public Class frmMain
                                     Case clsFigure.LINEKIND.DASH
                                         ' Dash patterns are multiples of the pen width, so they
                                         ' scale with LWidth.
-                                        pn.DashPattern = New Single() {4, 1}
+                                        pn.DashPattern = New Single() {LINTERVALDASH, LINTERVAL}
                                         pn.DashStyle = Drawing2D.DashStyle.Custom
                                     Case clsFigure.LINEKIND.DOT
-                                        pn.DashPattern = New Single() {1, 1}
+                                        pn.DashPattern = New Single() {LINTERVALDOT, LINTERVAL}
                                         pn.DashStyle = Drawing2D.DashStyle.Custom
                                         pn.DashCap = Drawing2D.DashCap.Round
                                     Case clsFigure.LINEKIND.DASHDOT
-                                        pn.DashPattern = New Single() {10, 1, 1, 1}
+                                        pn.DashPattern = New Single() {LINTERVALDASHDOT1, LINTERVAL, LINTERVALDASHDOT2, LINTERVAL}
                                         pn.DashStyle = Drawing2D.DashStyle.Custom
                                 End Select
                                 ' A width of zero or less keeps the pen's default width of 1.
@@ -92,7 +92,7 @@ Partial Public Class frmMain
                             Case clsFigure.EFKIND.FRECTANGLE    '四角形
                                 ' A plain rectangle is drawn when either rounding rate is below
                                 ' 0.001.
-                                If Fig(i).RoundRate.X < 0.001! Or Fig(i).RoundRate.Y < 0.001! Then
+                                If Fig(i).RoundRate.X < EPSILON Or Fig(i).RoundRate.Y < EPSILON Then
                                     DrawFigRectangle(g, pn, br, zm, ofs, Fig(i).O, Fig(i).U, Fig(i).V, modeF, modeA)
                                 Else
                                     DrawFigRoundedRectangle(g, pn, br, zm, ofs, Fig(i).O, Fig(i).U, Fig(i).V, Fig(i).RoundRate.X, Fig(i).RoundRate.Y, modeF, modeA)
@@ -264,7 +264,7 @@ Partial Public Class frmMain
             g.MultiplyTransform(mat)
         End Using
         ' Equal start and end angles draw nothing at all, not a full ellipse.
-        If Abs(sa - ea) < 0.001! Then
+        If Abs(sa - ea) < EPSILON Then
             Exit Sub
         End If
 
@@ -278,11 +278,11 @@ Partial Public Class frmMain
         spanAngle = (nextAngleE - nextAngle + 720.0!) Mod 360.0!
         ' Angles that land on the same direction, such as 0 and 360, mean a full turn rather than
         ' nothing.
-        If Abs(spanAngle) < 0.001! Then
+        If Abs(spanAngle) < EPSILON Then
             spanAngle = 360.0!
         End If
         If modeF Then
-            If Abs(nextAngle) < 0.001! And Abs(nextAngleE - 360.0!) < 0.001! Then
+            If Abs(nextAngle) < EPSILON And Abs(nextAngleE - 360.0!) < EPSILON Then
                 g.FillEllipse(br, 0.0!, 0.0!, wid_f, hei_f)
             Else
                 ' GDI+ measures angles clockwise with y pointing down, so the arc starts at 360
@@ -314,11 +314,11 @@ Partial Public Class frmMain
     ''' SetUndo(True) write slot 0 and mark it as the saved state.
     ''' </summary>
     Private Sub ResetUndo()
-        ReDim ud(15)
-        bndUD = 15
-        rbndUD = 15
-        nowUD = 15
-        clnUD = 15
+        ReDim ud(UDLEN - 1)
+        bndUD = UDLEN - 1
+        rbndUD = UDLEN - 1
+        nowUD = UDLEN - 1
+        clnUD = UDLEN - 1
     End Sub
     Private Sub SetUndo(ByVal initBool As Boolean)
         Dim i As Integer
@@ -327,11 +327,11 @@ Partial Public Class frmMain
             ' bndUD drops it. This keeps at most 15 undo steps.
             If nowUD = bndUD Then
                 bndUD += 1
-                If bndUD = 16 Then bndUD = 0
+                If bndUD = UDLEN Then bndUD = 0
             End If
         End If
         nowUD += 1
-        If nowUD = 16 Then nowUD = 0
+        If nowUD = UDLEN Then nowUD = 0
         ' The slot written over no longer holds the saved file.
         If Not initBool And nowUD = clnUD Then clnUD = -1
         ' Writing a new snapshot cuts off any redo steps beyond it.
@@ -379,10 +379,10 @@ Partial Public Class frmMain
         RemoveSelPoint()
         If doBool Then
             nowUD += 1
-            If nowUD = 16 Then nowUD = 0
+            If nowUD = UDLEN Then nowUD = 0
         Else
             nowUD -= 1
-            If nowUD = -1 Then nowUD = 15
+            If nowUD = -1 Then nowUD = UDLEN - 1
         End If
         '---FigureInfo---
         Siz = ud(nowUD).PSize
@@ -418,7 +418,7 @@ Partial Public Class frmMain
         End If
         ' Undo stays enabled while nowUD is not (bndUD + 1) Mod 16, the oldest slot kept. Redo
         ' stays enabled while nowUD is not rbndUD.
-        Call SetDoEnabled((Not nowUD = (bndUD + 1) Mod 16), (Not nowUD = rbndUD))
+        Call SetDoEnabled((Not nowUD = (bndUD + 1) Mod UDLEN), (Not nowUD = rbndUD))
         Call SetSelEnabled(SelNum > 0)
 
         '再描画
@@ -485,7 +485,7 @@ Partial Public Class frmMain
         ' away from zero and Fix and \ truncate toward zero, giving the nearest multiple. Example:
         ' interval 10, zm 2, ofs 5, num 33 gives (33-5)/2 = 14, then (19 \ 10) * 10 = 10, then
         ' 10*2+5 = 25 pixels.
-        If FGridBool And ((sft And &H4) = 0) And modeG Then
+        If FGridBool And ((sft And KEYALT) = 0) And modeG Then
             If num - ofsXY < 0 Then
                 new_f = (CLng(Fix((num - ofsXY) / zm - gridInterval / 2.0#)) \ gridInterval) * gridInterval
             Else
@@ -495,12 +495,12 @@ Partial Public Class frmMain
             new_f = (num - ofsXY) / zm
         End If
         ' Clamping happens in drawing units before the value is turned back into pixels.
-        If (sft And &H1) = 0 Then new_f = Min(Max(new_f, CSng(minnum)), CSng(maxnum))
+        If (sft And KEYSHIFT) = 0 Then new_f = Min(Max(new_f, CSng(minnum)), CSng(maxnum))
         Return CInt(new_f * zm + ofsXY)
     End Function
     Private Function SnapToGridF(ByVal num As Single, ByVal sft As Byte, ByVal maxnum As Single, ByVal minnum As Single, ByVal modeG As Boolean, ByRef zm As Single, ByRef ofsXY As Integer) As Single
         Dim new_f As Single
-        If FGridBool And ((sft And &H4) = 0) And modeG Then
+        If FGridBool And ((sft And KEYALT) = 0) And modeG Then
             If num - ofsXY < 0 Then
                 new_f = (CLng(Fix((num - ofsXY) / zm - gridInterval / 2.0#)) \ gridInterval) * gridInterval
             Else
@@ -509,7 +509,7 @@ Partial Public Class frmMain
         Else
             new_f = (num - ofsXY) / zm
         End If
-        If (sft And &H1) = 0 Then new_f = Min(Max(new_f, minnum), maxnum)
+        If (sft And KEYSHIFT) = 0 Then new_f = Min(Max(new_f, minnum), maxnum)
         Return new_f * zm + ofsXY
     End Function
     Private Function SnapToGridP(ByVal p_pic As Point, ByVal sft As Byte, ByVal modeG As Boolean, ByRef zm As Single, ByRef ofs As Point) As Point
@@ -539,7 +539,7 @@ Partial Public Class frmMain
         ' result stays in those coordinates, scaled by zm.
         new_pic = New PointF(p_pic.X / zm, p_pic.Y / zm)
         new_csys = MultiplyInverseVector(u, v, new_pic)
-        If FGridBool And ((sft And &H4) = 0) And modeG Then
+        If FGridBool And ((sft And KEYALT) = 0) And modeG Then
             If ubool Then
                 If new_csys.X < 0.0! Then
                     new_csys.X = (CLng(Fix(new_csys.X - gridInterval / 2.0#)) \ gridInterval) * gridInterval
@@ -584,7 +584,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub SetGridControl()
         If ComAct Then Exit Sub
-        SetGrid(cheGridShow.Checked, cheGridFit.Checked, GetNumInt(txtGridWidth.Text, 4, MAXDOTWIDTH))
+        SetGrid(cheGridShow.Checked, cheGridFit.Checked, GetNumInt(txtGridWidth.Text, MINDOTWIDTH, MAXDOTWIDTH))
         IniSetCustom()
         DrawFig()
     End Sub
@@ -628,7 +628,7 @@ Partial Public Class frmMain
             shp.P1 = moveStart_pic
             shp.P2 = moveEnd_pic
             ' A frame with no width or no height is shown as a dashed line.
-            If Abs(sysX - eysX) < 0.001! Or Abs(sysY - eysY) < 0.001! Then
+            If Abs(sysX - eysX) < EPSILON Or Abs(sysY - eysY) < EPSILON Then
                 shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEDASHEDLINE
             Else
                 shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEDASHEDRECTANGLE
@@ -639,7 +639,7 @@ Partial Public Class frmMain
 
     Private Sub SetBound(ByRef p As PointF)
         ' Clamping to the sheet is skipped only while bit 1 of shift is set.
-        If (shift And &H1) = 0 Then
+        If (shift And KEYSHIFT) = 0 Then
             p.X = Min(Max(p.X, 0.0!), Siz.Width)
             p.Y = Min(Max(p.Y, 0.0!), Siz.Height)
         End If

@@ -10,17 +10,17 @@ Partial Public Class frmMain
 		' Bit 0 of shift turns clamping off. Otherwise s is limited so that o + s * uv / |uv|
 		' stays within 0..Siz. With o.X = 100, width 500 and uv = (2, 0), s is limited to
 		' -100..400.
-		If (shift And 1) = 0 Then
+		If (shift And KEYSHIFT) = 0 Then
 			'拡大率が中心より大きくなる場合
 			b = AbsVector(uv)
 			ReDim f(1)
 			' Axes whose component is below 0.001 are skipped to avoid dividing by almost zero.
-			If Math.Abs(uv.X) >= 0.001F Then
+			If Math.Abs(uv.X) >= EPSILON Then
 				f(0) = (Siz.Width - o.X) * b / uv.X
 				f(1) = -o.X * b / uv.X
 				s = Math.Min(Math.Max(s, Math.Min(f(0), f(1))), Math.Max(f(0), f(1)))
 			End If
-			If Math.Abs(uv.Y) >= 0.001F Then
+			If Math.Abs(uv.Y) >= EPSILON Then
 				f(0) = (Siz.Height - o.Y) * b / uv.Y
 				f(1) = -o.Y * b / uv.Y
 				s = Math.Min(Math.Max(s, Math.Min(f(0), f(1))), Math.Max(f(0), f(1)))
@@ -32,7 +32,7 @@ Partial Public Class frmMain
 	Private Sub SetBound(ByRef s As PointF, ByVal o As PointF, ByVal u As PointF, ByVal v As PointF)
 		Dim b As PointF
 		
-		If (shift And 1) = 0 Then
+		If (shift And KEYSHIFT) = 0 Then
 			'拡大率が中心より大きくなる場合
 			b = mdlMain.MultiplyVector(u, v, s)
 			' Clamp the offset b so that o + b stays inside the canvas on each axis, then map it
@@ -146,7 +146,7 @@ Partial Public Class frmMain
 		SetSelPoint()
 		
 		'編集結果を設定
-		If Math.Abs(x) >= 0.001F Or Math.Abs(y) >= 0.001F Or modeD Then
+		If Math.Abs(x) >= EPSILON Or Math.Abs(y) >= EPSILON Or modeD Then
 			SetDirty()
 		End If
 	End Sub
@@ -317,7 +317,7 @@ Partial Public Class frmMain
 		' Barb length is 10 times the line width, so width 2 gives 20. A rotation of 2.8 radians
 		' each way turns the outward end direction back into two barbs. An empty array comes back
 		' for fewer than two points or an end segment shorter than 0.001 on both axes.
-		srad = lwidth * 10
+		srad = lwidth * ARROW_PARAM
 		If pnum > 1 Then
 			'向き、座標設定
 			If mode Then
@@ -327,16 +327,16 @@ Partial Public Class frmMain
 				bv = New PointF(p(0).X - p(1).X, p(0).Y - p(1).Y)
 				ov = New PointF(p(0).X, p(0).Y)
 			End If
-			If Math.Abs(bv.X) > 0.001F Or Math.Abs(bv.Y) > 0.001F Then
+			If Math.Abs(bv.X) > EPSILON Or Math.Abs(bv.Y) > EPSILON Then
 				'単位ベクトルに変換
 				c = CSng(Math.Sqrt((bv.X ^ 2) + (bv.Y ^ 2)))
 				bv.X = bv.X / c
 				bv.Y = bv.Y / c
 				'矢印座標設定
 				ReDim sp(2)
-				sp(0) = New PointF(CSng(ov.X + (bv.X * Math.Cos(2.8F) - bv.Y * Math.Sin(2.8F)) * srad), CSng(ov.Y + (bv.X * Math.Sin(2.8F) + bv.Y * Math.Cos(2.8F)) * srad))
+				sp(0) = New PointF(CSng(ov.X + (bv.X * Math.Cos(ARROW_ANGLE) - bv.Y * Math.Sin(ARROW_ANGLE)) * srad), CSng(ov.Y + (bv.X * Math.Sin(ARROW_ANGLE) + bv.Y * Math.Cos(ARROW_ANGLE)) * srad))
 				sp(1) = ov
-				sp(2) = New PointF(CSng(ov.X + (bv.X * Math.Cos(-2.8F) - bv.Y * Math.Sin(-2.8F)) * srad), CSng(ov.Y + (bv.X * Math.Sin(-2.8F) + bv.Y * Math.Cos(-2.8F)) * srad))
+				sp(2) = New PointF(CSng(ov.X + (bv.X * Math.Cos(-ARROW_ANGLE) - bv.Y * Math.Sin(-ARROW_ANGLE)) * srad), CSng(ov.Y + (bv.X * Math.Sin(-ARROW_ANGLE) + bv.Y * Math.Cos(-ARROW_ANGLE)) * srad))
 			End If
 		End If
 		GetArrow = sp
@@ -419,7 +419,7 @@ Partial Public Class frmMain
 			Fig(indexF).PNum = 1
 			' TStr holds the x and y expressions separated by ';'. LWidth is used as the sampling
 			' step for t.
-			fa = GetStrSplit(Fig(indexF).TStr, ";"c, 2)
+			fa = GetStrSplit(Fig(indexF).TStr, FUNC_SPL_CHAR, 2)
 			fnc = New clsFunc(fa(0), fa(1))
 			Try
 				'直線化
@@ -530,7 +530,7 @@ Partial Public Class frmMain
 						If Fig(i).FKind = clsFigure.EFKIND.FLINE Then
 							' The step of PNum - 1 visits only the first and last points.
 							For j = 0 To Fig(i).PNum - 1 Step Fig(i).PNum - 1
-								If Math.Abs(Fig(i).P(j).X - Fig(tf).P(fi).X) < 0.001F And Math.Abs(Fig(i).P(j).Y - Fig(tf).P(fi).Y) < 0.001F Then
+								If Math.Abs(Fig(i).P(j).X - Fig(tf).P(fi).X) < EPSILON And Math.Abs(Fig(i).P(j).Y - Fig(tf).P(fi).Y) < EPSILON Then
 									ReDim Preserve spsi(spspn)
 									ReDim Preserve spspi(spspn)
 									spsi(spspn) = i

@@ -117,11 +117,11 @@ Partial Public Class frmMain
                 ' and eight box handles otherwise.
                 selPointNum = Fig(Sel(0)).PNum
             Case clsFigure.EFKIND.FWORD     '計算
-                selPointNum = 1
+                selPointNum = LBLNUMW
             Case clsFigure.EFKIND.FFUNC     '関数グラフ
-                selPointNum = 9
+                selPointNum = LBLNUMF
             Case Else
-                selPointNum = 8
+                selPointNum = LBLNUMA
         End Select
         Dim i As Integer
         If selPointNum > 0 Then
@@ -179,14 +179,14 @@ Partial Public Class frmMain
                 lblPlace(0).Location = New Point(ifig.O.X * fzm + ofs.X - 2 + pctMain.Left, ifig.O.Y * fzm + ofs.Y - 2 + pctMain.Top)
             Case clsFigure.EFKIND.FFUNC     '関数グラフ
                 SetSelPointAreaLocation(ifig.O, ifig.U, ifig.V, fzm, ofs)
-                lblPlace(8).Location = New Point(ifig.FuncCenter.X * fzm + ofs.X - 2 + pctMain.Left, ifig.FuncCenter.Y * fzm + ofs.Y - 2 + pctMain.Top)
+                lblPlace(LBLMC).Location = New Point(ifig.FuncCenter.X * fzm + ofs.X - 2 + pctMain.Left, ifig.FuncCenter.Y * fzm + ofs.Y - 2 + pctMain.Top)
             Case Else
                 SetSelPointAreaLocation(ifig.O, ifig.U, ifig.V, fzm, ofs)
         End Select
     End Sub
     Private Sub SetSelPointAreaLocation(ByVal o As PointF, ByVal u As PointF, ByVal v As PointF, ByRef zm As Single, ByRef ofs As Drawing.Point)
         Dim i As Integer, p As PointF
-        For i = 0 To 7
+        For i = 0 To LBLNUMA - 1
             p = GetSelPointAreaLocation(i, o, u, v)
             lblPlace(i).Location = New Point(p.X * zm + ofs.X - 2 + pctMain.Left, p.Y * zm + ofs.Y - 2 + pctMain.Top)
         Next
@@ -198,21 +198,21 @@ Partial Public Class frmMain
     Private Function GetSelPointAreaLocation(ByVal index As Integer, ByVal o As PointF, ByVal u As PointF, ByVal v As PointF) As PointF
         Dim pa As PointF, p As PointF
         Select Case index
-            Case 0
+            Case LBLTL
                 pa = New PointF(0, 0)
-            Case 1
+            Case LBLTC
                 pa = New PointF(u.X / 2, u.Y / 2)
-            Case 2
+            Case LBLTR
                 pa = u
-            Case 3
+            Case LBLMR
                 pa = New PointF(u.X + v.X / 2, u.Y + v.Y / 2)
-            Case 4
+            Case LBLBR
                 pa = New PointF(u.X + v.X, u.Y + v.Y)
-            Case 5
+            Case LBLBC
                 pa = New PointF(u.X / 2 + v.X, u.Y / 2 + v.Y)
-            Case 6
+            Case LBLBL
                 pa = v
-            Case 7
+            Case LBLML
                 pa = New PointF(v.X / 2, v.Y / 2)
         End Select
         p = New PointF(o.X + pa.X, o.Y + pa.Y)
@@ -238,12 +238,12 @@ Partial Public Class frmMain
         Dim lu As Single = AbsVector(u), lv As Single = AbsVector(v)
         Dim ou As Single = 0, ov As Single = 0
         Select Case idx
-            Case 2, 3, 4 : lu = Max(lu + du, FIGSIZE_MIN)
-            Case 0, 6, 7 : ou = Min(du, lu - FIGSIZE_MIN) : lu -= ou
+            Case LBLTR, LBLMR, LBLBR : lu = Max(lu + du, FIGSIZE_MIN)
+            Case LBLTL, LBLBL, LBLML : ou = Min(du, lu - FIGSIZE_MIN) : lu -= ou
         End Select
         Select Case idx
-            Case 4, 5, 6 : lv = Max(lv + dv, FIGSIZE_MIN)
-            Case 0, 1, 2 : ov = Min(dv, lv - FIGSIZE_MIN) : lv -= ov
+            Case LBLBR, LBLBC, LBLBL : lv = Max(lv + dv, FIGSIZE_MIN)
+            Case LBLTL, LBLTC, LBLTR : ov = Min(dv, lv - FIGSIZE_MIN) : lv -= ov
         End Select
         po2 = MultiplyVector(u, v, New PointF(ou, ov))
         po2 = New PointF(o.X + po2.X, o.Y + po2.Y)
@@ -260,7 +260,7 @@ Partial Public Class frmMain
                 lblPlace(0).Cursor = Cursors.SizeAll
             Case clsFigure.EFKIND.FFUNC
                 SetSelPointAreaCursor(ifig)
-                lblPlace(8).Cursor = Cursors.SizeAll
+                lblPlace(LBLMC).Cursor = Cursors.SizeAll
             Case Else
                 SetSelPointAreaCursor(ifig)
         End Select
@@ -344,7 +344,7 @@ Partial Public Class frmMain
                     Case clsFigure.EFKIND.FWORD
                         selPointAreaO = Fig(Sel(0)).O
                     Case Else
-                        If idx < 8 Then
+                        If idx < LBLNUMA Then
                             selPointAreaO = Fig(Sel(0)).O : selPointAreaU = Fig(Sel(0)).U : selPointAreaV = Fig(Sel(0)).V
                         Else
                             selPointAreaO = Fig(Sel(0)).FuncCenter
@@ -359,11 +359,11 @@ Partial Public Class frmMain
                 ' With bit value 2 of shift set, clicking a selected handle deselects it, but the
                 ' last selected handle stays selected. Clicking an unselected handle adds it. In
                 ' both cases this drag makes no copy.
-                If (shift And 2) > 0 Then
+                If (shift And KEYCTRL) > 0 Then
                     If selPointNum > 1 Then RemoveSelPoint(pn) : copyPointBool = False
                 End If
             Else
-                If (shift And 2) > 0 Then
+                If (shift And KEYCTRL) > 0 Then
                     copyPointBool = False
                 Else
                     ' A plain click on an unselected handle replaces the whole point selection.
@@ -399,7 +399,7 @@ Partial Public Class frmMain
                 Case clsFigure.EFKIND.FLINE     'ポリ線
                     pi = New PointF(selPointAreaO.X + pfi.X / zm, selPointAreaO.Y + pfi.Y / zm)
                     SetBound(pi)
-                    If (shift And 2) > 0 And copyPointBool Then
+                    If (shift And KEYCTRL) > 0 And copyPointBool Then
                         ' Even parity inserts the copy before the dragged point and highlights the
                         ' previous neighbour. Odd parity inserts it after and highlights the next
                         ' one.
@@ -420,7 +420,7 @@ Partial Public Class frmMain
                     SetBound(pi)
                     lblPlace(0).Location = New Point(pi.X * zm + ofs.X - 2 + pctMain.Left, pi.Y * zm + ofs.Y - 2 + pctMain.Top)
                 Case Else
-                    If idx < 8 Then
+                    If idx < LBLNUMA Then
                         SetSelPointAreaExtend(idx, selPointAreaO, selPointAreaU, selPointAreaV, dragStart_pic, p, po2, pu2, pv2, zm)
                         SetSelPointAreaLocation(po2, pu2, pv2, zm, ofs)
                     Else
@@ -458,7 +458,7 @@ Partial Public Class frmMain
                 Case clsFigure.EFKIND.FLINE     'ポリ線
                     pi = New PointF(selPointAreaO.X + pfi.X / zm, selPointAreaO.Y + pfi.Y / zm)
                     SetBound(pi)
-                    If (shift And 2) > 0 And copyPointBool Then
+                    If (shift And KEYCTRL) > 0 And copyPointBool Then
                         If ctrlCount Mod 2 = 0 Then
                             Fig(Sel(0)).AddFigPoint(pi.X, pi.Y, idx)
                             Fig(Sel(0)).P(idx) = pi
@@ -474,27 +474,27 @@ Partial Public Class frmMain
                     Else
                         ' Moves under 0.001 are not written, so a click without a drag leaves the
                         ' shape and the dirty flag untouched.
-                        If Abs(pi.X - selPointAreaO.X) >= 0.001F Or Abs(pi.Y - selPointAreaO.Y) >= 0.001F Then
+                        If Abs(pi.X - selPointAreaO.X) >= EPSILON Or Abs(pi.Y - selPointAreaO.Y) >= EPSILON Then
                             Fig(Sel(0)).P(idx) = pi : changed = True
                         End If
                     End If
                 Case clsFigure.EFKIND.FWORD     '計算
                     pi = New PointF(selPointAreaO.X + pfi.X / zm, selPointAreaO.Y + pfi.Y / zm)
                     SetBound(pi)
-                    If Abs(pi.X - selPointAreaO.X) >= 0.001F Or Abs(pi.Y - selPointAreaO.Y) >= 0.001F Then
+                    If Abs(pi.X - selPointAreaO.X) >= EPSILON Or Abs(pi.Y - selPointAreaO.Y) >= EPSILON Then
                         Fig(Sel(0)).O = pi : changed = True
                     End If
                 Case Else
-                    If idx < 8 Then
+                    If idx < LBLNUMA Then
                         SetSelPointAreaExtend(idx, selPointAreaO, selPointAreaU, selPointAreaV, dragStart_pic, p, po2, pu2, pv2, zm)
-                        If Abs(po2.X - Fig(Sel(0)).O.X) >= 0.001F Or Abs(po2.Y - Fig(Sel(0)).O.Y) >= 0.001F Or Abs(pu2.X - Fig(Sel(0)).U.X) >= 0.001F Or Abs(pu2.Y - Fig(Sel(0)).U.Y) >= 0.001F Or Abs(pv2.X - Fig(Sel(0)).V.X) >= 0.001F Or Abs(pv2.Y - Fig(Sel(0)).V.Y) >= 0.001F Then
+                        If Abs(po2.X - Fig(Sel(0)).O.X) >= EPSILON Or Abs(po2.Y - Fig(Sel(0)).O.Y) >= EPSILON Or Abs(pu2.X - Fig(Sel(0)).U.X) >= EPSILON Or Abs(pu2.Y - Fig(Sel(0)).U.Y) >= EPSILON Or Abs(pv2.X - Fig(Sel(0)).V.X) >= EPSILON Or Abs(pv2.Y - Fig(Sel(0)).V.Y) >= EPSILON Then
                             Fig(Sel(0)).O = po2 : Fig(Sel(0)).U = pu2 : Fig(Sel(0)).V = pv2
                             changed = True
                         End If
                     Else
                         pi = New PointF(selPointAreaO.X + pfi.X / zm, selPointAreaO.Y + pfi.Y / zm)
                         SetBound(pi)
-                        If Abs(pi.X - selPointAreaO.X) >= 0.001F Or Abs(pi.Y - selPointAreaO.Y) >= 0.001F Then
+                        If Abs(pi.X - selPointAreaO.X) >= EPSILON Or Abs(pi.Y - selPointAreaO.Y) >= EPSILON Then
                             Fig(Sel(0)).FuncCenter = pi : changed = True
                         End If
                     End If
