@@ -53,7 +53,7 @@ Public Class clsFigEllipse
 
     '---- Override
     Public Sub New()
-        ReDim P(Me.PNUM_ELLIPSE - 1)
+        ReDim P(PNUM_ELLIPSE - 1)
     End Sub
 
 

@@ -51,7 +51,7 @@ Public Class clsFigWord
             Return CInt(Me.P(P_W_SIZEKIND).Y)
         End Get
         Set(ByVal value As clsPSFont.EFONT)
-            Me.P(P_W_SIZEKIND).Y = CInt(value)
+            Me.P(P_W_SIZEKIND).Y = value
         End Set
     End Property
     '文字図形のズーム

@@ -678,8 +678,8 @@ Last:
             '正しい種類のデータならば
             If GetDataStr(dstrs, dc) = COPYHEADER Then
                 ' Converts the stored origin back to pixels with the current zoom and offset.
-                ss.X = CSng(GetDataSng(dstrs, dc)) * zm + mve.X
-                ss.Y = CSng(GetDataSng(dstrs, dc)) * zm + mve.Y
+                ss.X = GetDataSng(dstrs, dc) * zm + mve.X
+                ss.Y = GetDataSng(dstrs, dc) * zm + mve.Y
                 '追加
                 ncc = GetDataInt(dstrs, dc)
                 i = FigNum

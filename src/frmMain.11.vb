@@ -24,7 +24,7 @@ Partial Public Class frmMain
                 ' The figure kind is written as a letter, kind 0 as "A" and kind 3 as "D"; the
                 ' loader undoes this with Asc - 65 from version 4 on.
                 sw.WriteLine(Chr(CInt(Fig(i).FKind) + 65).ToString & " " & Fig(i).Layer.ToString)
-                Select Case CType(Fig(i).FKind, clsFigure.EFKIND)
+                Select Case Fig(i).FKind
                     Case clsFigure.EFKIND.FLINE
                         ' The point count comes first so the loader can size P before reading PNum
                         ' point lines; a count of 0 writes no point lines.

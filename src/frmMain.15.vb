@@ -497,7 +497,7 @@ Partial Public Class frmMain
 
                             ' Set Font/FontStyle parameter if it is not invalid
                             If df.cboFont.Text <> INDETERMINATESTRING Or df.cboFontStyle.Text <> INDETERMINATESTRING Then
-                                Fig(Sel(i)).FontKind = CType(df.GetComboFontAndFontStyle(Fig(Sel(i)).FontKind), clsPSFont.EFONT)
+                                Fig(Sel(i)).FontKind = df.GetComboFontAndFontStyle(Fig(Sel(i)).FontKind)
 
                                 If b = False Then
                                     ini.WriteIni(SEC_NAME, ("StringFont"), CInt(Fig(Sel(i)).FontKind))

@@ -107,30 +107,27 @@ Partial Public Class frmMain
 
 #Region "フォーム イベント"
     Private Sub mnuNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuNew.Click
-        Dim ans As DialogResult
         CancelArea()
         Select Case CheckDirty()
-            ' ans is only a way to name DialogResult members, and its own value is never read.
-            Case ans.Cancel
+            Case DialogResult.Cancel
                 Exit Sub
-            Case ans.Yes
+            Case DialogResult.Yes
                 ' Yes saves first, and the new drawing is created afterwards in either case.
                 mnuSave.PerformClick()
         End Select
         SetNew()
     End Sub
     Private Sub mnuOpen_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuOpen.Click
-        Dim ans As DialogResult
         Dim ostr As String
         CancelArea()
         Select Case CheckDirty()
-            Case ans.Cancel
+            Case DialogResult.Cancel
                 Exit Sub
-            Case ans.Yes
+            Case DialogResult.Yes
                 mnuSave.PerformClick()
         End Select
         IniLoadFolder("Dir_dpr")
-        If ShowDialogOpen("パーツファイル(*.dpr)|*.dpr|すべてのファイル(*.*)|*.*", NowDir, "", False) = ans.OK Then
+        If ShowDialogOpen("パーツファイル(*.dpr)|*.dpr|すべてのファイル(*.*)|*.*", NowDir, "", False) = DialogResult.OK Then
             ostr = AddFileExtension(fstrDlg, New String() {".dpr"})
             ' Open only if the chosen path names an existing file.
             If ostr <> "" And Dir(ostr) <> "" Then SetNewOpen(ostr)
@@ -525,7 +522,7 @@ Partial Public Class frmMain
     Private Sub frmMain_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim cmd() As String     'コマンドプロンプトから実行
         'ini,pct,clsShp必須(psFont別)
-        shp = New clsShape(CType(pctMain, Control))
+        shp = New clsShape(pctMain)
         ini = New clsIni(INI_NAME)
         psFont = New clsPSFont
 
@@ -578,18 +575,17 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub frmMain_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
-        Dim ans As DialogResult
         Select Case CheckDirty()
-            Case ans.Cancel
+            Case DialogResult.Cancel
                 e.Cancel = True
-            Case ans.Yes
+            Case DialogResult.Yes
                 ' The close is cancelled and Save As always runs, even when the file already has a
                 ' name. If that save succeeds, mnuSaveAs_Click closes the form again through
                 ' saveEnd.
                 e.Cancel = True
                 saveEnd = True
                 mnuSaveAs.PerformClick()
-            Case ans.No
+            Case DialogResult.No
                 ' The size is stored only in the Normal state, so a maximized or minimized window
                 ' does not overwrite the saved restore size.
                 If WindowState = FormWindowState.Normal Then

@@ -495,7 +495,7 @@ Partial Public Class frmMain
             new_f = (num - ofsXY) / zm
         End If
         ' Clamping happens in drawing units before the value is turned back into pixels.
-        If (sft And KEYSHIFT) = 0 Then new_f = Min(Max(new_f, CSng(minnum)), CSng(maxnum))
+        If (sft And KEYSHIFT) = 0 Then new_f = Min(Max(new_f, minnum), maxnum)
         Return CInt(new_f * zm + ofsXY)
     End Function
     Private Function SnapToGridF(ByVal num As Single, ByVal sft As Byte, ByVal maxnum As Single, ByVal minnum As Single, ByVal modeG As Boolean, ByRef zm As Single, ByRef ofsXY As Integer) As Single

@@ -356,7 +356,6 @@ Partial Public Class frmMain
 		Dim maxW As Single, maxH As Single
 		Dim dt As Single
 		Dim bv As PointF, dv As PointF
-		Dim ox As Single
 		Dim dp As PointF                'グラフ上の座標(実験値)
 		Dim p As PointF                 'グラフ座標(有効値)
 		Dim fnc As clsFunc              '式クラス
@@ -371,8 +370,7 @@ Partial Public Class frmMain
 		maxH = AbsVector(Fig(indexF).V)
 		bv = Fig(indexF).U
 		dv = Fig(indexF).V
-		ox = Fig(indexF).FuncCenter.X - Fig(indexF).O.X
-		dv = MultiplyInverseVector(bv, dv, New PointF(ox, Fig(indexF).FuncCenter.Y - Fig(indexF).O.Y))      '関数始点
+		dv = MultiplyInverseVector(bv, dv, New PointF(Fig(indexF).FuncCenter.X - Fig(indexF).O.X, Fig(indexF).FuncCenter.Y - Fig(indexF).O.Y))      '関数始点
 		'関数データ作成
 		S = New clsFigLine
 		Try

@@ -196,7 +196,7 @@ Partial Public Class frmMain
     ''' are edge midpoints. Example: O=(10,10), U=(4,0), V=(0,6) puts handle 3 at (14,13).
     ''' </summary>
     Private Function GetSelPointAreaLocation(ByVal index As Integer, ByVal o As PointF, ByVal u As PointF, ByVal v As PointF) As PointF
-        Dim pa As PointF, p As PointF
+        Dim pa As PointF
         Select Case index
             Case LBLTL
                 pa = New PointF(0, 0)
@@ -215,8 +215,7 @@ Partial Public Class frmMain
             Case LBLML
                 pa = New PointF(v.X / 2, v.Y / 2)
         End Select
-        p = New PointF(o.X + pa.X, o.Y + pa.Y)
-        GetSelPointAreaLocation = p
+        GetSelPointAreaLocation = New PointF(o.X + pa.X, o.Y + pa.Y)
     End Function
     ''' <summary>
     ''' Dragging box handle idx from dragStart_pic to p (pixels at zoom zm) gives the new space

@@ -41,8 +41,7 @@ Public Class clsIni
         ' Values longer than 255 characters come back truncated, because the buffer holds 256
         ' including the terminator.
         Dim RetSbl As New System.Text.StringBuilder(256)
-        Dim a As Integer
-        a = GetPrivateProfileString(lpAppName, lpKeyName, nDefault, RetSbl, 256, fStr)
+        GetPrivateProfileString(lpAppName, lpKeyName, nDefault, RetSbl, 256, fStr)
         Return RetSbl.ToString
     End Function
 

@@ -186,13 +186,11 @@ Module mdlMain
     ''' <remarks></remarks>
     Public Function MultiplyVector(ByVal u As PointF, ByVal v As PointF, ByVal p As PointF) As PointF
         Dim NU, NV As Single
-        Dim rp As PointF
         NU = AbsVector(u)
         NV = AbsVector(v)
         ' p's components scale the unit vectors of u and v, so u=(3,4), v=(0,2), p=(5,1) gives
         ' (3,5). Neither axis may be zero length.
-        rp = New PointF(p.X * u.X / NU + p.Y * v.X / NV, p.X * u.Y / NU + p.Y * v.Y / NV)
-        Return rp
+        Return New PointF(p.X * u.X / NU + p.Y * v.X / NV, p.X * u.Y / NU + p.Y * v.Y / NV)
     End Function
     ''' <summary>
     ''' 逆ベクトル分解
@@ -203,11 +201,9 @@ Module mdlMain
     ''' <returns>逆分解後ベクトル</returns>
     ''' <remarks></remarks>
     Public Function MultiplyInverseVector(ByVal u As PointF, ByVal v As PointF, ByVal p As PointF) As PointF
-        Dim rp As PointF
         ' This undoes MultiplyVector by Cramer's rule. The divisor is the cross product of u and
         ' v, so parallel axes have no answer. (3,5) with the axes above gives (5,1).
-        rp = New PointF((p.X * v.Y - p.Y * v.X) * AbsVector(u) / (u.X * v.Y - u.Y * v.X), (-p.X * u.Y + p.Y * u.X) * AbsVector(v) / (u.X * v.Y - u.Y * v.X))
-        Return rp
+        Return New PointF((p.X * v.Y - p.Y * v.X) * AbsVector(u) / (u.X * v.Y - u.Y * v.X), (-p.X * u.Y + p.Y * u.X) * AbsVector(v) / (u.X * v.Y - u.Y * v.X))
     End Function
     ''' <summary>
     ''' フルパスからフォルダー名を取得する
