@@ -45,8 +45,8 @@ Public Class clsFigLine
             End If
         Else
             For i As Integer = 0 To Me.PNum - 2
-                ' This 15 is in figure units, while the SELSPACE margins below are picture pixels, so
-                ' which segments count as near-vertical does not change with zoom.
+                ' This 15 is in figure units, while the SELSPACE margins below are picture pixels,
+                ' so which segments count as near-vertical does not change with zoom.
                 If Math.Abs(Me.P(i).X - Me.P(i + 1).X) < 15 Then
                     If x_pic >= Math.Min(Me.P(i).X, Me.P(i + 1).X) * zm + ofs.X - SELSPACE _
                       And x_pic <= Math.Max(Me.P(i).X, Me.P(i + 1).X) * zm + ofs.X + SELSPACE _

@@ -293,8 +293,8 @@ Public Class clsFigure
             mm.Scale(zm, zm)
             Using gg As GraphicsPath = Me.GetFigRegionPath()
                 gg.Transform(mm)
-                ' The pen is applied after the transform, so the SELSPACE-pixel band around an open line
-                ' stays the same on screen at any zoom.
+                ' The pen is applied after the transform, so the SELSPACE-pixel band around an open
+                ' line stays the same on screen at any zoom.
                 Using pn As New Pen(Color.Transparent, SELSPACE)
                     Select Case Me.FKind
                         Case EFKIND.FLINE

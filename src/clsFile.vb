@@ -70,8 +70,8 @@ Public Class clsFile
         If GetTitle = "" Then
             GetTitle = UNTITLEDSTRING
         Else
-            Dim posThingy As Integer = InStrRev(GetTitle, ".")
-            If posThingy > 1 Then GetTitle = Left(GetTitle, InStrRev(GetTitle, ".") - 1)
+            Dim dotPos As Integer = InStrRev(GetTitle, ".")
+            If dotPos > 1 Then GetTitle = Left(GetTitle, InStrRev(GetTitle, ".") - 1)
         End If
     End Function
     ''' <summary>

@@ -181,21 +181,21 @@ Public Class frmFig
         ' There is one slot per row number, and mtag is the highest row after the constructor has
         ' renumbered the Tags. Every control needs a numeric Tag, since CInt on a non-numeric
         ' string throws.
-        Dim countVisible(mtag - 1) As Integer
+        Dim rowTop(mtag - 1) As Integer
         For Each ctl As Control In Me.Controls
             If CInt(ctl.Tag) > 0 Then
                 If ctl.Visible = True Then
-                    countVisible(CInt(ctl.Tag) - 1) = CONTROLINTERVAL
+                    rowTop(CInt(ctl.Tag) - 1) = CONTROLINTERVAL
                 End If
             End If
         Next ctl
         Dim c As Integer = 0
         For i As Integer = 0 To mtag - 1
-            If countVisible(i) > 0 Then
-                countVisible(i) = c
+            If rowTop(i) > 0 Then
+                rowTop(i) = c
                 c += CONTROLINTERVAL
             Else
-                countVisible(i) = c
+                rowTop(i) = c
             End If
         Next i
         For Each ctl As Control In Me.Controls
@@ -204,7 +204,7 @@ Public Class frmFig
                 ' pixels, and a fully hidden row takes none and shares the Top of the next visible
                 ' row. Example with rows 1 to 4 and row 2 hidden: the Tops become 8, 32, 32 and
                 ' 56.
-                ctl.Top = countVisible(CInt(ctl.Tag) - 1) + CONTROLMARGIN
+                ctl.Top = rowTop(CInt(ctl.Tag) - 1) + CONTROLMARGIN
             End If
         Next ctl
         ' This must run after the Tops are set, because it measures the bottoms of the visible
@@ -329,7 +329,7 @@ Public Class frmFig
         Me.Height = Me.Height + (t - Me.ClientSize.Height)
     End Sub
 
-    Private Function ColorDlg(ByVal DEFAULT_COLOR As System.Drawing.Color) As System.Windows.Forms.DialogResult
+    Private Function ColorDlg(ByVal initialColor As System.Drawing.Color) As System.Windows.Forms.DialogResult
         '*  機能      : 
         '*  処理説明  : 
         '*  引数説明  : なし
@@ -339,7 +339,7 @@ Public Class frmFig
 
         Try
             'はじめに選択されている色を設定
-            cd.Color = DEFAULT_COLOR
+            cd.Color = initialColor
             'ユーザー定義色も参照できる状態で開く
             cd.FullOpen = True
             '任意の色を指定できるようにする
@@ -366,22 +366,22 @@ Public Class frmFig
         '*  処理説明  : 
         '*  引数説明  : なし
         '*  戻り値    : なし
-        Dim getwin32 As Integer
-        Dim blackflag As Integer
+        Dim win32Color As Integer
+        Dim colorSum As Integer
 
         ' ToWin32 drops alpha, so the value splits into a blue byte (\ 65536), a green byte and a
         ' red byte.
-        getwin32 = System.Drawing.ColorTranslator.ToWin32(IColor)
+        win32Color = System.Drawing.ColorTranslator.ToWin32(IColor)
         'Win32色に変換(BGR -> RGB)
 
         '色の合計値(0,0,0～255,255,255)
-        blackflag = getwin32 \ 65536 _
-                    + (getwin32 \ 256) Mod 256 _
-                    + getwin32 Mod 256
+        colorSum = win32Color \ 65536 _
+                    + (win32Color \ 256) Mod 256 _
+                    + win32Color Mod 256
 
         ' The threshold is an average channel of 128. For example, (100,100,100) sums to 300 and
         ' gets white text, while (200,200,0) sums to 400 and gets black.
-        If blackflag < (128 * 3) Then
+        If colorSum < (128 * 3) Then
             'ラベル色が黒に近い時、白の文字を返す
             Return System.Drawing.Color.FromArgb(255, 255, 255)
         Else
@@ -464,7 +464,7 @@ Public Class frmFig
         NORMAL                  '通常のみ(ゴシック, 明朝)
         MEDIUMITALIC            '普通か斜体(その他フォント)
         BOLDITALIC              '太字, 斜体, 太字斜体(基本フォント)
-        HRIZONTALVERTICAL       '横, 縦
+        HORIZONTALVERTICAL       '横, 縦
     End Enum
 
     Private fskind As EFONTSTYLEKIND = EFONTSTYLEKIND.INDETERMINATE
@@ -540,7 +540,7 @@ Public Class frmFig
             Case 33
                 Return EFONTSTYLEKIND.MEDIUMITALIC
             Case 35 To 38
-                Return EFONTSTYLEKIND.HRIZONTALVERTICAL
+                Return EFONTSTYLEKIND.HORIZONTALVERTICAL
             Case Else
                 Return EFONTSTYLEKIND.NORMAL
         End Select
@@ -650,7 +650,7 @@ Public Class frmFig
                 cboFontStyle.Items.AddRange(New String() {"標準", "太字", "斜体", "太字斜体"})
             Case EFONTSTYLEKIND.MEDIUMITALIC
                 cboFontStyle.Items.AddRange(New String() {"斜体"})
-            Case EFONTSTYLEKIND.HRIZONTALVERTICAL
+            Case EFONTSTYLEKIND.HORIZONTALVERTICAL
                 cboFontStyle.Items.AddRange(New String() {"横", "縦"})
             Case EFONTSTYLEKIND.NORMAL
                 cboFontStyle.Items.AddRange(New String() {"標準"})

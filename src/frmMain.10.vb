@@ -24,7 +24,7 @@ Partial Public Class frmMain
 
     '自動保存フラグ
 
-#Region "Form Designer Varibles"
+#Region "Form Designer Variables"
 
 #End Region
 
@@ -55,37 +55,37 @@ Partial Public Class frmMain
     '作図をグループ解除する
     Private Sub ReleasePar()
         Dim p As Integer
-        Dim b1(FigNum - 1) As Boolean
-        Dim b2() As Boolean
-        Dim b3() As Integer
-        ReDim b3(FigNum - 1)
-        ReDim b2(ParNum - 1)
+        Dim selFlag(FigNum - 1) As Boolean
+        Dim releaseFlag() As Boolean
+        Dim parStart() As Integer
+        ReDim parStart(FigNum - 1)
+        ReDim releaseFlag(ParNum - 1)
         For p = 0 To SelNum - 1
-            b1(Sel(p)) = True
+            selFlag(Sel(p)) = True
         Next p
         For p = 0 To ParNum - 1
-            If b3(Par(p).SI) > 0 Then
+            If parStart(Par(p).SI) > 0 Then
                 ' When several groups start at the same figure, the one with the larger PFNum is
-                ' kept. b3 holds a Par index plus 1, with 0 meaning no group starts there.
-                If Par(p).PFNum > Par(b3(Par(p).SI) - 1).PFNum Then b3(Par(p).SI) = p + 1 '先頭の作図を保持する
+                ' kept. parStart holds a Par index plus 1, with 0 meaning no group starts there.
+                If Par(p).PFNum > Par(parStart(Par(p).SI) - 1).PFNum Then parStart(Par(p).SI) = p + 1 '先頭の作図を保持する
             Else
-                b3(Par(p).SI) = p + 1
+                parStart(Par(p).SI) = p + 1
             End If
         Next p
         ' Only groups whose first figure is selected are released.
         For p = 0 To FigNum - 1
-            If b1(p) = True Then
-                If b3(p) > 0 Then
-                    b2(b3(p) - 1) = True
+            If selFlag(p) = True Then
+                If parStart(p) > 0 Then
+                    releaseFlag(parStart(p) - 1) = True
                     ' Skips the rest of this group's figures, since the loop adds the final 1. A
                     ' group that starts inside a group being released is therefore kept.
-                    p += Par(b3(p) - 1).PFNum - 1
+                    p += Par(parStart(p) - 1).PFNum - 1
                 End If
             End If
         Next p
         ' Removes from the end because RemovePar shifts every later entry down one place.
         For p = ParNum - 1 To 0 Step -1
-            If b2(p) = True Then RemovePar(p)
+            If releaseFlag(p) = True Then RemovePar(p)
         Next p
 
         DrawFig()
@@ -342,8 +342,8 @@ Last:
     '範囲選択された範囲
     '座標はピクセルサイズで，s は左上，e は右下をとる 
     Private Sub CheckContain(ByRef s As PointF, ByRef e As PointF)
-        Dim ts As Point
         Dim te As Point
+        Dim ts As Point
         Dim i As Integer
         For i = 0 To FigNum - 1
             'レイヤーをチェック
@@ -364,23 +364,23 @@ Last:
                             For j = 0 To Fig(i).PNum - 2
                                 '2点間の最小・最大を判定
                                 If (Fig(i).P(j).X < Fig(i).P(j + 1).X) Then
-                                    te.X = CType(Fig(i).P(j).X, Integer)
-                                    ts.X = CType(Fig(i).P(j + 1).X, Integer)
-                                Else '大小関係が逆より
-                                    te.X = CType(Fig(i).P(j + 1).X, Integer)
                                     ts.X = CType(Fig(i).P(j).X, Integer)
+                                    te.X = CType(Fig(i).P(j + 1).X, Integer)
+                                Else '大小関係が逆より
+                                    ts.X = CType(Fig(i).P(j + 1).X, Integer)
+                                    te.X = CType(Fig(i).P(j).X, Integer)
                                 End If
                                 If (Fig(i).P(j).Y < Fig(i).P(j + 1).Y) Then
-                                    te.Y = CType(Fig(i).P(j).Y, Integer)
-                                    ts.Y = CType(Fig(i).P(j + 1).Y, Integer)
-                                Else '大小関係が逆より
-                                    te.Y = CType(Fig(i).P(j + 1).Y, Integer)
                                     ts.Y = CType(Fig(i).P(j).Y, Integer)
+                                    te.Y = CType(Fig(i).P(j + 1).Y, Integer)
+                                Else '大小関係が逆より
+                                    ts.Y = CType(Fig(i).P(j + 1).Y, Integer)
+                                    te.Y = CType(Fig(i).P(j).Y, Integer)
                                 End If
-                                ' Tests overlap, not containment. te holds the smaller and ts the
+                                ' Tests overlap, not containment. ts holds the smaller and te the
                                 ' larger end of each segment, rounded to whole pixels. One
                                 ' overlapping segment selects the whole polyline.
-                                If (te.X < e.X And ts.X > s.X And (te.Y < e.Y And ts.Y > s.Y)) Then
+                                If (ts.X < e.X And te.X > s.X And (ts.Y < e.Y And te.Y > s.Y)) Then
                                     AddSel(i)
                                     Exit For
                                 End If
@@ -595,7 +595,7 @@ Last:
         ' count, then one position and PFNum pair per group. Every field ends with Chr(29), and
         ' PasteFig reads them back in exactly this order.
         Dim dstr As String
-        Dim mve As Point
+        Dim margin_pic As Point
         Dim zm As Single
         Dim i As Integer
         Dim cc As Integer
@@ -603,13 +603,13 @@ Last:
         Dim tpd() As String
         Dim f() As Boolean
         zm = zmpower
-        mve = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
+        margin_pic = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
         ReDim f(FigNum - 1)
         ReDim tpd(-1)
 
         '予給作業
         '移動・複写の開始位置を設定
-        SetSelMove(False, zm, mve)
+        SetSelMove(False, zm, margin_pic)
         '選択されている図形のフラグを立てる
         For i = 0 To SelNum - 1
             f(Sel(i)) = True
@@ -617,11 +617,11 @@ Last:
 
         '文字列に変換して配列に追加
         dstr = COPYHEADER & COPYSPLCHAR '先頭に識別名を書き込む
-        ' The origin is stored in figure units. With moveStart_pic.X 300, mve.X 100 and zm 2 this
-        ' writes 100, and PasteFig reverses it as value * zm + mve. SetSelMove runs first, before
-        ' moveStart_pic is read here.
-        dstr &= ((moveStart_pic.X - mve.X) / zm).ToString & COPYSPLCHAR
-        dstr &= ((moveStart_pic.Y - mve.Y) / zm).ToString & COPYSPLCHAR
+        ' The origin is stored in figure units. With moveStart_pic.X 300, margin_pic.X 100 and zm 2
+        ' this writes 100, and PasteFig reverses it as value * zm + margin_pic. SetSelMove runs first,
+        ' before moveStart_pic is read here.
+        dstr &= ((moveStart_pic.X - margin_pic.X) / zm).ToString & COPYSPLCHAR
+        dstr &= ((moveStart_pic.Y - margin_pic.Y) / zm).ToString & COPYSPLCHAR
         dstr &= SelNum.ToString & COPYSPLCHAR
         For i = 0 To FigNum - 1
             If f(i) Then
@@ -660,9 +660,9 @@ Last:
         Dim i As Integer
         Dim j As Integer
         Dim ccc As Integer
-        Dim mve As Point
+        Dim margin_pic As Point
         zm = zmpower
-        mve = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
+        margin_pic = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
 
         '既存の選択を解除
         RemoveSel()
@@ -678,8 +678,8 @@ Last:
             '正しい種類のデータならば
             If GetDataStr(dstrs, dc) = COPYHEADER Then
                 ' Converts the stored origin back to pixels with the current zoom and offset.
-                ss.X = GetDataSng(dstrs, dc) * zm + mve.X
-                ss.Y = GetDataSng(dstrs, dc) * zm + mve.Y
+                ss.X = GetDataSng(dstrs, dc) * zm + margin_pic.X
+                ss.Y = GetDataSng(dstrs, dc) * zm + margin_pic.Y
                 '追加
                 ncc = GetDataInt(dstrs, dc)
                 i = FigNum
@@ -706,7 +706,7 @@ Last:
                     Par(j).PFNum = GetDataInt(dstrs, dc)
                 Next j
                 'マウスポインタとグリッドのオフセット
-                ts = SnapToGridP(ss, KEYSHIFT, True, zm, mve)
+                ts = SnapToGridP(ss, KEYSHIFT, True, zm, margin_pic)
                 If onPic Then
                     ' Offset that moves the grid-snapped origin onto the mouse position. When the
                     ' mouse is off the picture, it moves the origin onto the snapped (0, 0)
@@ -714,7 +714,7 @@ Last:
                     ts = New PointF(mousePoint_pic.X - ts.X, mousePoint_pic.Y - ts.Y)
                 Else
                     '図形が画面上でない場合は絶対位置を使用
-                    zs = SnapToGridP(New PointF(0, 0), KEYSHIFT, True, zm, mve)
+                    zs = SnapToGridP(New PointF(0, 0), KEYSHIFT, True, zm, margin_pic)
                     ts = New PointF(zs.X - ts.X, zs.Y - ts.Y)
                 End If
                 '全体を移動

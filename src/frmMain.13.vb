@@ -17,29 +17,29 @@ Partial Public Class frmMain
 		Dim BR As SizeF
 		Dim DW() As TWord
 		Dim Fm() As Single
-		Dim UFVF As PointF
-		Dim r As Single
-		Dim cs As Single
-		Dim ThStr As Boolean
-		Dim ThCmd As Boolean
-		Dim ThMat As Boolean
-		Dim C2 As Integer
+		Dim wordStart As PointF
+		Dim us As Single
+		Dim vs As Single
+		Dim hasWord As Boolean
+		Dim useExtFont As Boolean
+		Dim useJpFont As Boolean
+		Dim drawMode As Integer
 
 		' Scanning first lets the prolog declare the extra Western fonts and the Japanese fonts
 		' only when some text figure needs them.
 		For i = 0 To FigNum - 1
 			If Fig(i).FKind = clsFigure.EFKIND.FWORD Then
-				ThStr = True
+				hasWord = True
 				Select Case Fig(i).FontKind
 					' This is a range in the declaration order of EFONT, so reordering the enum
 					' changes which fonts count here.
 					Case clsPSFont.EFONT.AvantGarde_B To clsPSFont.EFONT.ZapfChancery_MI, clsPSFont.EFONT.ZapfDingbats
-						ThCmd = True
+						useExtFont = True
 					Case clsPSFont.EFONT.Ryumin_H, clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_H, clsPSFont.EFONT.Gothic_V, clsPSFont.EFONT.Gothic_H
-						ThMat = True
+						useJpFont = True
 				End Select
 				If Fig(i).UseCommand Then
-					ThMat = True
+					useJpFont = True
 				End If
 			End If
 		Next
@@ -93,8 +93,8 @@ Partial Public Class frmMain
 			WR.WriteLine("{ /X1 U1 abs UE mul 2 div def /Y1 V1 abs VE mul 2 div def /R1 X1 Y1 add 2 div def /XS X1 R1 div def /YS Y1 R1 div def XS YS scale /XL U1 2 div X1 sub XS div def /YL V1 2 div Y1 sub YS div def ")
 			WR.WriteLine("XL YL R1 0 90 arc XL neg YL R1 90 180 arc XL neg YL neg R1 180 270 arc XL YL neg R1 270 360 arc closepath Cm setmatrix DrawFig grestore } def")
 			WR.WriteLine("end") : WR.WriteLine("%%EndResource")
-			If ThStr Then
-				' Only C2 = 2 applies a colour to text, taking the fill colour from under the
+			If hasWord Then
+				' Only drawMode = 2 applies a colour to text, taking the fill colour from under the
 				' position. The translate makes the offsets of later pieces relative to the first.
 				WR.WriteLine("%%BeginResource:") : WR.WriteLine("figdict begin") : WR.WriteLine("/InitString") : WR.WriteLine("{ gsave 2 eq { 5 2 roll SetColor } if moveto currentpoint translate } def")
 				WR.WriteLine("/InitStringMul") : WR.WriteLine("{ moveto } def") : WR.WriteLine("/EndString") : WR.WriteLine("{ grestore } def")
@@ -105,7 +105,7 @@ Partial Public Class frmMain
 				WR.WriteLine("/Font04 /Helvetica def") : WR.WriteLine("/Font05 /Helvetica-Bold def") : WR.WriteLine("/Font06 /Helvetica-Oblique def") : WR.WriteLine("/Font07 /Helvetica-BoldOblique def")
 				WR.WriteLine("/Font08 /Times-Roman def") : WR.WriteLine("/Font09 /Times-Bold def") : WR.WriteLine("/Font10 /Times-Italic def") : WR.WriteLine("/Font11 /Times-BoldItalic def")
 				WR.WriteLine("/Font12 /Symbol def")
-				If ThCmd Then
+				If useExtFont Then
 					WR.WriteLine("/Font13 /AvantGarde-Book def") : WR.WriteLine("/Font14 /AvantGarde-Demi def") : WR.WriteLine("/Font15 /AvantGarde-BookOblique def") : WR.WriteLine("/Font16 /AvantGarde-DemiOblique def")
 					WR.WriteLine("/Font17 /Bookman-Light def") : WR.WriteLine("/Font18 /Bookman-Demi def") : WR.WriteLine("/Font19 /Bookman-LightItalic def") : WR.WriteLine("/Font20 /Bookman-DemiItalic def")
 					WR.WriteLine("/Font21 /Helvetica-Narrow def") : WR.WriteLine("/Font22 /Helvetica-NarrowBold def") : WR.WriteLine("/Font23 /Helvetica-NarrowOblique def") : WR.WriteLine("/Font24 /Helvetica-NarrowBoldOblique def")
@@ -113,7 +113,7 @@ Partial Public Class frmMain
 					WR.WriteLine("/Font29 /Palatino-Roman def") : WR.WriteLine("/Font30 /Palatino-Bold def") : WR.WriteLine("/Font31 /Palatino-Italic def") : WR.WriteLine("/Font32 /Palatino-BoldItalic def")
 					WR.WriteLine("/Font33 /ZapfChancery-MediumItalic def") : WR.WriteLine("/Font34 /ZapfDingbats def")
 				End If
-				If ThMat Then
+				If useJpFont Then
 					WR.WriteLine("/Font35 /Ryumin-Light-90ms-RKSJ-H def") : WR.WriteLine("/Font36 /Ryumin-Light-90ms-RKSJ-V def") : WR.WriteLine("/Font37 /GothicBBB-Medium-90ms-RKSJ-H def") : WR.WriteLine("/Font38 /GothicBBB-Medium-90ms-RKSJ-V def")
 				End If
 				WR.WriteLine("end") : WR.WriteLine("%%EndResource")
@@ -167,19 +167,19 @@ Partial Public Class frmMain
 								' &HFF8000 gives 0 128 255.
 								WR.WriteLine((Fig(i).SColor Mod &H100).ToString & " " & ((Fig(i).SColor Mod &H10000) \ &H100).ToString & " " & (Fig(i).SColor \ &H10000).ToString)
 								WR.WriteLine((Fig(i).FColor Mod &H100).ToString & " " & ((Fig(i).FColor Mod &H10000) \ &H100).ToString & " " & (Fig(i).FColor \ &H10000).ToString)
-								' C2 selects the DrawFig mode: 0 strokes in the current colour, 1
+								' drawMode selects the DrawFig mode: 0 strokes in the current colour, 1
 								' strokes, 2 fills, 3 fills and then strokes.
-								C2 = 3
+								drawMode = 3
 							Else
 								WR.WriteLine((Fig(i).FColor Mod &H100).ToString & " " & ((Fig(i).FColor Mod &H10000) \ &H100).ToString & " " & (Fig(i).FColor \ &H10000).ToString)
-								C2 = 2
+								drawMode = 2
 							End If
 						Else
 							If Fig(i).Stroked Then
 								WR.WriteLine((Fig(i).SColor Mod &H100).ToString & " " & ((Fig(i).SColor Mod &H10000) \ &H100).ToString & " " & (Fig(i).SColor \ &H10000).ToString)
-								C2 = 1
+								drawMode = 1
 							Else
-								C2 = 0
+								drawMode = 0
 							End If
 						End If
 				End Select
@@ -201,14 +201,14 @@ Partial Public Class frmMain
 							End If
 							' DrawCurve repeats curveto PNum - 1 times, plus once more when
 							' Closed, so this count must match the point triples written above.
-							WR.WriteLine((Fig(i).PNum - 1).ToString & " " & IIf(Fig(i).Closed, "1", "0") & " " & C2.ToString)
+							WR.WriteLine((Fig(i).PNum - 1).ToString & " " & IIf(Fig(i).Closed, "1", "0") & " " & drawMode.ToString)
 							WR.WriteLine("DrawCurve")
 						Else
 							For j = 0 To Fig(i).PNum - 1
 								WR.WriteLine(Fig(i).P(j).X.ToString("0.###") & " " & (Siz.Height - Fig(i).P(j).Y).ToString("0.###"))
 							Next
 
-							WR.WriteLine((Fig(i).PNum - 1).ToString & " " & IIf(Fig(i).Closed, "1", "0") & " " & C2.ToString)
+							WR.WriteLine((Fig(i).PNum - 1).ToString & " " & IIf(Fig(i).Closed, "1", "0") & " " & drawMode.ToString)
 							WR.WriteLine("DrawLine")
 						End If
 						For k = 0 To 1
@@ -219,14 +219,14 @@ Partial Public Class frmMain
 								If Ed.Length = 3 Then
 									If Fig(i).Stroked Then
 										WR.WriteLine((Fig(i).SColor Mod &H100).ToString & " " & ((Fig(i).SColor Mod &H10000) \ &H100).ToString & " " & (Fig(i).SColor \ &H10000).ToString)
-										C2 = 1
+										drawMode = 1
 									Else
-										C2 = 0
+										drawMode = 0
 									End If
 									WR.WriteLine(Ed(0).X.ToString("0.###") & " " & (Siz.Height - Ed(0).Y).ToString("0.###") & " " & Ed(1).X.ToString("0.###") & " " & (Siz.Height - Ed(1).Y).ToString("0.###") & " " & Ed(2).X.ToString("0.###") & " " & (Siz.Height - Ed(2).Y).ToString("0.###"))
 									' The head is an open two-segment polyline, never filled,
 									' drawn in the stroke colour or the current colour.
-									WR.WriteLine("2 0 " & C2.ToString)
+									WR.WriteLine("2 0 " & drawMode.ToString)
 									WR.WriteLine("DrawLine")
 								End If
 							End If
@@ -236,24 +236,24 @@ Partial Public Class frmMain
 						' A rate under 0.001 on either axis draws sharp corners. The y components
 						' are negated because the PostScript y axis points up.
 						If Fig(i).RoundRate.X < EPSILON Or Fig(i).RoundRate.Y < EPSILON Then
-							WR.WriteLine(Fig(i).O.X.ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y).ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & (-Fig(i).U.Y).ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & (-Fig(i).V.Y).ToString("0.###") & " " & C2.ToString)
+							WR.WriteLine(Fig(i).O.X.ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y).ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & (-Fig(i).U.Y).ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & (-Fig(i).V.Y).ToString("0.###") & " " & drawMode.ToString)
 							WR.WriteLine("DrawRectangle")
 						Else
-							r = AbsVector((Fig(i).U))
-							cs = AbsVector((Fig(i).V))
+							us = AbsVector((Fig(i).U))
+							vs = AbsVector((Fig(i).V))
 							' Rounded rectangles and ellipses are placed by their centre, O plus
 							' half of U and V, followed by the side lengths.
-							WR.WriteLine((Fig(i).O.X + (Fig(i).U.X + Fig(i).V.X) / 2).ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y - (Fig(i).U.Y + Fig(i).V.Y) / 2).ToString("0.###") & " " & r.ToString("0.###") & " " & cs.ToString("0.###"))
-							WR.WriteLine(Fig(i).RoundRate.X.ToString("0.###") & " " & Fig(i).RoundRate.Y.ToString("0.###") & " " & C2.ToString)
+							WR.WriteLine((Fig(i).O.X + (Fig(i).U.X + Fig(i).V.X) / 2).ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y - (Fig(i).U.Y + Fig(i).V.Y) / 2).ToString("0.###") & " " & us.ToString("0.###") & " " & vs.ToString("0.###"))
+							WR.WriteLine(Fig(i).RoundRate.X.ToString("0.###") & " " & Fig(i).RoundRate.Y.ToString("0.###") & " " & drawMode.ToString)
 							WR.WriteLine("InitRoundedRectangle")
 							If Fig(i).IsTransFormed Then
 								ReDim Fm(-1)
 								If Fig(i).IsSloped Then
-									SetTransRotateExpand(New PointF(Fig(i).U.X / r, Fig(i).U.Y / r), New PointF(Fig(i).V.X / cs, Fig(i).V.Y / cs), Fm)
+									SetTransRotateExpand(New PointF(Fig(i).U.X / us, Fig(i).U.Y / us), New PointF(Fig(i).V.X / vs, Fig(i).V.Y / vs), Fm)
 									WR.WriteLine(Fm(0).ToString("0.###") & " " & Fm(1).ToString("0.###") & " -45 " & Fm(2).ToString("0.###") & " 1 " & Fm(3).ToString("0.###"))
 									WR.WriteLine("TransFigS")
 								Else
-									SetTransRotate(New PointF(Fig(i).U.X / r, Fig(i).U.Y / r), New PointF(Fig(i).V.X / cs, Fig(i).V.Y / cs), Fm)
+									SetTransRotate(New PointF(Fig(i).U.X / us, Fig(i).U.Y / us), New PointF(Fig(i).V.X / vs, Fig(i).V.Y / vs), Fm)
 									WR.WriteLine(Fm(0).ToString("0.###") & " " & Fm(1).ToString("0.###") & " " & Fm(2).ToString("0.###"))
 									WR.WriteLine("TransFig")
 								End If
@@ -261,19 +261,19 @@ Partial Public Class frmMain
 							WR.WriteLine("DrawRoundedRectangle")
 						End If
 					Case clsFigure.EFKIND.FELLIPSE
-						r = AbsVector((Fig(i).U))
-						cs = AbsVector((Fig(i).V))
-						WR.WriteLine((Fig(i).O.X + (Fig(i).U.X + Fig(i).V.X) / 2).ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y - (Fig(i).U.Y + Fig(i).V.Y) / 2).ToString("0.###") & " " & r.ToString("0.###") & " " & cs.ToString("0.###"))
-						WR.WriteLine(Fig(i).AngleS.ToString("0.###") & " " & Fig(i).AngleE.ToString("0.###") & " " & IIf(Fig(i).Closed, "1", "0") & " " & C2.ToString)
+						us = AbsVector((Fig(i).U))
+						vs = AbsVector((Fig(i).V))
+						WR.WriteLine((Fig(i).O.X + (Fig(i).U.X + Fig(i).V.X) / 2).ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y - (Fig(i).U.Y + Fig(i).V.Y) / 2).ToString("0.###") & " " & us.ToString("0.###") & " " & vs.ToString("0.###"))
+						WR.WriteLine(Fig(i).AngleS.ToString("0.###") & " " & Fig(i).AngleE.ToString("0.###") & " " & IIf(Fig(i).Closed, "1", "0") & " " & drawMode.ToString)
 						WR.WriteLine("InitEllipse")
 						If Fig(i).IsTransFormed Then
 							ReDim Fm(-1)
 							If Fig(i).IsSloped Then
-								SetTransRotateExpand(New PointF(Fig(i).U.X / r, Fig(i).U.Y / r), New PointF(Fig(i).V.X / cs, Fig(i).V.Y / cs), Fm)
+								SetTransRotateExpand(New PointF(Fig(i).U.X / us, Fig(i).U.Y / us), New PointF(Fig(i).V.X / vs, Fig(i).V.Y / vs), Fm)
 								WR.WriteLine(Fm(0).ToString("0.###") & " " & Fm(1).ToString("0.###") & " -45 " & Fm(2).ToString("0.###") & " 1 " & Fm(3).ToString("0.###"))
 								WR.WriteLine("TransFigS")
 							Else
-								SetTransRotate(New PointF(Fig(i).U.X / r, Fig(i).U.Y / r), New PointF(Fig(i).V.X / cs, Fig(i).V.Y / cs), Fm)
+								SetTransRotate(New PointF(Fig(i).U.X / us, Fig(i).U.Y / us), New PointF(Fig(i).V.X / vs, Fig(i).V.Y / vs), Fm)
 								WR.WriteLine(Fm(0).ToString("0.###") & " " & Fm(1).ToString("0.###") & " " & Fm(2).ToString("0.###"))
 								WR.WriteLine("TransFig")
 							End If
@@ -281,8 +281,8 @@ Partial Public Class frmMain
 						WR.WriteLine("DrawEllipse")
 					Case clsFigure.EFKIND.FWORD
 						ReDim DW(-1)
-						r = AbsVector((Fig(i).U))
-						cs = AbsVector((Fig(i).V))
+						us = AbsVector((Fig(i).U))
+						vs = AbsVector((Fig(i).V))
 						Using g = Graphics.FromImage(pctMain.Image)
 							GetWordData(g, DW, DR, BR, Fig(i).TStr, Fig(i).O, Fig(i).FontKind, Fig(i).FontSize, Fig(i).UseCommand)
 						End Using
@@ -290,24 +290,24 @@ Partial Public Class frmMain
 							Case clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_V
 								' Vertical Japanese text starts half the box width along U, other
 								' text at the first piece's baseline along V, both scaled by Zoom.
-								UFVF = New PointF(Fig(i).O.X + Fig(i).Zoom.X * BR.Width * Fig(i).U.X / r / 2.0!, Fig(i).O.Y + Fig(i).Zoom.X * BR.Width * Fig(i).U.Y / r / 2.0!)
+								wordStart = New PointF(Fig(i).O.X + Fig(i).Zoom.X * BR.Width * Fig(i).U.X / us / 2.0!, Fig(i).O.Y + Fig(i).Zoom.X * BR.Width * Fig(i).U.Y / us / 2.0!)
 							Case Else
-								UFVF = New PointF(Fig(i).O.X + Fig(i).Zoom.Y * (DW(0).Ofs.Y + DW(0).BL) * Fig(i).V.X / cs, Fig(i).O.Y + Fig(i).Zoom.Y * (DW(0).Ofs.Y + DW(0).BL) * Fig(i).V.Y / cs)
+								wordStart = New PointF(Fig(i).O.X + Fig(i).Zoom.Y * (DW(0).Ofs.Y + DW(0).BL) * Fig(i).V.X / vs, Fig(i).O.Y + Fig(i).Zoom.Y * (DW(0).Ofs.Y + DW(0).BL) * Fig(i).V.Y / vs)
 						End Select
 						For j = 0 To DR - 1
 							If j = 0 Then
-								WR.WriteLine((UFVF.X).ToString("0.###") & " " & (Siz.Height - UFVF.Y).ToString("0.###") & " " & C2.ToString)
+								WR.WriteLine((wordStart.X).ToString("0.###") & " " & (Siz.Height - wordStart.Y).ToString("0.###") & " " & drawMode.ToString)
 								WR.WriteLine("InitString")
 								' A transform is written only when the figure is transformed or a
 								' zoom differs from 1 by 0.001 or more.
 								If Fig(i).IsTransFormed Or Abs(Fig(i).Zoom.X - 1.0!) >= EPSILON Or Abs(Fig(i).Zoom.Y - 1.0!) >= EPSILON Then
 									ReDim Fm(-1)
 									If Fig(i).IsSloped Then
-										SetTransRotateExpand(New PointF(Fig(i).Zoom.X * Fig(i).U.X / r, Fig(i).Zoom.X * Fig(i).U.Y / r), New PointF(Fig(i).Zoom.Y * Fig(i).V.X / cs, Fig(i).Zoom.Y * Fig(i).V.Y / cs), Fm)
+										SetTransRotateExpand(New PointF(Fig(i).Zoom.X * Fig(i).U.X / us, Fig(i).Zoom.X * Fig(i).U.Y / us), New PointF(Fig(i).Zoom.Y * Fig(i).V.X / vs, Fig(i).Zoom.Y * Fig(i).V.Y / vs), Fm)
 										WR.WriteLine(Fm(0).ToString("0.###") & " " & Fm(1).ToString("0.###") & " -45 " & Fm(2).ToString("0.###") & " 1 " & Fm(3).ToString("0.###"))
 										WR.WriteLine("TransFigS")
 									Else
-										SetTransRotate(New PointF(Fig(i).Zoom.X * Fig(i).U.X / r, Fig(i).Zoom.X * Fig(i).U.Y / r), New PointF(Fig(i).Zoom.Y * Fig(i).V.X / cs, Fig(i).Zoom.Y * Fig(i).V.Y / cs), Fm)
+										SetTransRotate(New PointF(Fig(i).Zoom.X * Fig(i).U.X / us, Fig(i).Zoom.X * Fig(i).U.Y / us), New PointF(Fig(i).Zoom.Y * Fig(i).V.X / vs, Fig(i).Zoom.Y * Fig(i).V.Y / vs), Fm)
 										WR.WriteLine(Fm(0).ToString("0.###") & " " & Fm(1).ToString("0.###") & " " & Fm(2).ToString("0.###"))
 										WR.WriteLine("TransFig")
 									End If

@@ -20,7 +20,7 @@ Partial Public Class frmMain
         Dim se As Integer
         Dim picO As Point
         Dim ret As DialogResult
-        Dim LW As Single
+        Dim lwRate As Single
         ' The zoom is read once so that SetSelMove, SnapToGridP and the conversion back to figure
         ' coordinates all use the same value.
         Dim zm As Single = zmpower ' zoom power used for this transform
@@ -28,8 +28,8 @@ Partial Public Class frmMain
         ' offset on Main dialog
         picO.X = picOffset.X - pctMain.Left
         picO.Y = picOffset.Y - pctMain.Top
-        ' -1 means no thickening. Thicken runs only when LW > 0.
-        LW = -1
+        ' -1 means no thickening. Thicken runs only when lwRate > 0.
+        lwRate = -1
         ShowDialogExtend = DialogResult.Cancel
 
         ' mode True transforms all figures about the canvas centre and resizes the canvas. False
@@ -57,17 +57,17 @@ Partial Public Class frmMain
                             Ext.Y = Ext.X
                             ' The same factor is used for line widths only when the check box is
                             ' ticked.
-                            If .cheExtendLW.Checked Then LW = Ext.X
+                            If .cheExtendLW.Checked Then lwRate = Ext.X
                         Case clsFigure.EEXT.ExtendH
                             Ext.X = GetNumSng(.txtExtend.Text, 0.001, 10000)
                             ' 100 leaves the other axis unchanged, so the factor appears to be a
                             ' percentage.
                             Ext.Y = 100
-                            If .cheExtendLW.Checked Then LW = Ext.X
+                            If .cheExtendLW.Checked Then lwRate = Ext.X
                         Case clsFigure.EEXT.ExtendV
                             Ext.X = 100
                             Ext.Y = GetNumSng(.txtExtend.Text, 0.001, 10000)
-                            If .cheExtendLW.Checked Then LW = Ext.Y
+                            If .cheExtendLW.Checked Then lwRate = Ext.Y
                         Case clsFigure.EEXT.MOVE
                             Ext.X = GetNumSng(.txtMoveX.Text, -10000, 10000)
                             Ext.Y = GetNumSng(.txtMoveY.Text, -10000, 10000)
@@ -90,9 +90,9 @@ Partial Public Class frmMain
                         ' All figures case
                         Call RemoveSel()
                         ' Thicken all
-                        If LW > 0 Then
+                        If lwRate > 0 Then
                             For se = 0 To FigNum - 1
-                                Fig(se).Thicken(LW)
+                                Fig(se).Thicken(lwRate)
                             Next
                         End If
 
@@ -122,9 +122,9 @@ Partial Public Class frmMain
                         End If
 
                         ' Thicken all
-                        If LW > 0 Then
+                        If lwRate > 0 Then
                             For se = 0 To SelNum - 1
-                                Fig(Sel(se)).Thicken(LW)
+                                Fig(Sel(se)).Thicken(lwRate)
                             Next
                         End If
 
@@ -258,8 +258,8 @@ Partial Public Class frmMain
         Dim fl As Byte = 0
         Dim ft As Byte = 0              ' mask of figure style
         Dim flt As Byte = 0
-        Dim wft As Byte = 0
-        Dim cft As Byte = 0
+        Dim fw As Byte = 0
+        Dim fwt As Byte = 0
         Dim i As Integer                ' index of selected figure
         Dim ret As System.Windows.Forms.DialogResult
 
@@ -400,14 +400,14 @@ Partial Public Class frmMain
 
                 ' Check UseCommand
                 Select Case df.cheWordCommand.Checked
-                    Case False : wft = (wft And Not clsFigure.STYLEW_COMMAND)
-                    Case True : wft = (wft Or clsFigure.STYLEW_COMMAND)
+                    Case False : fw = (fw And Not clsFigure.STYLEW_COMMAND)
+                    Case True : fw = (fw Or clsFigure.STYLEW_COMMAND)
                 End Select
 
                 ' Invalidate UseCommand
                 Select Case df.cheWordCommand.CheckState
-                    Case CheckState.Indeterminate : cft = (cft And Not clsFigure.STYLEW_COMMAND)
-                    Case Else : cft = (cft Or clsFigure.STYLEW_COMMAND)
+                    Case CheckState.Indeterminate : fwt = (fwt And Not clsFigure.STYLEW_COMMAND)
+                    Case Else : fwt = (fwt Or clsFigure.STYLEW_COMMAND)
                 End Select
 
                 ' Set the parameter to the figures
@@ -419,7 +419,7 @@ Partial Public Class frmMain
                     ' Invalidate FStyle
                     Fig(Sel(i)).FStyle = (f Xor Fig(Sel(i)).FStyle) And ft Xor Fig(Sel(i)).FStyle
                     Fig(Sel(i)).FStyleL = (fl Xor Fig(Sel(i)).FStyleL) And flt Xor Fig(Sel(i)).FStyleL
-                    Fig(Sel(i)).FStyleW = (wft Xor Fig(Sel(i)).FStyleW) And cft Xor Fig(Sel(i)).FStyleW
+                    Fig(Sel(i)).FStyleW = (fw Xor Fig(Sel(i)).FStyleW) And fwt Xor Fig(Sel(i)).FStyleW
 
                     ' Invalidate LWidth
                     Select Case Fig(Sel(i)).FKind  ' FFig type. for figures have LWidth tag.
@@ -540,7 +540,7 @@ Partial Public Class frmMain
                             ' Set LWidth parameter if it is not invalid
                             If df.cboTInterval.Text <> INDETERMINATESTRING Then
                                 ' For function figures, LWidth is the interval, not a line width,
-                                ' so its range differs from the 0.001..256 used at 411.
+                                ' so its range differs from the 0.001..256 used for the line width.
                                 Fig(Sel(i)).LWidth = GetNumSng(df.cboTInterval.Text, 0.001, 10000)
                                 If bFunc = False Then
                                     ini.WriteIni(SEC_NAME, ("FunctionTInterval"), Fig(Sel(i)).LWidth)

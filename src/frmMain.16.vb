@@ -386,8 +386,8 @@ Partial Public Class frmMain
             frmC.txtGridWidth.Text = gridInterval.ToString
             frmC.cheAutoSave.Checked = autosavebool
             If frmC.ShowDialog(Me) = DialogResult.OK Then
-                ' The grid width text is converted by GetNumInt with MINDOTWIDTH and MAXDOTWIDTH as its
-                ' limits.
+                ' The grid width text is converted by GetNumInt with MINDOTWIDTH and MAXDOTWIDTH as
+                ' its limits.
                 SetGrid(frmC.cheGridShow.Checked, frmC.cheGridFit.Checked, GetNumInt(frmC.txtGridWidth.Text, MINDOTWIDTH, MAXDOTWIDTH))
                 autosavebool = frmC.cheAutoSave.Checked
                 IniSetCustom()

@@ -6,7 +6,8 @@ Partial Public Class frmMain
         SGridBool = ini.GetIniBool(SEC_NAME, "DrawGrid", DEFSGRIDBOOL)
         FGridBool = ini.GetIniBool(SEC_NAME, "SnapToGrid", DEFFGRIDBOOL)
         gridInterval = ini.GetIniInt(SEC_NAME, "GridWidth", DEFDOTWIDTH)
-        ' The stored grid width is clamped to MINDOTWIDTH through MAXDOTWIDTH, so a stored 2 becomes 4.
+        ' The stored grid width is clamped to MINDOTWIDTH through MAXDOTWIDTH, so a stored 2
+        ' becomes 4.
         gridInterval = Math.Max(gridInterval, MINDOTWIDTH)
         gridInterval = Math.Min(gridInterval, MAXDOTWIDTH)
         autosavebool = ini.GetIniBool(SEC_NAME, "AutoBackup", DEFAUTOSAVEBOOL)
@@ -76,11 +77,11 @@ Partial Public Class frmMain
         Dim res As Boolean
         Dim resIdx As Integer
         Dim selStartIdx, selIdx As Integer
-        Dim A_pic, margin_pic, selPoint As Point
+        Dim A_pic, margin_pic, snap_pic As Point
         Dim selEnd_pic As PointF
         Dim m As Single
-        Dim gridmargin_pic As Point
-        Dim nowGridPoint As Integer
+        Dim gridPoint_pic As Point
+        Dim funcIdx As Integer
         m = zmpower
         margin_pic = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
         ' A right click never reaches the mode handling. It cancels a pending area or opens the
@@ -96,10 +97,10 @@ Partial Public Class frmMain
         ' The point is mapped to pctMain's client area because this handler also serves pnlMain.
         A_pic = pctMain.PointToClient(sender.PointToScreen(New Point(e.X, e.Y)))
         ' The third argument is True while dragging and in every mode except area selection.
-        selPoint = SnapToGridP(A_pic, shift, DragBool Or WMode <> EMODE.MAREA, m, margin_pic)
+        snap_pic = SnapToGridP(A_pic, shift, DragBool Or WMode <> EMODE.MAREA, m, margin_pic)
         ' Canvas coordinate = (pixel - margin) / zoom. For example, pixel 250, margin 50 and zoom
         ' 2 give 100.
-        selEnd_pic = New PointF((selPoint.X - margin_pic.X) / m, (selPoint.Y - margin_pic.Y) / m)
+        selEnd_pic = New PointF((snap_pic.X - margin_pic.X) / m, (snap_pic.Y - margin_pic.Y) / m)
         ' selStart_pic is only filled while an area is pending, and it is only read in those
         ' branches.
         If AreaBool Then
@@ -137,8 +138,8 @@ Partial Public Class frmMain
                             RemoveSel()
                             SetMsg(1)
                         Else
-                            dragStart_pic.X = selPoint.X
-                            dragStart_pic.Y = selPoint.Y
+                            dragStart_pic.X = snap_pic.X
+                            dragStart_pic.Y = snap_pic.Y
                             shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
                             shp.P2 = New PointF(dragStart_pic.X, dragStart_pic.Y)
                             shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEDASHEDRECTANGLE
@@ -163,14 +164,14 @@ Partial Public Class frmMain
                                 SetSelEnabled(SelNum > 0)
                                 SetSelPoint()
                             Else
-                                gridmargin_pic = SnapToGridP(A_pic, shift, True, m, margin_pic)
+                                gridPoint_pic = SnapToGridP(A_pic, shift, True, m, margin_pic)
                                 RemoveSelPoint()
                                 ' The clicked figure is swapped into position 0 of Sel before the
                                 ' drag is set up.
                                 ExchangeSel(resIdx, 0)
                                 SetSelPoint()
-                                dragStart_pic.X = gridmargin_pic.X
-                                dragStart_pic.Y = gridmargin_pic.Y
+                                dragStart_pic.X = gridPoint_pic.X
+                                dragStart_pic.Y = gridPoint_pic.Y
                                 SetSelMove(True, m, margin_pic)
                                 DragBool = True
                             End If
@@ -213,8 +214,8 @@ Partial Public Class frmMain
                 ' going. The end point becomes the next start, and LinkBool makes the next click
                 ' extend the same figure.
                 If Not AreaBool Or (shift And KEYCTRL) > 0 Then
-                    dragStart_pic.X = selPoint.X
-                    dragStart_pic.Y = selPoint.Y
+                    dragStart_pic.X = snap_pic.X
+                    dragStart_pic.Y = snap_pic.Y
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
                     shp.P2 = New PointF(dragStart_pic.X, dragStart_pic.Y)
                     shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODELINE
@@ -234,7 +235,7 @@ Partial Public Class frmMain
                     selMax_pic.Y = Math.Max(selEnd_pic.Y, selStart_pic.Y)
                     ' Both axes must differ from the start in snapped pixels. A drag that is flat
                     ' in either direction creates nothing but still ends the area.
-                    If selPoint.X <> dragStart_pic.X And selPoint.Y <> dragStart_pic.Y Then
+                    If snap_pic.X <> dragStart_pic.X And snap_pic.Y <> dragStart_pic.Y Then
                         Select Case WMode
                             Case EMODE.MRECTANGLE
                                 AddFig(clsFigure.EFKIND.FRECTANGLE, selMin_pic.X, selMin_pic.Y, selMax_pic.X - selMin_pic.X, selMax_pic.Y - selMin_pic.Y)
@@ -262,13 +263,13 @@ Partial Public Class frmMain
                                 Fig(FigNum - 1).PNum = 2
                                 ' The function figure's index is kept because a second figure is
                                 ' added after it, and FigNum - 1 then points at that line.
-                                nowGridPoint = FigNum - 1
-                                AddFig(clsFigure.EFKIND.FLINE, selPoint.X, selPoint.Y, 0, 0)
+                                funcIdx = FigNum - 1
+                                AddFig(clsFigure.EFKIND.FLINE, snap_pic.X, snap_pic.Y, 0, 0)
                                 Fig(FigNum - 1).AddFigPoint(selMin_pic.X, (selMax_pic.Y + selMin_pic.Y) / 2)
                                 Fig(FigNum - 1).AddFigPoint(selMax_pic.X, (selMax_pic.Y + selMin_pic.Y) / 2)
                                 Fig(FigNum - 1).Curved = True
-                                AddPar(nowGridPoint, 2)
-                                AddSel(nowGridPoint)
+                                AddPar(funcIdx, 2)
+                                AddSel(funcIdx)
                                 DrawFig()
                                 If ShowDialogFig() = DialogResult.OK Then
                                     RemoveSel()
@@ -279,7 +280,7 @@ Partial Public Class frmMain
                                     RemovePar(ParNum - 1)
                                     ' Removal runs from the highest index down to the function
                                     ' figure, so lower indices stay valid while both figures go.
-                                    For selIdx = FigNum - 1 To nowGridPoint Step -1
+                                    For selIdx = FigNum - 1 To funcIdx Step -1
                                         RemoveFigPrimary(selIdx)
                                     Next
                                 End If
@@ -289,8 +290,8 @@ Partial Public Class frmMain
                     AreaBool = False
                     SetMsg(3)
                 Else
-                    dragStart_pic.X = selPoint.X
-                    dragStart_pic.Y = selPoint.Y
+                    dragStart_pic.X = snap_pic.X
+                    dragStart_pic.Y = snap_pic.Y
                     Select Case WMode
                         Case EMODE.MRECTANGLE
                             shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODERECTANGLE
@@ -327,13 +328,13 @@ Partial Public Class frmMain
     End Sub
     Private Sub ScreenMouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim selStart_pic, selEnd_pic As PointF
-        Dim A_pic, margin_pic, selPoint As Point
+        Dim A_pic, margin_pic, snap_pic As Point
         Dim m As Single
         m = zmpower
         margin_pic = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
         A_pic = pctMain.PointToClient(sender.PointToScreen(New Point(e.X, e.Y)))
-        selPoint = SnapToGridP(A_pic, shift, DragBool Or WMode <> EMODE.MAREA, m, margin_pic)
-        selEnd_pic = New PointF((selPoint.X - margin_pic.X) / m, (selPoint.Y - margin_pic.Y) / m)
+        snap_pic = SnapToGridP(A_pic, shift, DragBool Or WMode <> EMODE.MAREA, m, margin_pic)
+        selEnd_pic = New PointF((snap_pic.X - margin_pic.X) / m, (snap_pic.Y - margin_pic.Y) / m)
         If AreaBool Or DragBool Then
             selStart_pic = New PointF((dragStart_pic.X - margin_pic.X) / m, (dragStart_pic.Y - margin_pic.Y) / m)
         End If
@@ -348,17 +349,17 @@ Partial Public Class frmMain
             Select Case WMode
                 Case EMODE.MAREA
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
-                    shp.P2 = New PointF(selPoint.X, selPoint.Y)
+                    shp.P2 = New PointF(snap_pic.X, snap_pic.Y)
                 Case EMODE.MLINE, EMODE.MRECTANGLE, EMODE.MELLIPSE, EMODE.MFUNC
                     shp.P1 = New PointF(dragStart_pic.X, dragStart_pic.Y)
-                    shp.P2 = New PointF(selPoint.X, selPoint.Y)
+                    shp.P2 = New PointF(snap_pic.X, snap_pic.Y)
             End Select
         End If
         If DragBool Then
             Select Case WMode
                 Case EMODE.MAREA
                     Dim tPoint As PointF
-                    tPoint = New PointF(selPoint.X, selPoint.Y)
+                    tPoint = New PointF(snap_pic.X, snap_pic.Y)
                     If (shift And KEYSHIFT) = 0 Then
                         ' Without Shift, the drop point is clamped so the selection's box
                         ' (moveStart_pic to moveEnd_pic, in picture pixels) stays on the canvas.
@@ -376,20 +377,20 @@ Partial Public Class frmMain
     End Sub
     Private Sub ScreenMouseUp(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
         Dim tPoint, selEnd_pic, selStart_pic As PointF
-        Dim A_pic, margin_pic, selPoint As Point
+        Dim A_pic, margin_pic, snap_pic As Point
         Dim m As Single
         m = zmpower
         margin_pic = New Point(picOffset.X - pctMain.Left, picOffset.Y - pctMain.Top)
         A_pic = pctMain.PointToClient(sender.PointToScreen(New Point(e.X, e.Y)))
-        selPoint = SnapToGridP(A_pic, shift, DragBool Or WMode <> EMODE.MAREA, m, margin_pic)
+        snap_pic = SnapToGridP(A_pic, shift, DragBool Or WMode <> EMODE.MAREA, m, margin_pic)
         ' Release is handled only for a drag in area mode; the other modes create figures on
         ' clicks.
         If DragBool Then
             Select Case WMode
                 Case EMODE.MAREA
                     DragBool = False
-                    tPoint.X = selPoint.X
-                    tPoint.Y = selPoint.Y
+                    tPoint.X = snap_pic.X
+                    tPoint.Y = snap_pic.Y
                     If (shift And KEYSHIFT) = 0 Then
                         ' This clamp must match the one in ScreenMouseMove, or the figures land
                         ' somewhere other than where the preview showed them.

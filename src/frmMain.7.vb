@@ -202,10 +202,10 @@ Partial Public Class frmMain
     Private Sub DrawFigRoundedRectangle(ByRef g As Graphics, ByRef pn As Pen, ByRef br As Brush, ByRef zm As Single, ByRef ofs As Point, ByVal s As PointF, ByVal u As PointF, ByVal v As PointF, ByVal rateX As Single, ByVal rateY As Single, ByVal modeF As Boolean, ByVal modeW As Boolean)
         Dim wid_f As Single = AbsVector(u)
         Dim hei_f As Single = AbsVector(v)
-        Dim po_pic As PointF
-        Dim deo_pic As PointF
-        Dim dei_pic As PointF
-        Dim ded_pic As PointF
+        Dim hLineS_f As PointF
+        Dim hLineE_f As PointF
+        Dim vLineS_f As PointF
+        Dim vLineE_f As PointF
 
         g.ResetTransform()
         g.TranslateTransform(ofs.X, ofs.Y)
@@ -230,28 +230,28 @@ Partial Public Class frmMain
             ' The path runs anticlockwise from the top right corner. Each arc sweeps -90 degrees
             ' and each line joins one arc to the next.
             g_path.AddArc(xodx_f, 0.0!, wid_f - xodx_f, rody_f, 0.0!, (-90.0!))
-            po_pic = New PointF(xox_f, 0.0!)
-            deo_pic = New PointF(rox_f, 0.0!)
-            g_path.AddLine(po_pic, deo_pic)
+            hLineS_f = New PointF(xox_f, 0.0!)
+            hLineE_f = New PointF(rox_f, 0.0!)
+            g_path.AddLine(hLineS_f, hLineE_f)
             g_path.AddArc(0.0!, 0.0!, rodx_f, rody_f, 270.0!, (-90.0!))
-            dei_pic = New PointF(0.0!, roy_f)
-            ded_pic = New PointF(0.0!, xoy_f)
-            g_path.AddLine(dei_pic, ded_pic)
+            vLineS_f = New PointF(0.0!, roy_f)
+            vLineE_f = New PointF(0.0!, xoy_f)
+            g_path.AddLine(vLineS_f, vLineE_f)
             g_path.AddArc(0.0!, xody_f, rodx_f, hei_f - xody_f, 180.0!, (-90.0!))
-            po_pic = New PointF(rox_f, hei_f)
-            deo_pic = New PointF(xox_f, hei_f)
-            g_path.AddLine(po_pic, deo_pic)
+            hLineS_f = New PointF(rox_f, hei_f)
+            hLineE_f = New PointF(xox_f, hei_f)
+            g_path.AddLine(hLineS_f, hLineE_f)
             g_path.AddArc(xodx_f, xody_f, wid_f - xodx_f, hei_f - xody_f, 90.0!, (-90.0!))
-            dei_pic = New PointF(wid_f, xoy_f)
-            ded_pic = New PointF(wid_f, roy_f)
-            g_path.AddLine(dei_pic, ded_pic)
+            vLineS_f = New PointF(wid_f, xoy_f)
+            vLineE_f = New PointF(wid_f, roy_f)
+            g_path.AddLine(vLineS_f, vLineE_f)
             g_path.CloseFigure()
             If modeF Then g.FillPath(br, g_path)
             If modeW Then g.DrawPath(pn, g_path)
         End Using
     End Sub
     Private Sub DrawFigEllipse(ByRef g As Graphics, ByRef pn As Pen, ByRef br As Brush, ByRef zm As Single, ByRef ofs As Point, ByVal s As PointF, ByVal u As PointF, ByVal v As PointF, ByVal sa As Single, ByVal ea As Single, ByVal modeC As Boolean, ByVal modeF As Boolean, ByVal modeW As Boolean)
-        Dim nextAngle As Single
+        Dim startAngle As Single
         Dim spanAngle As Single
         Dim wid_f As Single = AbsVector(u)
         Dim hei_f As Single = AbsVector(v)
@@ -271,28 +271,28 @@ Partial Public Class frmMain
         ' Converts the parametric angles sa and ea into the angles GDI+ measures on the stretched
         ' ellipse. Example: sa 45 on a 200 by 100 ellipse gives Atan2(0.707*100, 0.707*200), about
         ' 26.6 degrees.
-        nextAngle = RadToDeg(CSng(Atan2(Sin(DegToRad(sa)) * hei_f, Cos(DegToRad(sa)) * wid_f)))
-        Dim nextAngleE As Single = RadToDeg(CSng(Atan2(Sin(DegToRad(ea)) * hei_f, Cos(DegToRad(ea)) * wid_f)))
+        startAngle = RadToDeg(CSng(Atan2(Sin(DegToRad(sa)) * hei_f, Cos(DegToRad(sa)) * wid_f)))
+        Dim endAngle As Single = RadToDeg(CSng(Atan2(Sin(DegToRad(ea)) * hei_f, Cos(DegToRad(ea)) * wid_f)))
         ' Atan2 returns -180 to 180, so the difference lies between -360 and 360. Adding 720
         ' before Mod keeps the span in 0 to 360. Example: 30 to -30 gives 300.
-        spanAngle = (nextAngleE - nextAngle + 720.0!) Mod 360.0!
+        spanAngle = (endAngle - startAngle + 720.0!) Mod 360.0!
         ' Angles that land on the same direction, such as 0 and 360, mean a full turn rather than
         ' nothing.
         If Abs(spanAngle) < EPSILON Then
             spanAngle = 360.0!
         End If
         If modeF Then
-            If Abs(nextAngle) < EPSILON And Abs(nextAngleE - 360.0!) < EPSILON Then
+            If Abs(startAngle) < EPSILON And Abs(endAngle - 360.0!) < EPSILON Then
                 g.FillEllipse(br, 0.0!, 0.0!, wid_f, hei_f)
             Else
                 ' GDI+ measures angles clockwise with y pointing down, so the arc starts at 360
                 ' minus the end angle and sweeps clockwise back to the start angle. Example: sa 0,
                 ' ea 90 on a circle starts at 270 and sweeps 90.
-                g.FillPie(br, 0.0!, 0.0!, wid_f, hei_f, (360.0! - nextAngleE), spanAngle)
+                g.FillPie(br, 0.0!, 0.0!, wid_f, hei_f, (360.0! - endAngle), spanAngle)
             End If
         End If
         If modeW Then
-            g.DrawArc(pn, 0.0!, 0.0!, wid_f, hei_f, (360.0! - nextAngleE), spanAngle)
+            g.DrawArc(pn, 0.0!, 0.0!, wid_f, hei_f, (360.0! - endAngle), spanAngle)
         End If
         If modeC Then
             ' The closing lines run from the start point through the centre to the end point. Y
@@ -601,34 +601,34 @@ Partial Public Class frmMain
 
     Private Sub SetSelMove(ByVal vis As Boolean, ByRef zm As Single, ByRef ofs As Point)
         Dim i As Integer
-        Dim sysX As Single
-        Dim sysY As Single
-        Dim eysX As Single
-        Dim eysY As Single
+        Dim minX As Single
+        Dim minY As Single
+        Dim maxX As Single
+        Dim maxY As Single
         ' With nothing selected the frame is left as it was.
         If SelNum = 0 Then
             Exit Sub
         Else
             ' The frame spans the smallest S and the largest E over all selected figures,
             ' converted to pixels.
-            sysX = Fig(Sel(0)).S.X
-            sysY = Fig(Sel(0)).S.Y
-            eysX = Fig(Sel(0)).E.X
-            eysY = Fig(Sel(0)).E.Y
+            minX = Fig(Sel(0)).S.X
+            minY = Fig(Sel(0)).S.Y
+            maxX = Fig(Sel(0)).E.X
+            maxY = Fig(Sel(0)).E.Y
             For i = 1 To SelNum - 1
-                sysX = Min(sysX, Fig(Sel(i)).S.X)
-                sysY = Min(sysY, Fig(Sel(i)).S.Y)
-                eysX = Max(eysX, Fig(Sel(i)).E.X)
-                eysY = Max(eysY, Fig(Sel(i)).E.Y)
+                minX = Min(minX, Fig(Sel(i)).S.X)
+                minY = Min(minY, Fig(Sel(i)).S.Y)
+                maxX = Max(maxX, Fig(Sel(i)).E.X)
+                maxY = Max(maxY, Fig(Sel(i)).E.Y)
             Next
-            moveStart_pic.X = sysX * zm + ofs.X
-            moveStart_pic.Y = sysY * zm + ofs.Y
-            moveEnd_pic.X = eysX * zm + ofs.X
-            moveEnd_pic.Y = eysY * zm + ofs.Y
+            moveStart_pic.X = minX * zm + ofs.X
+            moveStart_pic.Y = minY * zm + ofs.Y
+            moveEnd_pic.X = maxX * zm + ofs.X
+            moveEnd_pic.Y = maxY * zm + ofs.Y
             shp.P1 = moveStart_pic
             shp.P2 = moveEnd_pic
             ' A frame with no width or no height is shown as a dashed line.
-            If Abs(sysX - eysX) < EPSILON Or Abs(sysY - eysY) < EPSILON Then
+            If Abs(minX - maxX) < EPSILON Or Abs(minY - maxY) < EPSILON Then
                 shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEDASHEDLINE
             Else
                 shp.ShapeStyle = clsShape.ESHAPEMODE.SHAPEMODEDASHEDRECTANGLE

@@ -7,7 +7,7 @@ Partial Public Class frmMain
         Dim uBound1 As Integer, kf As Integer
         Dim poBackup() As PointF
         Dim ifig As Integer, i As Integer, j As Integer
-        Dim pnB As Integer, delIdx As Integer
+        Dim pnB As Integer, tmp As Integer
         Dim idxCount As Integer
         If selPointNum <= 0 Or SelNum <= 0 Then Exit Sub
         ReDim arrSliceIndex(selPointNum - 1), brr(selPointNum - 1)
@@ -26,7 +26,7 @@ Partial Public Class frmMain
             idxCount = selPointNum
             For i = 0 To selPointNum - 1
                 For j = i + 1 To selPointNum - 1
-                    If arrSliceIndex(j) < arrSliceIndex(i) Then delIdx = arrSliceIndex(j) : arrSliceIndex(j) = arrSliceIndex(i) : arrSliceIndex(i) = delIdx
+                    If arrSliceIndex(j) < arrSliceIndex(i) Then tmp = arrSliceIndex(j) : arrSliceIndex(j) = arrSliceIndex(i) : arrSliceIndex(i) = tmp
                 Next
             Next
             ' ifig was read from Sel before the selection is cleared. Only the first piece is
@@ -137,13 +137,13 @@ Partial Public Class frmMain
     ''' none remain.
     ''' </summary>
     Private Sub InitSelPoint()
-        Dim i As Integer, selPointBackup() As Integer, cnt As Integer
-        ReDim selPointBackup(-1)
+        Dim i As Integer, keptSelPoint() As Integer, cnt As Integer
+        ReDim keptSelPoint(-1)
         cnt = 0
         For i = 0 To selPointNum - 1
-            If selPoint(i) >= 0 And selPoint(i) < lblPlaceNum Then ReDim Preserve selPointBackup(cnt) : selPointBackup(cnt) = selPoint(i) : cnt += 1
+            If selPoint(i) >= 0 And selPoint(i) < lblPlaceNum Then ReDim Preserve keptSelPoint(cnt) : keptSelPoint(cnt) = selPoint(i) : cnt += 1
         Next
-        selPoint = selPointBackup.Clone : selPointNum = cnt
+        selPoint = keptSelPoint.Clone : selPointNum = cnt
         If selPointNum = 0 Then SetSelPointEnabled(False)
     End Sub
     Private Sub SetSelPointEnabled(ByVal mode As Boolean)

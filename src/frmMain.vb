@@ -179,7 +179,7 @@ Partial Public Class frmMain
     Private Const DEFPICEXT As String = "bmp"
 
     'The length of bitmap extension
-    Private Const BMPEXTENTION As Integer = 3
+    Private Const BMPEXTENSION As Integer = 3
 
     'Poitn to mile inch
     Private Const POINTTOMILINCH As Single = 13.837F
@@ -196,7 +196,7 @@ Partial Public Class frmMain
     'Current key status.
     Private shift As Byte
 
-    'Counter of MouseMove events.
+    'Counter of Ctrl key releases.
     Private ctrlCount As Integer
     Private ctrlCountD As Integer
 
@@ -253,9 +253,9 @@ Partial Public Class frmMain
     Private psFont As clsPSFont
 
     'Method of making same size of shape
-    'grid on or off
-    Private FGridBool As Boolean
     'shape size is integral multiple or not
+    Private FGridBool As Boolean
+    'grid on or off
     Private SGridBool As Boolean
 
     'Interval of the grid

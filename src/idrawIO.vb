@@ -88,7 +88,7 @@ Friend Class clsOldVer
         If (ib And O_STYLE_DOT2) > 0 Then
             obj = obj Or O_STYLE_CLOSE
         End If
-        ' Tests read the original ib, not obj, so the three bits swap without cascading: DOT2
+        ' The checks read the original ib, not obj, so the three bits swap without cascading: DOT2
         ' (&H40) becomes CLOSE (&H8), CLOSE becomes UNL (&H20) and UNL becomes DOT2. For example,
         ' &H48 becomes &H28. All other bits pass through unchanged.
         If (ib And O_STYLE_CLOSE) > 0 Then
@@ -280,13 +280,13 @@ Public Class clsPSFont
             ' Candidates are tried in array order, and the first installed one wins. If none is
             ' installed, FONT_DEFAULT is returned without checking that it exists.
             For fCount = 0 To fontStr.Length - 1
-                For Each fstr As System.Drawing.FontFamily In ff
+                For Each family As System.Drawing.FontFamily In ff
                     ' Both names are narrowed before comparing, so a full-width name such as "ＭＳ
                     ' 明朝" matches the half-width spelling. The name returned is the installed
                     ' family's own spelling.
-                    If (StrConv(fstr.Name, vbNarrow) = StrConv(fontStr(fCount), vbNarrow)) Then
+                    If (StrConv(family.Name, vbNarrow) = StrConv(fontStr(fCount), vbNarrow)) Then
                         bFound = True
-                        retStr = fstr.Name
+                        retStr = family.Name
                         Exit For
                     End If
                 Next
