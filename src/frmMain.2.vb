@@ -1,8 +1,0 @@
-Partial Public Class frmMain
-    Inherits System.Windows.Forms.Form
-
-#Region "Windows フォーム デザイナで生成されたコード "
-
-#End Region
-
-End Class
