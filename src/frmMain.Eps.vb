@@ -35,7 +35,7 @@ Partial Public Class frmMain
 					' changes which fonts count here.
 					Case clsPSFont.EFONT.AvantGarde_B To clsPSFont.EFONT.ZapfChancery_MI, clsPSFont.EFONT.ZapfDingbats
 						useExtFont = True
-					Case clsPSFont.EFONT.Ryumin_H, clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_H, clsPSFont.EFONT.Gothic_V, clsPSFont.EFONT.Gothic_H
+					Case clsPSFont.EFONT.Ryumin_H, clsPSFont.EFONT.Ryumin_V, clsPSFont.EFONT.Gothic_H, clsPSFont.EFONT.Gothic_V
 						useJpFont = True
 				End Select
 				If Fig(i).UseCommand Then
@@ -239,8 +239,8 @@ Partial Public Class frmMain
 							WR.WriteLine(Fig(i).O.X.ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y).ToString("0.###") & " " & Fig(i).U.X.ToString("0.###") & " " & (-Fig(i).U.Y).ToString("0.###") & " " & Fig(i).V.X.ToString("0.###") & " " & (-Fig(i).V.Y).ToString("0.###") & " " & drawMode.ToString)
 							WR.WriteLine("DrawRectangle")
 						Else
-							us = AbsVector((Fig(i).U))
-							vs = AbsVector((Fig(i).V))
+							us = AbsVector(Fig(i).U)
+							vs = AbsVector(Fig(i).V)
 							' Rounded rectangles and ellipses are placed by their centre, O plus
 							' half of U and V, followed by the side lengths.
 							WR.WriteLine((Fig(i).O.X + (Fig(i).U.X + Fig(i).V.X) / 2).ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y - (Fig(i).U.Y + Fig(i).V.Y) / 2).ToString("0.###") & " " & us.ToString("0.###") & " " & vs.ToString("0.###"))
@@ -261,8 +261,8 @@ Partial Public Class frmMain
 							WR.WriteLine("DrawRoundedRectangle")
 						End If
 					Case clsFigure.EFKIND.FELLIPSE
-						us = AbsVector((Fig(i).U))
-						vs = AbsVector((Fig(i).V))
+						us = AbsVector(Fig(i).U)
+						vs = AbsVector(Fig(i).V)
 						WR.WriteLine((Fig(i).O.X + (Fig(i).U.X + Fig(i).V.X) / 2).ToString("0.###") & " " & (Siz.Height - Fig(i).O.Y - (Fig(i).U.Y + Fig(i).V.Y) / 2).ToString("0.###") & " " & us.ToString("0.###") & " " & vs.ToString("0.###"))
 						WR.WriteLine(Fig(i).AngleS.ToString("0.###") & " " & Fig(i).AngleE.ToString("0.###") & " " & IIf(Fig(i).Closed, "1", "0") & " " & drawMode.ToString)
 						WR.WriteLine("InitEllipse")
@@ -281,8 +281,8 @@ Partial Public Class frmMain
 						WR.WriteLine("DrawEllipse")
 					Case clsFigure.EFKIND.FWORD
 						ReDim DW(-1)
-						us = AbsVector((Fig(i).U))
-						vs = AbsVector((Fig(i).V))
+						us = AbsVector(Fig(i).U)
+						vs = AbsVector(Fig(i).V)
 						Using g = Graphics.FromImage(pctMain.Image)
 							GetWordData(g, DW, DR, BR, Fig(i).TStr, Fig(i).O, Fig(i).FontKind, Fig(i).FontSize, Fig(i).UseCommand)
 						End Using

@@ -149,7 +149,7 @@ Partial Public Class frmMain
 
                         ' These kinds read no further fields, so the next Input reads the
                         ' following kind code.
-                        Case ((clsFigure.EFKIND.FNOTHING)), ((clsFigure.EFKIND.FFUNC)), ((clsFigure.EFKIND.FNOTHING))
+                        Case clsFigure.EFKIND.FNOTHING, clsFigure.EFKIND.FFUNC
 
                     End Select
                     ' Runs after every field of the figure is read, so it sees the final values.
@@ -313,7 +313,7 @@ Partial Public Class frmMain
                             '色設定
                             Input(f, .FColor)   '文字色
 
-                        Case ((clsFigure.EFKIND.FNOTHING)), ((clsFigure.EFKIND.FFUNC)), ((clsFigure.EFKIND.FNOTHING))
+                        Case clsFigure.EFKIND.FNOTHING, clsFigure.EFKIND.FFUNC
 
                     End Select
                     .CheckFigArea()
