@@ -71,7 +71,7 @@ Public Class clsFile
             GetTitle = UNTITLEDSTRING
         Else
             Dim dotPos As Integer = InStrRev(GetTitle, ".")
-            If dotPos > 1 Then GetTitle = Left(GetTitle, InStrRev(GetTitle, ".") - 1)
+            If dotPos > 1 Then GetTitle = Left(GetTitle, dotPos - 1)
         End If
     End Function
     ''' <summary>
