@@ -327,7 +327,7 @@ Partial Public Class frmMain
 									' Shift-JIS font unchanged.
 									WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " <" & GetStrCode(DW(j).Str) & ">")
 								Else
-									WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " (" & ChangeEpsStringCommand(DW(j).Str) & ")")
+									WR.WriteLine("Font" & CInt(DW(j).Kind).ToString("00") & " " & DW(j).Siz.ToString("0.###") & " (" & ChangeEpsStringCommand(DW(j).Str, DW(j).Kind = clsPSFont.EFONT.Symbol) & ")")
 								End If
 							Else
 								Select Case Fig(i).FontKind

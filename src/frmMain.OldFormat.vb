@@ -403,9 +403,9 @@ Partial Public Class frmMain
     'EPS ファイル作成用の制御文字列変換関数
     '   : 基本の操作コマンドとバックスラッシュマーク(\)、括弧（()）が同じであるため、
     '     それらに関しては、先頭にバックスラッシュマーク(\)を付加する.
-    '   引数    : 変換する文字列
+    '   引数    : 変換する文字列、Symbol の断片か(その \ooo は clsSym.GetCommandStr の 8進表記なのでそのまま)
     '   戻り値  : 変換した文字列
-    Private Function ChangeEpsStringCommand(ByVal str As String) As String
+    Private Function ChangeEpsStringCommand(ByVal str As String, Optional ByVal sym As Boolean = False) As String
         Dim j As Integer = 0
         Dim i As Integer
         Dim temp As String = str
@@ -414,6 +414,7 @@ Partial Public Class frmMain
         For i = 0 To str.Length - 1
             Select Case str.Substring(i, 1)
                 Case "(", ")", "\"
+                    If sym And str.Substring(i) Like "\[0-7][0-7][0-7]*" Then Continue For
                     ' j counts the backslashes already inserted, so i + j is the matching position
                     ' in temp. "a(b)" becomes "a\(b\)".
                     temp = temp.Substring(0, i + j) & "\" & str.Substring(i)

@@ -271,7 +271,7 @@ Public Class ExportTests
     Public Sub EpsTextWithCommandsUsesSymbolItalicAndRaisedPieces()
         Using h As New Harness()
             Harness.OnDialog(Of frmFig)(Sub(d)
-                                            d.cboWord.Text = "$x^{2}$ \alpha \\ \textbf{b}"
+                                            d.cboWord.Text = "$x^{2}$ \alpha \\ \textbf{b} \pm"
                                             d.cboFontSize.Text = "20"
                                             d.cheWordCommand.Checked = True
                                             d.btnOK.PerformClick()
@@ -290,6 +290,7 @@ Public Class ExportTests
             Assert.StartsWith("Font08 14 (2)", eps(i + 5))
             Assert.True(CSng(up(0)) > 0 AndAlso CSng(up(1)) > 0)
             Assert.Contains("Font12 20 (a)", eps)
+            Assert.Contains("Font12 20 (\261)", eps)
             Dim b As Integer = Array.IndexOf(eps, "Font09 20 (b)")
             Assert.True(CSng(eps(b - 2).Split(" "c)(1)) < -20)
             File.Delete(path)
