@@ -107,8 +107,8 @@ Public Class clsFigEllipse
             pp = mdlMain.MultiplyVector(Me.U, Me.V, New PointF(CSng(Math.Cos(drawork.mdlMain.DegToRad(d)) * w / 2), CSng(-Math.Sin(drawork.mdlMain.DegToRad(d)) * h / 2)))
             fig.AddFigPoint(Me.Center.X + pp.X, Me.Center.Y + pp.Y)
         Next d
-        ' A full turn is closed rather than given a separate end point.
-        If Math.Abs(ea - sa - 360) < EPSILON Then
+        ' A full turn is closed rather than given a separate end point, unless it is a pie's arc.
+        If Math.Abs(ea - sa - 360) < EPSILON And Not Me.Closed Then
             fig.Closed = True
         Else
             pp = mdlMain.MultiplyVector(Me.U, Me.V, New PointF(CSng(Math.Cos(drawork.mdlMain.DegToRad(ea)) * w / 2), CSng(-Math.Sin(drawork.mdlMain.DegToRad(ea)) * h / 2)))
@@ -116,7 +116,6 @@ Public Class clsFigEllipse
         End If
 
         ' A pie becomes two open figures: the arc, and a start-center-end polyline for the radii.
-        ' A full ellipse closed above is reopened here.
         If Me.Closed Then
             Dim fig2 As clsFigLine
             fig2 = Me.CloneToLine

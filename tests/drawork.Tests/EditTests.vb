@@ -274,6 +274,17 @@ Public Class EditTests
             Assert.Equal(clsFigure.EFKIND.FLINE, f.FKind)
             Assert.True(f.Closed)
             Assert.Equal({New PointF(250, 250), New PointF(300, 250), New PointF(300, 280), New PointF(250, 280)}, Pts(f))
+            h.DrawBox(h.F.radModeEllipse, 250, 300, 350, 350)
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cheClose.Checked = True
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.Click(300, 325)
+            h.F.mnuFig.PerformClick()
+            h.F.mnuToLine.PerformClick()
+            f = h.Figs(3) ' a full pie: the whole arc, ending where it starts, and one radius
+            Assert.Equal(f.P(0), f.P(f.PNum - 1))
+            Assert.Equal({f.P(0), New PointF(300, 325), f.P(0)}, Pts(h.Figs(4)))
         End Using
     End Sub
 
