@@ -55,13 +55,18 @@ Partial Public Class frmMain
             g.MultiplyTransform(mat)
         End Using
         For i As Integer = 0 To dr - 1
-            '文字の輪郭を塗る(縦横の倍率が違っても送り幅が字形に合う)
             t = dw(i).Str
             If dw(i).Kind = clsPSFont.EFONT.Symbol Then t = clsSym.DecodeStr(t)
-            Using gp As New System.Drawing.Drawing2D.GraphicsPath
-                gp.AddString(t, dw(i).Fnt.FontFamily, CInt(dw(i).Fnt.Style), dw(i).Fnt.Size, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
-                g.FillPath(br, gp)
-            End Using
+            If (dw(i).SF.FormatFlags And StringFormatFlags.DirectionVertical) <> 0 Then
+                '縦書きは DrawString で描く(AddString は縦の指定を無視して横に並べる)
+                g.DrawString(t, dw(i).Fnt, br, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
+            Else
+                '文字の輪郭を塗る(縦横の倍率が違っても送り幅が字形に合う)
+                Using gp As New System.Drawing.Drawing2D.GraphicsPath
+                    gp.AddString(t, dw(i).Fnt.FontFamily, CInt(dw(i).Fnt.Style), dw(i).Fnt.Size, New RectangleF(dw(i).Ofs.Location, dw(i).Rect.Size), dw(i).SF)
+                    g.FillPath(br, gp)
+                End Using
+            End If
             dw(i).Fnt.Dispose()
             dw(i).SF.Dispose()
         Next

@@ -282,6 +282,18 @@ Public Class DrawTests
             Assert.InRange(t.U.X / u.X, 1.8F, 2.2F)
             Assert.InRange(t.V.Y / v.Y, 1.8F, 2.2F)
             Assert.Equal(0.0F, t.U.Y)
+            Harness.OnDialog(Of frmFig)(Sub(d)
+                                            d.cboWord.Text = "ゴシック縦" : d.cboFontSize.Text = "12" : d.cboFont.SelectedIndex = 15 : d.cboFontStyle.SelectedIndex = 1
+                                            d.btnOK.PerformClick()
+                                        End Sub)
+            h.F.mnuFig.PerformClick()
+            Dim top As Single = t.O.Y + t.V.Y, bottom As Single = t.O.Y, left As Single = t.O.X + t.U.X, right As Single = t.O.X
+            For y As Single = t.O.Y To t.O.Y + t.V.Y
+                For x As Single = t.O.X To t.O.X + t.U.X
+                    If Ink(h, x, y) Then top = Math.Min(top, y) : bottom = Math.Max(bottom, y) : left = Math.Min(left, x) : right = Math.Max(right, x)
+                Next
+            Next
+            Assert.True(bottom - top > 3 * (right - left)) ' a vertical text is a column
         End Using
     End Sub
 End Class
